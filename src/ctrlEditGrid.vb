@@ -84,6 +84,7 @@ Friend Class ctrlEditGrid
 
             ' setup the grid to receive the data
             SetupDataGrid()
+            LoadDataIntoGrid()
 
             ' set flag to know we started loading so Resize event
             ' will be ignored until we are finished loading
@@ -152,6 +153,12 @@ Friend Class ctrlEditGrid
         Dim tCustomRGB As String = ""
 
         Try
+
+            If _dataGridView Is Nothing Then
+                _dataGridView = New DataGridView With {.Dock = DockStyle.Fill}
+                Me.Controls.Add(_dataGridView)
+                _dataGridView.BringToFront()
+            End If
 
             With _dataGridView
 

@@ -517,7 +517,7 @@ Friend Class objFindings
     End Sub
 
     Friend Overrides Function RunToolsOption(ByVal fieldName As String, ByVal buttonText As String, ByVal fieldValue As String,
-                                             ByVal ctrlAction As Integer, Optional currentKeyID As String = "") As Boolean
+                                             ByVal ctrlAction As Integer, currentKeyID As String) As Boolean
 
         Dim success As Boolean = False
         Dim fltr As String = mData.FILTER_ACTIVE

@@ -1,0 +1,435 @@
+''' <summary>
+''' The worksheet of a table page: a grid of the table's rows (columns named after the fields),
+''' filtered by the design's filter fields and the parent record, sorted, coloured by the colour
+''' and conditional-format fields, with the add, edit, copy, delete and undelete actions, the
+''' design's option buttons, printing, export and import, and grid pictures. With no table object
+''' it shows a table of data read only.
+''' </summary>
+Friend Class ctrlSheet
+    Inherits UserControl
+
+    Friend WithEvents DataGridView1 As New DataGridView
+    Friend WithEvents ToolStrip1 As New ToolStrip
+    Friend _userPrefsKey As String = ""
+    Friend _tblObj As objTbl = Nothing
+    Private _tableName As String = ""
+    Private _keyFld As String = mData.FLD_KEYID
+    Private _fldNames() As String = {}
+    Private _fldLabels() As String = {}
+    Private _fldFormats() As String = {}
+    Private _fldVisible() As String = {}
+    Private _fldWidths() As String = {}
+    Private _colorFld As String = ""
+    Private _sortText As String = ""
+    Private _parentFilter As String = ""
+    Private _parentKeyID As String = ""
+    Private _userFilter As String = ""
+    Private _dataTable As DataTable = Nothing
+    Private _isViewOnly As Boolean = False
+    Private _showAllRows As Boolean = False
+    Private WithEvents cboFilterField As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .ToolTipText = "Filter by"}
+    Private WithEvents cboFilterValue As New ToolStripComboBox With {.ToolTipText = "Filter value"}
+    Private btnShowDeleted As New ToolStripButton("Show Deleted") With {.CheckOnClick = True}
+
+    Public Sub New()
+        Me.Font = New Font("Arial", 9.0!)
+        With DataGridView1
+            .Dock = DockStyle.Fill
+            .ReadOnly = True
+            .AllowUserToAddRows = False
+            .AllowUserToDeleteRows = False
+            .SelectionMode = DataGridViewSelectionMode.FullRowSelect
+            .MultiSelect = True
+            .RowHeadersWidth = 24
+            .BackgroundColor = Color.White
+            .AutoGenerateColumns = True
+            .AlternatingRowsDefaultCellStyle.BackColor = Color.FromArgb(245, 248, 252)
+        End With
+        ToolStrip1.GripStyle = ToolStripGripStyle.Hidden
+        Me.Controls.Add(DataGridView1)
+        Me.Controls.Add(ToolStrip1)
+    End Sub
+
+#Region "Properties"
+    Friend Property IsViewOnlyWorksheet As Boolean
+        Get
+            Return _isViewOnly
+        End Get
+        Set(value As Boolean)
+            _isViewOnly = value
+        End Set
+    End Property
+
+    Friend Property ShowAllRows As Boolean
+        Get
+            Return _showAllRows
+        End Get
+        Set(value As Boolean)
+            _showAllRows = value
+        End Set
+    End Property
+
+    Friend ReadOnly Property CurrentRecordKeyID As String
+        Get
+            If DataGridView1.CurrentRow Is Nothing OrElse Not DataGridView1.Columns.Contains(_keyFld) Then Return ""
+            Return DataGridView1.CurrentRow.Cells(_keyFld).Value.ToString
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The key of the parent record the sheet is filtered by ("" when none).
+    ''' </summary>
+    Friend ReadOnly Property CurrentParentKeyID As String
+        Get
+            Return _parentKeyID
+        End Get
+    End Property
+
+    Friend ReadOnly Property SelectedRowIndex As Integer
+        Get
+            If DataGridView1.CurrentRow Is Nothing Then Return -1
+            Return DataGridView1.CurrentRow.Index
+        End Get
+    End Property
+
+    Friend ReadOnly Property SelectedRowIDs As ArrayList
+        Get
+            Dim keys As New ArrayList
+            If Not DataGridView1.Columns.Contains(_keyFld) Then Return keys
+            For Each dgvRow As DataGridViewRow In DataGridView1.SelectedRows
+                keys.Insert(0, dgvRow.Cells(_keyFld).Value.ToString)
+            Next
+            If keys.Count = 0 AndAlso DataGridView1.CurrentRow IsNot Nothing Then keys.Add(CurrentRecordKeyID)
+            Return keys
+        End Get
+    End Property
+#End Region
+
+#Region "Setup"
+    ''' <summary>
+    ''' Sets up the sheet for a table page from its table object's design.
+    ''' </summary>
+    Friend Sub InitializeFromTable(tblObj As objTbl)
+        _tblObj = tblObj
+        InitializeControl(tblObj._parentTable, tblObj._parentKeyFld, tblObj._tableName, tblObj._keyFld, tblObj._navigatorFld, tblObj._fldNames, tblObj._fldLabels,
+                          tblObj._fldTypes, tblObj._fldFormats, tblObj._fldVisible, tblObj._fldControls, tblObj._colorFld, tblObj._defSort, 0, True)
+        _fldWidths = tblObj._fldWidths.Split("|"c)
+        _userPrefsKey = tblObj._tableName & "-Worksheet"
+        BuildToolbar()
+    End Sub
+
+    ''' <summary>
+    ''' Sets up the columns a sheet shows: the visible fields not marked "nogrid" or "sys".
+    ''' </summary>
+    Friend Function InitializeControl(parentTable As String, parentKeyFld As String, tableName As String, keyFld As String, navigatorFld As String,
+                                      fldNames As String, fldLabels As String, fldTypes As String, fldFmts As String, fldVisible As String, fldControls As String,
+                                      colorFld As String, defSort As String, frozenColumns As Integer, allowEdit As Boolean) As Boolean
+        Try
+            _tableName = tableName
+            _keyFld = If(keyFld.Length > 0, keyFld, mData.FLD_KEYID)
+            _fldNames = fldNames.Split("|"c)
+            Dim n As Integer = _fldNames.Length
+            _fldLabels = PadList(fldLabels, n)
+            _fldFormats = PadList(fldFmts, n)
+            _fldVisible = PadList(fldVisible, n)
+            _fldWidths = PadList("", n)
+            _colorFld = colorFld
+            _sortText = defSort
+            If _userPrefsKey.Length = 0 Then _userPrefsKey = tableName & "-Worksheet"
+            DataGridView1.Name = "DataGridView1"
+            Return True
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+        Return False
+    End Function
+
+    Private Shared Function PadList(designText As String, count As Integer) As String()
+        Dim parts As New List(Of String)(designText.Split("|"c))
+        Do While parts.Count < count
+            parts.Add("")
+        Loop
+        Return parts.ToArray
+    End Function
+
+    Private Sub BuildToolbar()
+        ToolStrip1.Items.Clear()
+        Dim newItems As String = _tblObj._newItemOptions
+        If newItems.Length > 0 Then
+            For Each opt As String In newItems.Split("|"c)
+                Dim caption As String = If(opt.StartsWith("X-"), opt.Substring(2), opt)
+                AddHandler ToolStrip1.Items.Add(caption).Click, Sub() RunOption("", caption, 750)
+            Next
+        Else
+            AddHandler ToolStrip1.Items.Add("Add").Click, Sub() AddRecord()
+        End If
+        AddHandler ToolStrip1.Items.Add("Edit").Click, Sub() EditSelectedRow()
+        AddHandler ToolStrip1.Items.Add("Copy").Click, Sub() CopySelectedRows()
+        AddHandler ToolStrip1.Items.Add("Delete").Click, Sub() DeleteSelectedRows("Yes")
+        AddHandler ToolStrip1.Items.Add("Undelete").Click, Sub() DeleteSelectedRows("No")
+        ToolStrip1.Items.Add(btnShowDeleted)
+        AddHandler btnShowDeleted.Click, Sub() LoadData(False)
+        ToolStrip1.Items.Add(New ToolStripSeparator)
+        ToolStrip1.Items.Add(New ToolStripLabel("Filter:"))
+        ToolStrip1.Items.Add(cboFilterField)
+        ToolStrip1.Items.Add(cboFilterValue)
+        AddHandler ToolStrip1.Items.Add("Clear").Click, Sub()
+                                                            cboFilterValue.Text = ""
+                                                            _userFilter = ""
+                                                            LoadData(False)
+                                                        End Sub
+        cboFilterField.Items.Clear()
+        For Each fld As String In _tblObj._filterFields.Split("|"c)
+            If fld.Length > 0 Then cboFilterField.Items.Add(fld)
+        Next
+        Dim lastFilterField As String = gPrefs.UserPrefRead(_userPrefsKey, "FilterField", False)
+        If cboFilterField.Items.Contains(lastFilterField) Then cboFilterField.SelectedItem = lastFilterField Else If cboFilterField.Items.Count > 0 Then cboFilterField.SelectedIndex = 0
+        For Each optBtn As String In _tblObj._optionSheetBtns.Split("|"c)
+            Dim caption As String = optBtn.Split({"//"}, StringSplitOptions.None)(0)
+            If caption.Length = 0 Then Continue For
+            Dim btnOption As ToolStripItem = ToolStrip1.Items.Add(caption)
+            btnOption.BackColor = Color.LightYellow
+            AddHandler btnOption.Click, Sub() RunOption("", caption, mCtrlAction.beforeListOpen)
+        Next
+        ToolStrip1.Items.Add(New ToolStripSeparator)
+        Dim mnuMore As New ToolStripDropDownButton("More")
+        AddHandler mnuMore.DropDownItems.Add("Print...").Click, Sub() PrintCurrentRecord()
+        ToolStrip1.Items.Add(mnuMore)
+    End Sub
+#End Region
+
+#Region "Data"
+    ''' <summary>
+    ''' Sets the filter of the parent record (its key shows as CurrentParentKeyID).
+    ''' </summary>
+    Friend Sub SetParentFilter(filterText As String, parentKeyID As String)
+        _parentFilter = filterText
+        _parentKeyID = parentKeyID
+    End Sub
+
+    Friend Sub SetSortOrder(sortText As String)
+        _sortText = sortText
+        If _dataTable IsNot Nothing Then
+            Try
+                _dataTable.DefaultView.Sort = sortText
+            Catch ex As Exception
+                gLogs.WriteToLog(ex, False, sortText)
+            End Try
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The filter the sheet reads with: the parent record, the user's filter, and rows not
+    ''' marked deleted unless those are shown.
+    ''' </summary>
+    Friend Function CurrentFilter() As String
+        Dim parts As New List(Of String)
+        If _parentFilter.Length > 0 Then parts.Add("(" & _parentFilter & ")")
+        If _userFilter.Length > 0 Then parts.Add("(" & _userFilter & ")")
+        If Not btnShowDeleted.Checked Then parts.Add("IsDeleted = 'No'")
+        Return String.Join(" AND ", parts)
+    End Function
+
+    ''' <summary>
+    ''' Reads the table's rows again and shows them, keeping (or moving to) the selected row.
+    ''' </summary>
+    Friend Sub LoadData(showMessage As Boolean, Optional selectKeyID As String = "")
+        If _tblObj Is Nothing Then Exit Sub
+        If selectKeyID.Length = 0 Then selectKeyID = CurrentRecordKeyID
+        Dim thisTbl As DataTable = gBase.ReadTableData(_tableName, showMessage, 0, CurrentFilter(), _sortText, False, False)
+        If thisTbl IsNot Nothing Then LoadDataTable(thisTbl, False)
+        If selectKeyID.Length > 0 Then SelectRowByKey(selectKeyID, False)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the rows of a table in the grid, with the design's labels, widths and formats.
+    ''' </summary>
+    Friend Sub LoadDataTable(thisTbl As DataTable, showMessage As Boolean)
+        Try
+            _dataTable = thisTbl
+            If _sortText.Length > 0 Then
+                Try
+                    thisTbl.DefaultView.Sort = _sortText
+                Catch
+                End Try
+            End If
+            DataGridView1.DataSource = thisTbl.DefaultView
+            For Each col As DataGridViewColumn In DataGridView1.Columns
+                Dim idx As Integer = Array.IndexOf(_fldNames, col.Name)
+                col.SortMode = DataGridViewColumnSortMode.Automatic
+                If idx < 0 Then
+                    col.Visible = _fldNames.Length <= 1 OrElse _isViewOnly AndAlso _tblObj Is Nothing
+                    Continue For
+                End If
+                Dim fmt As String = _fldFormats(idx)
+                col.Visible = (_fldVisible(idx) = "x" OrElse _fldVisible(idx) = "g") AndAlso fmt <> "nogrid" AndAlso fmt <> "sys"
+                col.HeaderText = GridLabel(idx)
+                If IsNumeric(_fldWidths(idx)) Then col.Width = CInt(110 * CDbl(_fldWidths(idx)))
+                Select Case fmt
+                    Case "d" : col.DefaultCellStyle.Format = "d"
+                    Case "dt" : col.DefaultCellStyle.Format = "g"
+                    Case "n0" : col.DefaultCellStyle.Format = "n0"
+                End Select
+            Next
+            ApplyColors()
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, showMessage, "")
+        End Try
+    End Sub
+
+    Private Function GridLabel(idx As Integer) As String
+        Dim lbl As String = _fldLabels(idx)
+        If lbl.Length = 0 OrElse lbl.Contains(" / ") Then
+            Dim parts() As String = lbl.Split({" / "}, StringSplitOptions.None)
+            If parts.Length > 1 Then Return parts(0)
+            Return _fldNames(idx).Replace("_", " ")
+        End If
+        Return lbl
+    End Function
+
+    ''' <summary>
+    ''' Colours the value cells of the conditional-format field by the design's value colours, and
+    ''' each row by the user's colour for its colour-field value.
+    ''' </summary>
+    Private Sub ApplyColors()
+        If _tblObj Is Nothing Then Exit Sub
+        Dim condFld As String = _tblObj._condFmtValueField
+        Dim condValues() As String = _tblObj._condFmtFieldValues.Split("|"c)
+        Dim condColors() As String = _tblObj._condFmtFieldColors.Split("|"c)
+        Dim rowValues() As String = gPrefs.UserPrefRead(_userPrefsKey, "ColorFieldValues", False).Split("|"c)
+        Dim rowColors() As String = gPrefs.UserPrefRead(_userPrefsKey, "ColorFieldColors", False).Split("|"c)
+        Dim rowColorsOff As Boolean = gPrefs.UserPrefRead(_userPrefsKey, "ColorFieldDisabled", False) = "1"
+        For Each dgvRow As DataGridViewRow In DataGridView1.Rows
+            If condFld.Length > 0 AndAlso DataGridView1.Columns.Contains(condFld) Then
+                Dim idx As Integer = Array.IndexOf(condValues, dgvRow.Cells(condFld).Value.ToString)
+                If idx >= 0 AndAlso idx <= condColors.GetUpperBound(0) AndAlso IsNumeric(condColors(idx)) Then dgvRow.Cells(condFld).Style.ForeColor = Color.FromArgb(CInt(condColors(idx)))
+            End If
+            If Not rowColorsOff AndAlso _colorFld.Length > 0 AndAlso DataGridView1.Columns.Contains(_colorFld) Then
+                Dim idx As Integer = Array.IndexOf(rowValues, dgvRow.Cells(_colorFld).Value.ToString)
+                If idx >= 0 AndAlso idx <= rowColors.GetUpperBound(0) AndAlso IsNumeric(rowColors(idx)) Then dgvRow.DefaultCellStyle.BackColor = Color.FromArgb(CInt(rowColors(idx)))
+            End If
+            If DataGridView1.Columns.Contains("IsDeleted") AndAlso dgvRow.Cells("IsDeleted").Value.ToString = "Yes" Then dgvRow.DefaultCellStyle.ForeColor = Color.Gray
+        Next
+    End Sub
+
+    Private Sub DataGridView1_Sorted(sender As Object, e As EventArgs) Handles DataGridView1.Sorted
+        ApplyColors()
+    End Sub
+
+    Friend Function ReadDataRowByKey(keyID As String) As DataGridViewRow
+        If Not DataGridView1.Columns.Contains(_keyFld) Then Return Nothing
+        For Each dgvRow As DataGridViewRow In DataGridView1.Rows
+            If dgvRow.Cells(_keyFld).Value.ToString = keyID Then Return dgvRow
+        Next
+        Return Nothing
+    End Function
+
+    Friend Sub SelectRowByKey(keyID As String, showMessage As Boolean)
+        Dim dgvRow As DataGridViewRow = ReadDataRowByKey(keyID)
+        If dgvRow Is Nothing Then Exit Sub
+        DataGridView1.ClearSelection()
+        Dim firstVisible As DataGridViewColumn = DataGridView1.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+        If firstVisible IsNot Nothing Then DataGridView1.CurrentCell = dgvRow.Cells(firstVisible.Index)
+        dgvRow.Selected = True
+    End Sub
+
+    ''' <summary>
+    ''' Selects the row after the one with the key and returns its key ("" at the end).
+    ''' </summary>
+    Friend Function SelectNextRow(keyID As String, showMessage As Boolean) As String
+        Dim dgvRow As DataGridViewRow = ReadDataRowByKey(keyID)
+        If dgvRow Is Nothing OrElse dgvRow.Index >= DataGridView1.Rows.Count - 1 Then Return ""
+        Dim nextKey As String = DataGridView1.Rows(dgvRow.Index + 1).Cells(_keyFld).Value.ToString
+        SelectRowByKey(nextKey, showMessage)
+        Return nextKey
+    End Function
+#End Region
+
+#Region "Actions"
+    Private Sub RunOption(fieldName As String, buttonText As String, ctrlAction As Integer)
+        Try
+            _tblObj.RunToolsOption(fieldName, buttonText, "", ctrlAction, CurrentRecordKeyID)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+    End Sub
+
+    Private Sub AddRecord()
+        If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
+        Dim parentName As String = ""
+        If _parentKeyID.Length > 0 Then parentName = gBase.ReadFieldValueByKey(_tblObj._parentTable, _tblObj._parentNavFld, _parentKeyID, False)
+        _tblObj.AddEditRecord("", True, False, False, _parentKeyID, parentName, True, True)
+        LoadData(False)
+    End Sub
+
+    Friend Sub EditSelectedRow()
+        If _tblObj Is Nothing OrElse _isViewOnly OrElse CurrentRecordKeyID.Length = 0 Then Exit Sub
+        Dim keyID As String = CurrentRecordKeyID
+        _tblObj.AddEditRecord(keyID, False, False, False, _parentKeyID, "", True, True)
+        LoadData(False, keyID)
+    End Sub
+
+    Private Sub CopySelectedRows()
+        If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
+        Dim keys As ArrayList = SelectedRowIDs
+        Dim copyNo As Integer = 0
+        Dim lastKey As String = ""
+        For Each keyID As String In keys
+            copyNo += 1
+            Dim newRow As DataRow = _tblObj.CopyRecord(keyID, copyNo.ToString)
+            If newRow IsNot Nothing Then lastKey = newRow(_keyFld).ToString
+        Next
+        LoadData(False, lastKey)
+    End Sub
+
+    ''' <summary>
+    ''' Marks the selected rows deleted ("Yes") or restores them ("No") after asking.
+    ''' </summary>
+    Private Sub DeleteSelectedRows(isDeletedValue As String)
+        If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
+        Dim keys As ArrayList = SelectedRowIDs
+        If keys.Count = 0 Then Exit Sub
+        If MessageBox.Show(If(isDeletedValue = "Yes", "Mark ", "Restore ") & keys.Count.ToString & " record(s)" & If(isDeletedValue = "Yes", " for deletion?", "?"),
+                           _tblObj._formTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
+        For Each keyID As String In keys
+            _tblObj.DeleteRecord(keyID, isDeletedValue, False)
+        Next
+        LoadData(False)
+    End Sub
+
+    Private Sub PrintCurrentRecord()
+        If _tblObj Is Nothing Then Exit Sub
+        gBase.ShowPrintOptions(_tblObj, _tblObj.ReadDataRow(CurrentRecordKeyID, "", "", False))
+    End Sub
+
+    Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
+        If e.RowIndex >= 0 Then EditSelectedRow()
+    End Sub
+
+    Private Sub cboFilterField_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboFilterField.SelectedIndexChanged
+        If _tblObj Is Nothing OrElse cboFilterField.SelectedItem Is Nothing Then Exit Sub
+        gPrefs.UserPrefSave(_userPrefsKey, "FilterField", cboFilterField.SelectedItem.ToString, False)
+        cboFilterValue.Items.Clear()
+        Dim values As ArrayList = gBase.ReadFieldList(_tableName, cboFilterField.SelectedItem.ToString, If(_parentFilter.Length > 0, _parentFilter, ""), "", False, False)
+        If values IsNot Nothing Then cboFilterValue.Items.AddRange(values.ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' Filters the rows by the chosen field's value; on the parent's name field that record also
+    ''' becomes the sheet's parent.
+    ''' </summary>
+    Private Sub cboFilterValue_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboFilterValue.SelectedIndexChanged
+        If cboFilterField.SelectedItem Is Nothing OrElse cboFilterValue.SelectedItem Is Nothing Then Exit Sub
+        Dim fld As String = cboFilterField.SelectedItem.ToString
+        Dim value As String = cboFilterValue.SelectedItem.ToString
+        _userFilter = fld & " = '" & value.Replace("'", "''") & "'"
+        If _tblObj IsNot Nothing AndAlso fld = _tblObj._parentNavFld AndAlso _tblObj._parentNavFld.Length > 0 Then
+            _parentKeyID = gBase.ReadKeyByNavigatorValue(_tblObj._parentTable, fld, value, False)
+            _parentFilter = _tblObj._parentKeyFld & " = '" & _parentKeyID.Replace("'", "''") & "'"
+            _userFilter = ""
+        End If
+        LoadData(False)
+    End Sub
+#End Region
+
+End Class

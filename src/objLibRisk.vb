@@ -1,0 +1,267 @@
+''' <summary>
+''' Table definition for Library_Risk. Every pipe-delimited design string below is positional: entry
+''' N describes field N of the names list, so all of them must keep exactly 19 entries in the
+''' same order. The fieldwork form copies a risk from here; its Risk_ columns that are also
+''' fieldwork fields (group, category, subject, likelihoods and impacts) are copied as they are.
+''' </summary>
+Friend Class objLibRisk
+    Inherits objTbl
+
+    Private _tableNameEx As String = "Library_Risk"
+    Private _fldNamesEx As String =
+        "KeyID|IsActive|IsDeleted|IsEdited|Editor|EditDate|Created_By|Created_Date|" &
+        "Reference_No|Risk_Group|Risk_Category|Risk_Subject|Risk_Inherent_Likelihood|" &
+        "Risk_Inherent_Impact|Risk_Residual_Likelihood|Risk_Residual_Impact|Description_Copy|Risk_Description|Library_Risk_ID"
+    ''' <summary>
+    ''' One label covers Created_By, Created_Date and Reference_No, as in objLibStandard.
+    ''' </summary>
+    Private _fldLabelsEx As String =
+        "System Key|Record Is Active|Marked For Deletion|Is Edited|Last Editor|Last Edited On|Created By / Date / Ref. No.||" &
+        "|Risk Group|Risk Category|Risk Name|Inherent Likelihood / Inherent Impact|" &
+        "|Residual Likelihood / Residual Impact||Copy this description into the audit document's Description field|Risk Description|Record ID"
+    Private _fldTypesEx As String =
+        "VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|NUMERIC|VARCHAR|DATETIME|" &
+        "BIGINT|VARCHAR|VARCHAR|VARCHAR|VARCHAR|" &
+        "VARCHAR|VARCHAR|VARCHAR|VARCHAR|TEXT|VARCHAR"
+    Private _fldLengthsEx As String =
+        "100|4|4|4|50|0|50|0|" &
+        "0|50|50|150|10|" &
+        "10|10|10|10|0|255"
+    Private _fldFormatsEx As String =
+        "sys|sys|sys|sys|sys|sys||dt|" &
+        "nt||||nogrid|" &
+        "nogrid|nogrid|nogrid|||"
+    Private _fldRequiredEx As String =
+        "||||||||" &
+        "|x|x|x||" &
+        "|||||"
+    Private _fldVisibleEx As String =
+        "|x|x||||x|x|" &
+        "x|x|x|x|x|" &
+        "x|x|x|x|x|"
+    Private _fldCalcsEx As String =
+        "|@DEFAULT(Yes)|@DEFAULT(No)|@DEFAULT(Yes)|@EDITOR|@EDITDATENUM|@CREATORNAME|@CREATEDATE|" &
+        "|||||" &
+        "|||@DEFAULT(Yes)||[Risk_Group]: [Risk_Category] - [Risk_Subject]"
+    Private _fldControlsEx As String =
+        "txt|chktxt|chktxt|txt|txt|txt|txt-ro|txt-ro|" &
+        "txt|cbo-as|cbo-as|txt-m|cbo-as|" &
+        "cbo-as|cbo-as|cbo-as|chktxt|txt-mmmmm|txt"
+    Private _fldButtonsEx As String =
+        "||||||||" &
+        "|||||" &
+        "|||||"
+    Private _fldWidthsEx As String =
+        "1|1|1|1|1|0.5|1.4|1.4|" &
+        "1.2|1|1|1|1|" &
+        "1|1|1|1|1|1"
+    Private _fldGroupsEx As String =
+        "|1+|||||2+||" &
+        "||||1+|" &
+        "|1+||||"
+    Private _fldSectionsEx As String =
+        "||||||||" &
+        "|||||" &
+        "|||Double-click in the fields below to open a larger edit window.-@int||"
+
+    Private _column2FieldEx As String = ""
+    Private _restartColumn1FieldEx As String = ""
+
+    Private _defaultColumnWidthEx As Integer = 380
+    Private _defaultColumnWidthEx2 As Integer = 300
+    ''' <summary>
+    ''' "Group: Category - Subject": the fieldwork form splits it at the first ":" and then at "-".
+    ''' </summary>
+    Private _navigatorFldEx As String = "Library_Risk_ID"
+    Private _dupCheckFldEx As String = "Library_Risk_ID"
+    Private _copyFieldEx As String = "Risk_Subject"
+    Private _colorFldEx As String = "Risk_Group"
+    Private _colorFieldsEx As String = "Risk Group"
+    ''' <summary>
+    ''' Reference_No is auto-numbered from 1000000, and a copied record gets a new number.
+    ''' </summary>
+    Private _autoNumFieldEx As String = "Reference_No"
+    Private _autoNumStartEx As Integer = 1000000
+    Private _autoNumIncrementOnCopyEx As Boolean = True
+
+    Private _crossLinkFldEx As String = ""
+    Private _defSortEx As String = "Risk_Group ASC, Risk_Category ASC, Risk_Subject ASC"
+    Private _formTitleEx As String = "Risk Library"
+    Private _filterFieldsEx As String = "IsActive|Risk_Group|Risk_Category"
+    Private _typeAheadFieldsEx As String = ""
+    Private _condFmtValueFieldEX As String = ""
+    Private _storageFolderSettingEx As String = ""
+    Private _storageFieldEx As String = ""
+    Private _allowEnterToTabDownEx As Boolean = False
+
+    Private _parentTableEx As String = ""
+    Private _parentKeyFldEx As String = ""
+    Private _parentNavFldEx As String = ""
+    Private _childTablesEx As String = ""
+    Private _optionBtnsEx As String = ""
+    Private _optionSheetBtnsEx As String = _optionBtnsEx
+    Private _newItemOptionsEx As String = ""
+
+    Friend Overrides Sub InitializeDesign()
+        Try
+            _allowEditWithoutParentKey = True
+
+            _autoNumIncrementOnCopy = _autoNumIncrementOnCopyEx
+            _fldLabels = _fldLabelsEx
+            _fldVisible = _fldVisibleEx
+            _fldRequired = _fldRequiredEx
+            _fldLabelsDef = _fldLabelsEx
+            _fldVisibleDef = _fldVisibleEx
+            _fldRequiredXNH = _fldRequiredEx
+
+            _tableName = _tableNameEx
+            _fldNames = _fldNamesEx
+            _fldTypes = _fldTypesEx
+            _fldLengths = _fldLengthsEx
+            _fldFormats = _fldFormatsEx
+            _fldCalcs = _fldCalcsEx
+            _fldControls = _fldControlsEx
+            _fldButtons = _fldButtonsEx
+            _fldWidths = _fldWidthsEx
+            _fldGroups = _fldGroupsEx
+            _fldSections = _fldSectionsEx
+
+            _navigatorFld = _navigatorFldEx
+            _copyField = _copyFieldEx
+            _dupCheckFld = _dupCheckFldEx
+
+            _colorFld = _colorFldEx
+            _colorFields = _colorFieldsEx
+            _autoNumField = _autoNumFieldEx
+            _autoNumStart = _autoNumStartEx
+
+            _column2Field = _column2FieldEx
+            _restartColumn1Field = _restartColumn1FieldEx
+
+            _defSort = _defSortEx
+            _formTitle = _formTitleEx
+
+            _defaultColumnWidth = _defaultColumnWidthEx
+            _defaultColumnWidth2 = _defaultColumnWidthEx2
+
+            _filterFields = _filterFieldsEx
+            _crossLinkFld = _crossLinkFldEx
+
+            _parentTable = _parentTableEx
+            _parentKeyFld = _parentKeyFldEx
+            _parentNavFld = _parentNavFldEx
+            _childTables = _childTablesEx
+
+            _optionBtns = _optionBtnsEx
+            _optionSheetBtns = _optionSheetBtnsEx
+            _newItemOptions = _newItemOptionsEx
+            _altSectionKey = ""
+
+            _allowEnterToTabDown = _allowEnterToTabDownEx
+
+            _storageFolderSetting = _storageFolderSettingEx
+            _storageField = _storageFieldEx
+            _typeAheadFields = _typeAheadFieldsEx
+            _condFmtValueField = _condFmtValueFieldEX
+
+            ' The empty schema table is built once per instance from the field names and types.
+            If _newTbl Is Nothing Then _newTbl = mData.CreateEmptyTable(_fldNames, _fldTypes, _tableName, False)
+
+        Catch ex As System.Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+    End Sub
+
+    Friend Overrides Function ActiveConnection() As String
+        Return mData.CurrentConnectionString
+    End Function
+
+    Friend Overrides Sub CloseTableObject()
+        'On Error Resume Next
+    End Sub
+
+    ''' <summary>
+    ''' Fills the list controls of visible fields only; the names handled here are passed on to
+    ''' FillListBoxes, which fills the remaining cbo-as and chklst fields from the system lookups.
+    ''' </summary>
+    Friend Overrides Sub FillLists(ByRef cFlds As ctrlFlds)
+        Dim theList As New System.Collections.ArrayList
+        Dim fillParent As New System.Collections.ArrayList
+        Dim sArrNames As String() = _fldNames.Split(CChar("|"))
+        Dim sArrControls As String() = _fldControls.Split(CChar("|"))
+        Dim sArrVisible As String() = _fldVisible.Split(CChar("|"))
+
+        Try
+            Dim cFld As String = ""
+            Dim incBlank As Boolean = True
+            Dim addItem As Boolean = True
+
+            Dim iPos As Integer = 0
+            For iPos = 0 To sArrControls.GetUpperBound(0)
+                If sArrVisible(iPos) = "x" Then
+                    cFld = sArrNames(iPos)
+                    incBlank = True
+                    addItem = True
+                    '--it's visible so fill it
+                    If sArrControls(iPos) = "cbo-refresh" Or sArrControls(iPos) = "cbo-refresh-" Then
+                        RunToolsOption(cFld, "", "", 300, "")
+                    ElseIf sArrControls(iPos) = "txt" Or sArrControls(iPos).StartsWith("txt") Then
+                        TypeAheadFillList(cFld)
+                    Else
+                        cFld = ""
+                    End If
+
+                    If cFld.Length > 0 Then
+                        fillParent.Add(cFld)
+                        If Not theList Is Nothing Then
+                            If theList.Count > 0 Then
+                                cFlds.FillComboListBox(theList, cFld, incBlank, addItem)
+                                theList.Clear()
+                            End If
+                        End If
+                    End If
+                End If
+            Next
+
+            FillListBoxes(cFlds, fillParent)
+
+        Catch ex As System.Exception
+            gLogs.WriteToLog(ex, True, "")
+        Finally
+            If Not theList Is Nothing Then
+                theList.Clear()
+                theList = Nothing
+            End If
+            If Not fillParent Is Nothing Then
+                fillParent.Clear()
+                fillParent = Nothing
+            End If
+            sArrNames = Nothing
+            sArrControls = Nothing
+            sArrVisible = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Handles the editor's actions for this table; the return value is always False.
+    ''' </summary>
+    Friend Overrides Function RunToolsOption(ByVal fieldName As String, ByVal buttonText As String, ByVal fieldValue As String,
+                                             ByVal ctrlAction As Integer, currentKeyID As String) As Boolean
+        Dim retValue As Boolean = False
+
+        Try
+            Select Case ctrlAction
+                Case mCtrlAction.colorList
+                    gBase.ShowColorDialog(_cFlds, fieldName, fieldValue)
+            End Select
+
+        Catch ex As System.Exception
+            ' Logged without a message, so a failed action never interrupts the editor.
+            gLogs.WriteToLog(ex, False, "")
+            retValue = False
+        End Try
+
+        Return retValue
+    End Function
+
+End Class
