@@ -40,10 +40,10 @@ Friend Class ctrlAttach
         pnlButtons.Controls("btnAdd").Enabled = Not ReadOnlyList
         pnlButtons.Controls("btnRemove").Enabled = Not ReadOnlyList
         If sourceKeyID.Length = 0 Then Exit Sub
-        Dim tbl As DataTable = gBase.ReadTableData(gBase._tblSysAttach, False, 0, "Source_Table = '" & sourceTable.Replace("'", "''") & "' AND Source_KeyID = '" & sourceKeyID.Replace("'", "''") & "' AND IsDeleted = 'No'", "File_Name ASC", False, False)
+        Dim tbl As DataTable = gBase.ReadTableData(gBase._tblSysAttach, False, 0, "Source_Table = '" & sourceTable.Replace("'", "''") & "' AND SourceKeyID = '" & sourceKeyID.Replace("'", "''") & "' AND IsDeleted = 'No'", "File_Name ASC", False, False)
         If tbl Is Nothing Then Exit Sub
         For Each dRow As DataRow In tbl.Rows
-            lstFiles.Items.Add(dRow("File_Name").ToString & If(dRow("Attachment_Category").ToString.Length > 0, "  (" & dRow("Attachment_Category").ToString & ")", ""))
+            lstFiles.Items.Add(dRow("File_Name").ToString & If(dRow("File_Category").ToString.Length > 0, "  (" & dRow("File_Category").ToString & ")", ""))
             _attachKeys.Add(dRow(mData.FLD_KEYID).ToString)
         Next
     End Sub
@@ -67,7 +67,7 @@ Friend Class ctrlAttach
         Select Case CType(sender, Button).Text
             Case "Add"
                 Dim filePath As String = gDialogs.ShowOpenDialog("Choose a File to Attach", "All files|*.*", "", False)
-                If filePath.Length > 0 Then AttachFile(filePath, "", "")
+                If filePath.Length > 0 Then AttachFile(filePath, _sourceTable & " Documents", "")
             Case "Open"
                 OpenSelected()
             Case "Remove"

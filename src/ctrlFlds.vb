@@ -78,7 +78,7 @@ Friend Class ctrlFlds
                 Next
             End If
             If members.Count > 0 Then
-                Dim lbl As New Label With {.Name = "lbl" & names(members(0)), .Text = FirstLabel(labels, members(0)) & If(required(members(0)) = "x", " *", ""),
+                Dim lbl As New Label With {.Name = "lbl" & names(members(0)), .Text = labels(members(0)) & If(required(members(0)) = "x", " *", ""),
                     .Location = New Point(x, y), .AutoSize = False, .Size = New Size(w, 16), .ForeColor = Color.Black}
                 Me.Controls.Add(lbl)
                 For Each g As Integer In members
@@ -89,7 +89,7 @@ Friend Class ctrlFlds
                 Dim rowHeight As Integer = 0
                 For m As Integer = 0 To members.Count - 1
                     Dim g As Integer = members(m)
-                    rowHeight = Math.Max(rowHeight, AddFieldControl(names(g), types(g), formats(g), controls(g), visible(g) = "g", buttons(g), x + m * (slotWidth + 6), y, slotWidth))
+                    rowHeight = Math.Max(rowHeight, AddFieldControl(names(g), types(g), formats(g), controls(g), visible(g) = "g", buttons(g), x + m * (slotWidth + 6), y, slotWidth, If(members.Count > 1, labels(g), "")))
                 Next
                 y += rowHeight + 6
             End If
@@ -107,15 +107,11 @@ Friend Class ctrlFlds
         Return parts.ToArray
     End Function
 
-    Private Shared Function FirstLabel(labels() As String, idx As Integer) As String
-        Return labels(idx)
-    End Function
-
     ''' <summary>
     ''' Adds one field's control (and its buttons) in a slot; returns the height it takes.
     ''' </summary>
     Private Function AddFieldControl(fieldName As String, fieldType As String, fieldFormat As String, controlType As String, greyed As Boolean,
-                                     buttonText As String, x As Integer, y As Integer, slotWidth As Integer) As Integer
+                                     buttonText As String, x As Integer, y As Integer, slotWidth As Integer, checkCaption As String) As Integer
         Dim ctrl As Control
         Dim height As Integer = 22
         Dim sideButtons As New List(Of Button)
@@ -133,7 +129,7 @@ Friend Class ctrlFlds
             AddHandler txt.DoubleClick, Sub() TextDoubleClick(fieldName, txt, fieldType)
             ctrl = txt
         ElseIf controlType = "chktxt" Then
-            Dim chk As New CheckBox With {.Enabled = Not isReadOnly, .Text = "", .BackColor = Color.Transparent}
+            Dim chk As New CheckBox With {.Enabled = Not isReadOnly, .Text = checkCaption, .BackColor = Color.Transparent}
             AddHandler chk.CheckedChanged, Sub() If Not _loading Then RaiseAction(fieldName, "", If(chk.Checked, "Yes", "No"), mCtrlAction.gridButton)
             ctrl = chk
         ElseIf controlType.StartsWith("cbo") Then

@@ -176,6 +176,8 @@ Friend Class ctrlSheet
         AddHandler ToolStrip1.Items.Add("Clear").Click, Sub()
                                                             cboFilterValue.Text = ""
                                                             _userFilter = ""
+                                                            _parentFilter = ""
+                                                            _parentKeyID = ""
                                                             LoadData(False)
                                                         End Sub
         cboFilterField.Items.Clear()
@@ -194,6 +196,12 @@ Friend Class ctrlSheet
         ToolStrip1.Items.Add(New ToolStripSeparator)
         Dim mnuMore As New ToolStripDropDownButton("More")
         AddHandler mnuMore.DropDownItems.Add("Print...").Click, Sub() PrintCurrentRecord()
+        If _tblObj._fldControls.Split("|"c).Contains("att") Then AddHandler mnuMore.DropDownItems.Add("Print with Attachments (PDF)...").Click, Sub() PrintWithAttachments()
+        AddHandler mnuMore.DropDownItems.Add("Copy as Picture").Click, Sub() gPrintGrid.ConvertDataTableToBitmap(VisibleTable(), "", True, "", True)
+        AddHandler mnuMore.DropDownItems.Add("Save as Picture...").Click, Sub()
+                                                                              Dim bitmapPath As String = gDialogs.ShowSaveDialog("Save the Worksheet as a Picture", ".bmp")
+                                                                              If bitmapPath.Length > 0 Then gPrintGrid.ConvertDataTableToBitmap(VisibleTable(), bitmapPath, True, "", True)
+                                                                          End Sub
         ToolStrip1.Items.Add(mnuMore)
     End Sub
 #End Region
@@ -316,6 +324,45 @@ Friend Class ctrlSheet
         ApplyColors()
     End Sub
 
+    ''' <summary>
+    ''' The rows as shown (filter and sort) with the grid's visible columns.
+    ''' </summary>
+    Private Function VisibleTable() As DataTable
+        Dim shownColumns() As String = DataGridView1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.Name).ToArray
+        Dim shownTbl As DataTable = _dataTable.DefaultView.ToTable(False, shownColumns)
+        shownTbl.TableName = _tableName
+        Return shownTbl
+    End Function
+
+    ''' <summary>
+    ''' Draws the whole grid (every row, the columns at the given widths) as a picture saved in the
+    ''' file, or put on the clipboard when no file is given.
+    ''' </summary>
+    Friend Function CreateBitmapFromGrid(saveBitmapPath As String, columnWidths As String) As Boolean
+        Try
+            Dim shownColumns As List(Of DataGridViewColumn) = DataGridView1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).ToList
+            Dim widths() As String = columnWidths.Split("|"c)
+            For i As Integer = 0 To Math.Min(widths.Length, shownColumns.Count) - 1
+                If IsNumeric(widths(i)) AndAlso CInt(widths(i)) > 0 Then shownColumns(i).Width = CInt(widths(i))
+            Next
+            Dim gridWidth As Integer = shownColumns.Sum(Function(c) c.Width) + If(DataGridView1.RowHeadersVisible, DataGridView1.RowHeadersWidth, 0) + 2
+            Dim gridHeight As Integer = DataGridView1.ColumnHeadersHeight + DataGridView1.Rows.Cast(Of DataGridViewRow).Sum(Function(r) r.Height) + 2
+            DataGridView1.Dock = DockStyle.None
+            DataGridView1.ScrollBars = ScrollBars.None
+            DataGridView1.Size = New Size(gridWidth, gridHeight)
+            Using bmp As New Bitmap(gridWidth, gridHeight)
+                DataGridView1.DrawToBitmap(bmp, New Rectangle(0, 0, gridWidth, gridHeight))
+                If saveBitmapPath.Length > 0 Then bmp.Save(saveBitmapPath, Imaging.ImageFormat.Bmp) Else Clipboard.SetImage(bmp)
+            End Using
+            DataGridView1.Dock = DockStyle.Fill
+            DataGridView1.ScrollBars = ScrollBars.Both
+            Return True
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, saveBitmapPath)
+        End Try
+        Return False
+    End Function
+
     Friend Function ReadDataRowByKey(keyID As String) As DataGridViewRow
         If Not DataGridView1.Columns.Contains(_keyFld) Then Return Nothing
         For Each dgvRow As DataGridViewRow In DataGridView1.Rows
@@ -400,6 +447,16 @@ Friend Class ctrlSheet
     Private Sub PrintCurrentRecord()
         If _tblObj Is Nothing Then Exit Sub
         gBase.ShowPrintOptions(_tblObj, _tblObj.ReadDataRow(CurrentRecordKeyID, "", "", False))
+    End Sub
+
+    ''' <summary>
+    ''' The record's report and its attachments merged into one PDF, opened when made.
+    ''' </summary>
+    Private Sub PrintWithAttachments()
+        Dim keyID As String = CurrentRecordKeyID
+        If keyID.Length = 0 Then Exit Sub
+        Dim pdfPath As String = gPrintAttachments.PrintReportWithAttachments(_tableName, _tableName, _keyFld & " = '" & keyID.Replace("'", "''") & "'", "", keyID, _userPrefsKey)
+        If pdfPath.Length > 0 Then gFiles.LaunchFile(pdfPath, 0, False)
     End Sub
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick

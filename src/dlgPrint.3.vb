@@ -95,10 +95,11 @@ Partial Class dlgPrint
                     returnParams(3) = _addToMailbox
 
                 Case 150
-                    ReDim returnParams(2)
+                    ReDim returnParams(3)
                     returnParams(0) = PrintSettingMargins()
                     returnParams(1) = iOrientation
                     returnParams(2) = _calendarSettings
+                    returnParams(3) = _showPreview
 
                 Case 160
                     ReDim returnParams(9)
@@ -358,7 +359,7 @@ Partial Class dlgPrint
 
             itm = "0"
             If Me.chkChtIncludeCount.Checked Then itm = "1"
-            gPrefs.UserPrefSave(_tableName, "IncludeCountOnLabel", itm, False)
+            gPrefs.UserPrefSave(_tableName, "IncludeCountsOnLegend", itm, False)
 
             itm = "0"
             If Me.chkChtPercentTotal.Checked Then itm = "1"
@@ -597,7 +598,7 @@ Partial Class dlgPrint
                     Exit Sub
                 End If
             Else
-                MessageBox.Show("Please choose the Starting Label position.", "Review Needed", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                MessageBox.Show("Please enter the number of copies.", "Review Needed", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 Me.txtLblNum.Select()
                 Exit Sub
             End If

@@ -128,6 +128,7 @@ Partial Friend Class dlgPrint
         Me.txtLbl1.Text = ""
         Me.txtLbl2.Text = ""
         Me.txtLbl3.Text = ""
+        Me.txtLbl4.Text = ""
         UpdatePreview()
         txtLbl0.Select()
         _isClearingText = False

@@ -269,7 +269,7 @@ Private Sub ValidateChart()
         _selectedOption = PrintDialogOption.Chart
 
         '-- print a Report
-        gBase.RunPrintOption(_tableName, _curRow(mData.FLD_KEYID).ToString, _selectedOption, margins, 0, _chtOptions)
+        gBase.RunPrintOption(_tableName, If(_curRow Is Nothing, "", _curRow(mData.FLD_KEYID).ToString), _selectedOption, margins, 0, _chtOptions)
 
     Catch ex As Exception
         WriteToLog(ex, False, "")

@@ -37,7 +37,7 @@ Partial Friend Class dlgPrint
                 End If
                 ' The old view is removed only after the new name has been saved.
                 If delOld Then
-                    If gBase.DeleteSystemSetting(_viewSettingsKey & oldViewName) Then
+                    If gBase.DeleteSystemSetting(gBase.KeyIDByNavigator(gBase._tblSysSettings, _viewSettingsKey & oldViewName)) Then
                         cboViewList.Items.Remove(oldViewName)
                     End If
                 End If

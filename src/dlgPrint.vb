@@ -31,11 +31,4 @@ Partial Friend Class dlgPrint
     ''' </summary>
     Private _labelFont As Font
 
-    ''' <summary>
-    ''' ArrayList stores items as Object, so code reading these lists must cast each element back to
-    ''' its real type. A wrong cast fails only at run time.
-    ''' </summary>
-    Private _datFldList As ArrayList, _numFldList As ArrayList, _intFldList As ArrayList, 
-                                                                         _cboCalFldList As ArrayList
-
 End Class

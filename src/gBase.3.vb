@@ -17,8 +17,8 @@ Partial Module gBase
             Dim sysObj As objTbl = ReferenceToTableObject(wasInit, _tblSysAttach)
             Dim dRow As DataRow = sysObj.CreateNewRecord(True, False)
             dRow("Source_Table") = sourceTable
-            dRow("Source_KeyID") = sourceKeyID
-            dRow("Attachment_Category") = category
+            dRow("SourceKeyID") = sourceKeyID
+            dRow("File_Category") = category
             dRow("File_Name") = If(fileName.Length > 0, fileName, IO.Path.GetFileName(filePath))
             dRow("Document_Type") = If(documentType.Length > 0, documentType, gFiles.FileTypeByFileExtension(filePath))
             dRow("File_Size") = New IO.FileInfo(filePath).Length

@@ -106,6 +106,7 @@ Partial Module gBase
             _systemObjects.Clear()
             mData.CurrentConnectionString = connStr
             If Not ValidateAppTables() Then Return False
+            CreateDefaultReports()
             Dim recent As New List(Of String)(RecentConnections)
             recent.Remove(connStr)
             recent.Insert(0, connStr)

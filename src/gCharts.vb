@@ -2,8 +2,8 @@ Imports System.Drawing
 Imports System.IO
 Imports System.Runtime.InteropServices
 ''' <summary>
-''' The chart window and its control live in module fields, so each ShowChart call rebinds both to
-''' new instances and only the latest window is tracked.
+''' The chart window and its control live in module fields, so each ShowChart call closes the
+''' previous window before it shows a new one.
 ''' </summary>
 Friend Module gCharts
 
@@ -26,7 +26,7 @@ Friend Module gCharts
         Try
 
             _reportPromptText = reportPrompt
-            If _charts IsNot Nothing Then _charts = Nothing
+            CloseCharting()
             _charts = New ctrlCharts
 
             ''   If prompt is bolded then use the value of the filtered field as the optional chart title (e.g.)
@@ -226,7 +226,7 @@ Friend Module gCharts
                     showMsg = True
                 Case Else
             End Select
-            WriteErrorLog(errorMessage, showMsg)
+            WriteErrorLog(errorMessage, "", showMsg)
         Catch ex As Exception
             WriteToLog(ex)
         End Try

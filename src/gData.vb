@@ -487,7 +487,7 @@ Friend NotInheritable Class gData
                 Case FileTypeSQLite
                     success = gDataSQLite.ValidateTable(fldsUpdated, databaseConnStr, tableName, fieldNames, fieldTypes, fieldLengths, shouldAddTable, removeUnusedFields)
 
-                Case "System Resource File"
+                Case FileTypeBDF
                     '0512.2005 Added resource file processing
                     'This code exists here in case you want to use a BDF to store
                     'all the schemas in one db and will have the db adjust the schema
@@ -570,7 +570,7 @@ Friend NotInheritable Class gData
                 Case FileTypeSQLite
                     exists = gDataSQLite.TableExists(databaseConnStr, tableName)
 
-                Case "System Resource File"
+                Case FileTypeBDF
                     exists = gDataBDF.BDFTableExists(databaseConnStr, tableName)
 
 
@@ -627,7 +627,7 @@ Friend NotInheritable Class gData
                         End If
                     End If
 
-                Case "System Resource File"
+                Case FileTypeBDF
                     getTablesFrom = gDataBDF.BDFReadTableNames(databaseConnStr)
 
                 Case Else
@@ -661,7 +661,7 @@ Friend NotInheritable Class gData
                 Case FileTypeSQLite
                     If Not gDataSQLite.ReadSchema(fieldNames, databaseConnStr, tableName, False, False) Then fieldNames = Nothing
 
-                Case "System Resource File"
+                Case FileTypeBDF
                     fieldNames = CType(gDataBDF.BDFReadFieldNames(databaseConnStr, tableName), Object(,))
 
                 Case FileTypeExcel
@@ -753,7 +753,7 @@ Friend NotInheritable Class gData
                         If Not updateQry.ToUpper.Contains(" WHERE ") Then
                             If gDataBDF.BDFDeleteTable(connString, tableName) Then rowadds = 1
                         Else
-                            Dim i As Integer = updateQry.IndexOf(" WHERE ")
+                            Dim i As Integer = updateQry.ToUpper.IndexOf(" WHERE ")
                             Dim whereClause As String = updateQry.Substring(i)
                             whereClause = whereClause.Replace("WHERE", "").Trim
                             Dim keyValue As String = ""

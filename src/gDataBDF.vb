@@ -39,7 +39,7 @@ Friend NotInheritable Class gDataBDF
     ''' </summary>
     Friend Shared Function BDFSaveDataRow(ByRef dRow As DataRow, ByVal filePath As String, ByVal tableName As String, ByVal fldNames As String, ByVal fldTypes As String) As Integer
         Dim tbl As DataTable = dRow.Table.Clone
-        tbl.ImportRow(dRow)
+        tbl.Rows.Add(dRow.ItemArray)
         Return BDFSaveDataTable(tbl, filePath, tableName, fldNames, fldTypes)
     End Function
 

@@ -44,5 +44,36 @@ Friend NotInheritable Class gPDFUtils
 		Return flgSuccess
 	End Function
 #End Region
+
+#Region "Images As PDF"
+	''' <summary>
+	''' Saves the images as a PDF file, one letter-size page each (landscape for a wide image),
+	''' each image scaled to fit its page.
+	''' </summary>
+	Friend Shared Function SaveImagesAsPDF(images As List(Of Bitmap), outputFile As String) As Boolean
+		Try
+			Using pdfDoc As New PdfSharp.Pdf.PdfDocument
+				For Each img As Bitmap In images
+					Dim page As PdfSharp.Pdf.PdfPage = pdfDoc.AddPage()
+					Dim isWide As Boolean = img.Width > img.Height
+					page.Width = PdfSharp.Drawing.XUnit.FromInch(If(isWide, 11, 8.5))
+					page.Height = PdfSharp.Drawing.XUnit.FromInch(If(isWide, 8.5, 11))
+					Using pngStream As New MemoryStream, gfx As PdfSharp.Drawing.XGraphics = PdfSharp.Drawing.XGraphics.FromPdfPage(page)
+						img.Save(pngStream, Imaging.ImageFormat.Png)
+						pngStream.Position = 0
+						Dim xImg As PdfSharp.Drawing.XImage = PdfSharp.Drawing.XImage.FromStream(pngStream)
+						Dim scale As Double = Math.Min(page.Width.Point / xImg.PixelWidth, page.Height.Point / xImg.PixelHeight)
+						gfx.DrawImage(xImg, 0, 0, xImg.PixelWidth * scale, xImg.PixelHeight * scale)
+					End Using
+				Next
+				pdfDoc.Save(outputFile)
+			End Using
+			Return File.Exists(outputFile)
+		Catch ex As Exception
+			gLogs.WriteErrorLog(_myName & "SaveImagesAsPDF: " & ControlChars.NewLine & ex.Message, ex.ToString, True)
+		End Try
+		Return False
+	End Function
+#End Region
 #End Region ' Public Methods
 End Class 'PDFUtils

@@ -60,6 +60,7 @@ Friend Module gPrintGrid
             End If
             ' The temp bitmap is opened only when the conversion succeeds.
             If ConvertDataTableToBitmap(thisTbl, fldNames, fldLabels, fldTypes, fldFmts, fldVisible, fldControls, bitmapTempFile, colWidthsList, fontName, fontSize, showMessages) Then
+                returnValue = True
                 LaunchFile(bitmapTempFile)
             End If
         Catch ex As Exception
@@ -210,8 +211,8 @@ Friend Module gPrintGrid
                                 colArray = columnWidths.Split("|"c)
                             End If
                             ' The loop walks from the last column back, so removing a column never
-                            ' shifts one not yet visited. As a result, the name, type, label and
-                            ' format lists are built in reverse table order.
+                            ' shifts one not yet visited. Each entry is put in front of the lists,
+                            ' so they keep table order, like the widths.
                             For i = thisTbl.Columns.Count - 1 To 0 Step -1
                                 Dim cName As String = thisTbl.Columns(i).ColumnName
                                 ' Unselected columns are removed from the caller's table itself,
@@ -219,10 +220,11 @@ Friend Module gPrintGrid
                                 If Not selectedColumns.Contains(cName) Then
                                     ''   Delete the un-selected field (column)
                                     thisTbl.Columns.Remove(cName)
+                                    colArray(i) = Nothing
                                 Else
-                                    fldNames &= cName & "|"
+                                    fldNames = cName & "|" & fldNames
                                     Dim fieldType As String = TranslateSystemTypeToCustom(thisTbl.Columns(i).DataType.ToString)
-                                    fldTypes &= fieldType & "|"
+                                    fldTypes = fieldType & "|" & fldTypes
                                     ' colArray keeps the original column positions. A width left
                                     ' empty gets a default by type: 80 for numbers and dates, 100
                                     ' for text, 200 otherwise.
@@ -245,10 +247,10 @@ Friend Module gPrintGrid
                                     ' The second call, with True, yields the entry stored in
                                     ' fldFmts.
                                     fieldType = TranslateSystemTypeToCustom(thisTbl.Columns(i).DataType.ToString, True)
-                                    fldFmts &= fieldType & "|"
+                                    fldFmts = fieldType & "|" & fldFmts
                                     ' Labels are the column names with underscores turned into
                                     ' spaces, so "Balance_Due" becomes "Balance Due".
-                                    fldLabels &= cName.Replace("_", " ") & "|"
+                                    fldLabels = cName.Replace("_", " ") & "|" & fldLabels
                                     fldVisible &= "x|"
                                     fldControls &= "txt|"
                                 End If
@@ -260,8 +262,8 @@ Friend Module gPrintGrid
                             fldFmts = fldFmts.Substring(0, fldFmts.Length - 1)
                             fldVisible = fldVisible.Substring(0, fldVisible.Length - 1)
                             fldControls = fldControls.Substring(0, fldControls.Length - 1)
-                            ' Slots still Nothing are left out of the joined widths. When no
-                            ' widths were passed, these are the slots of removed columns.
+                            ' Slots still Nothing, the slots of removed columns, are left out of the
+                            ' joined widths.
                             columnWidths = String.Join("|", colArray.Where(Function(w) w IsNot Nothing))
                             If promptUserForFields And columnWidths.Length = 0 Then
                                 ' InputBox returns an empty string on Cancel, which leaves the

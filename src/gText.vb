@@ -79,6 +79,18 @@ Module gText
     End Function
 
     ''' <summary>
+    ''' A field's text as a label or report shows it: a date as a short date, a decimal number with
+    ''' two decimals.
+    ''' </summary>
+    Friend Function FormatValueForReplacement(ByVal value As String, ByVal fieldType As String) As String
+        Select Case fieldType.ToUpper
+            Case mData.FLDTYPE_DATE : If IsDate(value) Then Return CDate(value).ToShortDateString
+            Case mData.FLDTYPE_NUMERIC, mData.FLDTYPE_DECIMAL : If IsNumeric(value) Then Return FormatNumber(CDbl(value), 2)
+        End Select
+        Return value
+    End Function
+
+    ''' <summary>
     ''' The table as text: the title, then for each record one "Label: value" line per field
     ''' (long values wrapped to the page width), records separated by a rule.
     ''' </summary>

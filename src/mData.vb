@@ -362,6 +362,60 @@ Friend NotInheritable Class mData
         Next
         Return True
     End Function
+
+    ''' <summary>
+    ''' Lets the user build a query: a table of the database, its fields, a filter and a sort (or the
+    ''' query text edited directly), with calculated fields and grouping; False when cancelled.
+    ''' </summary>
+    Friend Shared Function ShowQueryBuilder(ByRef selectQry As String, ByRef calcText As String, ByRef groupText As String, databaseType As String, ByRef sqlText As String, connStr As String) As Boolean
+        Using dlg As New Form With {.Text = "Query Builder", .Size = New Size(640, 560), .StartPosition = FormStartPosition.CenterScreen, .Font = New Font("Arial", 9.0!), .ShowInTaskbar = False}
+            Dim cboTable As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(110, 10), .Width = 300}
+            Dim lstFields As New CheckedListBox With {.Location = New Point(110, 40), .Size = New Size(300, 150), .CheckOnClick = True}
+            Dim txtWhere As New TextBox With {.Location = New Point(110, 200), .Width = 500}
+            Dim cboSort As New ComboBox With {.Location = New Point(110, 230), .Width = 300}
+            Dim txtCalc As New TextBox With {.Location = New Point(110, 260), .Width = 500, .Text = calcText}
+            Dim txtGroup As New TextBox With {.Location = New Point(110, 290), .Width = 500, .Text = groupText}
+            Dim txtQuery As New TextBox With {.Location = New Point(110, 320), .Size = New Size(500, 150), .Multiline = True, .ScrollBars = ScrollBars.Vertical, .Text = selectQry}
+            Dim btnOK As New Button With {.Text = "OK", .Location = New Point(440, 485), .DialogResult = DialogResult.OK}
+            Dim btnCancel As New Button With {.Text = "Cancel", .Location = New Point(535, 485), .DialogResult = DialogResult.Cancel}
+            Dim captions() As String = {"Table:", "Fields:", "Filter (WHERE):", "Sort by:", "Calculated:", "Group by:", "Query:"}
+            Dim tops() As Integer = {13, 43, 203, 233, 263, 293, 323}
+            For i As Integer = 0 To captions.GetUpperBound(0)
+                dlg.Controls.Add(New Label With {.Text = captions(i), .Location = New Point(10, tops(i)), .AutoSize = True})
+            Next
+            dlg.Controls.AddRange({cboTable, lstFields, txtWhere, cboSort, txtCalc, txtGroup, txtQuery, btnOK, btnCancel})
+            Dim buildQuery As Action = Sub()
+                                           If cboTable.SelectedItem Is Nothing Then Exit Sub
+                                           Dim fields As String = If(lstFields.CheckedItems.Count = 0, "*", String.Join(", ", lstFields.CheckedItems.Cast(Of Object).Select(Function(f) f.ToString)))
+                                           txtQuery.Text = "SELECT " & fields & " FROM " & cboTable.SelectedItem.ToString & If(txtWhere.Text.Trim.Length > 0, " WHERE " & txtWhere.Text.Trim, "") & If(cboSort.Text.Trim.Length > 0, " ORDER BY " & cboSort.Text.Trim, "")
+                                       End Sub
+            AddHandler cboTable.SelectedIndexChanged, Sub()
+                                                          lstFields.Items.Clear()
+                                                          cboSort.Items.Clear()
+                                                          Dim schema As Object(,) = CType(gData.ReadFieldNames(connStr, cboTable.SelectedItem.ToString, False), Object(,))
+                                                          If schema IsNot Nothing Then
+                                                              For f As Integer = 0 To schema.GetUpperBound(0)
+                                                                  lstFields.Items.Add(schema(f, 1).ToString)
+                                                                  cboSort.Items.Add(schema(f, 1).ToString)
+                                                              Next
+                                                          End If
+                                                          buildQuery()
+                                                      End Sub
+            AddHandler lstFields.ItemCheck, Sub() dlg.BeginInvoke(buildQuery)
+            AddHandler txtWhere.Leave, Sub() buildQuery()
+            AddHandler cboSort.Leave, Sub() buildQuery()
+            Dim tableNames As ArrayList = gData.ReadTableNames(connStr)
+            If tableNames IsNot Nothing Then cboTable.Items.AddRange(tableNames.ToArray)
+            Dim currentTable As String = ReadTableNameFromQuery(selectQry, False)
+            If selectQry.Length = 0 AndAlso cboTable.Items.Contains(currentTable) Then cboTable.SelectedItem = currentTable
+            If dlg.ShowDialog() <> DialogResult.OK OrElse txtQuery.Text.Trim.Length = 0 Then Return False
+            selectQry = txtQuery.Text.Trim
+            sqlText = selectQry
+            calcText = txtCalc.Text.Trim
+            groupText = txtGroup.Text.Trim
+            Return True
+        End Using
+    End Function
 #End Region
 
 End Class

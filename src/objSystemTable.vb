@@ -49,8 +49,8 @@ Friend Class objSystemTable
                 _defSort = "Lookup_Type ASC, Table_Name ASC, Field_Name ASC, Sort_Order ASC"
             Case gBase._tblSysAttach
                 AddField("Source_Table", "Source Table / Record Key", "VARCHAR", "100", "", "", "x", "", "txt-ro", "")
-                AddField("Source_KeyID", "", "VARCHAR", "100", "", "", "x", "", "txt-ro", "")
-                AddField("Attachment_Category", "Category", "VARCHAR", "100", "", "", "x", "", "txt", "")
+                AddField("SourceKeyID", "", "VARCHAR", "100", "", "", "x", "", "txt-ro", "")
+                AddField("File_Category", "Category", "VARCHAR", "100", "", "", "x", "", "txt", "")
                 AddField("File_Name", "File Name / Document Type", "VARCHAR", "255", "", "x", "x", "", "txt", "Open File")
                 AddField("Document_Type", "", "VARCHAR", "30", "", "", "x", "", "txt", "")
                 AddField("File_Size", "File Size (bytes)", "BIGINT", "0", "n0", "", "x", "", "txt-ro", "")

@@ -1,7 +1,8 @@
-Partial Module gBase
-Friend Sub ShowPrintOptions(o As objTbl, r As DataRow)
+Friend Class dlgPrintPreview : Inherits Form
+Friend Document As Printing.PrintDocument
+Friend Sub OpenPage()
 End Sub
-End Module
+End Class
 Partial Module gPrefs
 Friend Sub ShowPreferences(b As Boolean)
 End Sub
@@ -21,10 +22,6 @@ End Function
 End Class
 Friend Class gImport
 Friend Shared Function ImportRecords(ByRef s As String, ByRef t As DataTable, ByRef f As String, ByRef r As Boolean, a As String, b As String, c As String, d As String, e As String, g As String, h As Boolean) As Integer
-End Function
-End Class
-Friend Class gPDFUtils
-Friend Shared Function CombineFiles(a As ArrayList, b As String) As Boolean
 End Function
 End Class
 Friend Class gPlanner

@@ -1,0 +1,91 @@
+''' <summary>
+''' Records through the table objects as the program joins them: the design's calculations and
+''' checks on save, delete and undelete, the user cache, and a design changed by a setting.
+''' </summary>
+Public Class RecordTests
+
+    Private Shared Function TableObject(tableName As String) As objTbl
+        Dim wasInit As Boolean = False
+        Return gBase.ReferenceToTableObject(wasInit, tableName)
+    End Function
+
+    <Fact>
+    Public Sub AuditActivityIsSavedWithItsCalculationsAndChecks()
+        NewDatabase()
+        Dim audits As objTbl = TableObject(gApp._tblAuditActivity)
+        Dim audit As DataRow = audits.CreateNewRecord(True, False)
+        Assert.Equal(-1, audits.SaveDataRow(audit, True, False, True))
+        audit("Audit_Name") = "Payroll 2027"
+        Assert.Equal(1, audits.SaveDataRow(audit, True, False, True))
+
+        Dim saved As DataRow = audits.ReadDataRow(audit("KeyID").ToString, "", "", False)
+        Assert.Equal("Payroll 2027", saved("Audit_Activity_ID"))
+        Assert.Equal("Yes", saved("IsActive"))
+        Assert.Equal("No", saved("IsDeleted"))
+        Assert.Equal(Environment.UserName, saved("Created_By"))
+        Assert.Equal(Date.Today, CDate(saved("Created_Date")).Date)
+
+        Dim twin As DataRow = audits.CreateNewRecord(True, False)
+        twin("Audit_Name") = "Payroll 2027"
+        Assert.Equal(-1, audits.SaveDataRow(twin, True, False, True))
+
+        Assert.True(audits.DeleteRecord(audit("KeyID").ToString, "Yes", False))
+        Assert.Equal("Yes", gBase.ReadFieldValueByKey(gApp._tblAuditActivity, "IsDeleted", audit("KeyID").ToString, False))
+        Assert.True(audits.DeleteRecord(audit("KeyID").ToString, "No", False))
+        Assert.Equal("No", gBase.ReadFieldValueByKey(gApp._tblAuditActivity, "IsDeleted", audit("KeyID").ToString, False))
+    End Sub
+
+    <Fact>
+    Public Sub ATypeOrLengthMismatchIsRefused()
+        NewDatabase()
+        Dim audits As objTbl = TableObject(gApp._tblAuditActivity)
+        Dim audit As DataRow = audits.CreateNewRecord(True, False)
+        audit("Audit_Name") = New String("x"c, 300)
+        Assert.False(gBase.ValidateInput(audit, audits._fldNames, audits._fldTypes, audits._fldLabels, audits._fldFormats, audits._fldLengths, audits._fldRequired, audits._fldCalcs, audits._fldControls, True, False))
+        Dim dateRow As DataRow = mData.CreateEmptyTable("Due", "VARCHAR", "T", False).NewRow
+        dateRow("Due") = "not a date"
+        Assert.False(gBase.ValidateInput(dateRow, "Due", "DATETIME", "Due", "", "0", "", "", "txt", True, False))
+    End Sub
+
+    <Fact>
+    Public Sub CopiedRecordGetsANewKeyAndTheNextNumber()
+        NewDatabase()
+        Dim library As objTbl = TableObject(gApp._tblStandardLibrary)
+        Dim template As DataRow = library.CreateNewRecord(True, False)
+        For Each fld As String In {"Template_Type", "Template_Group", "Template_Category", "Template_Subject"}
+            template(fld) = fld.Substring(9)
+        Next
+        Assert.Equal(1, library.SaveDataRow(template, True, False, True))
+        Assert.Equal(1000000L, CLng(library.ReadDataRow(template("KeyID").ToString, "", "", False)("Reference_No")))
+        Dim copy As DataRow = library.CopyRecord(template("KeyID").ToString, "1")
+        Assert.NotNull(copy)
+        Assert.NotEqual(template("KeyID"), copy("KeyID"))
+        Assert.Equal(1000001L, CLng(copy("Reference_No")))
+        Assert.Equal("Subject (Copy)", copy("Template_Subject"))
+    End Sub
+
+    <Fact>
+    Public Sub SavedUserAppearsInTheUserNames()
+        NewDatabase()
+        Dim users As objTbl = TableObject(gApp._tblUserLibrary)
+        Dim user As DataRow = users.CreateNewRecord(True, False)
+        user("User_Name") = "Ada Lovelace"
+        user("User_Email_Address") = "ada@example.org"
+        Assert.Equal(1, users.SaveDataRow(user, True, False, True))
+        Assert.Contains("Ada Lovelace", gApp.UserNames().Cast(Of String))
+        Assert.Equal("ada@example.org", gApp.UserEmailAddress("Ada Lovelace"))
+    End Sub
+
+    <Fact>
+    Public Sub StandardLibraryHiddenFieldsSettingHidesThem()
+        NewDatabase()
+        Assert.True(gBase.SaveSystemSetting("StandardLibraryHiddenFields", "Group", False, "", False))
+        gApp.CloseAppObject(gApp._tblStandardLibrary)
+        Dim library As objTbl = TableObject(gApp._tblStandardLibrary)
+        Dim names() As String = library._fldNames.Split("|"c)
+        Dim visible() As String = library._fldVisible.Split("|"c)
+        Assert.Equal("", visible(Array.IndexOf(names, "Template_Group")))
+        Assert.Equal("x", visible(Array.IndexOf(names, "Template_Category")))
+    End Sub
+
+End Class
