@@ -39,7 +39,7 @@ Friend MustInherit Class cPrintPages
     End Sub
 
     ''' <summary>
-    ''' Each page drawn on a letter-size bitmap at 150 dpi.
+    ''' Each page drawn on a letter-size bitmap (200 pixels an inch, drawn in hundredths of an inch).
     ''' </summary>
     Friend Function RenderPages() As List(Of Bitmap)
         Dim pages As New List(Of Bitmap)
@@ -47,12 +47,11 @@ Friend MustInherit Class cPrintPages
         Dim more As Boolean = True
         Dim pageIndex As Integer = 0
         Do While more AndAlso pageIndex < 500
-            Dim bmp As New Bitmap(pageSize.Width * 3 \ 2, pageSize.Height * 3 \ 2)
-            bmp.SetResolution(150, 150)
+            Dim bmp As New Bitmap(pageSize.Width * 2, pageSize.Height * 2)
+            bmp.SetResolution(100, 100)
             Using g As Graphics = Graphics.FromImage(bmp)
                 g.Clear(Color.White)
-                g.PageUnit = GraphicsUnit.Inch
-                g.PageScale = 0.01F
+                g.ScaleTransform(2, 2)
                 more = DrawPage(g, PageMargins(pageSize), pageIndex)
             End Using
             pages.Add(bmp)

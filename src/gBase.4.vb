@@ -43,43 +43,48 @@ Partial Module gBase
     End Sub
 
     ''' <summary>
-    ''' Prints the option the print dialog returned with its parameters; returns the document it
-    ''' printed (Nothing for text reports).
+    ''' Prints the option the print dialog returned with its parameters.
     ''' </summary>
-    Friend Function RunPrintParams(tblObj As objTbl, keyID As String, selectedOption As Integer, params() As Object, printerSettings As Printing.PrinterSettings) As cPrintPages
-        Dim doc As cPrintPages = Nothing
+    Friend Sub RunPrintParams(tblObj As objTbl, keyID As String, selectedOption As Integer, params() As Object, printerSettings As Printing.PrinterSettings)
         Select Case selectedOption
             Case PrintDialogOption.Reports
                 RunReports(CType(params(0), ArrayList), CType(params(1), ArrayList), keyID, tblObj._tableName, CBool(params(2)), CBool(params(3)), "", True, False)
-            Case PrintDialogOption.Calendar
-                Dim settings() As String = params(2).ToString.Split("#"c)
-                Dim calDoc As New cCalendarDoc(PrintRecords(tblObj, keyID, False), settings(4), settings(5)) With {
-                    .Title1 = settings(0), .Title2 = settings(1), .MarginsText = params(0).ToString, .Landscape = CInt(params(1)) = 1, .Footers = settings(6).Split("|"c)}
-                calDoc.TitleFont = gText.ConvertTextToFont(settings(2), calDoc.TitleColor, calDoc.TitleFont)
-                calDoc.GridFont = gText.ConvertTextToFont(settings(3), calDoc.GridColor, calDoc.GridFont)
-                doc = calDoc
-                doc.PreviewOrPrint(params.Length > 3 AndAlso CBool(params(3)), printerSettings)
-            Case PrintDialogOption.Labels
-                Dim lblDoc As New cLabelDoc(params(4).ToString) With {.MarginsText = params(0).ToString, .LabelFont = CType(params(6), Font), .LabelColor = Color.FromArgb(CInt(params(7)))}
-                For i As Integer = 2 To CInt(params(5))
-                    lblDoc.LabelTexts.Add("")
-                Next
-                Dim seen As New List(Of String)
-                For Each dRow As DataRow In PrintRecords(tblObj, keyID, CBool(params(9))).Rows
-                    Dim labelText As String = FillLabelTemplate(params(2).ToString, dRow, tblObj)
-                    If CBool(params(8)) AndAlso seen.Contains(labelText) Then Continue For
-                    seen.Add(labelText)
-                    For c As Integer = 1 To Math.Max(CInt(params(3)), 1)
-                        lblDoc.LabelTexts.Add(labelText)
-                    Next
-                Next
-                doc = lblDoc
-                doc.PreviewOrPrint(CBool(params(1)), printerSettings)
+            Case PrintDialogOption.Calendar, PrintDialogOption.Labels
+                CreatePrintDocument(tblObj, keyID, selectedOption, params).PreviewOrPrint(CBool(params(If(selectedOption = PrintDialogOption.Labels, 1, 3))), printerSettings)
             Case PrintDialogOption.TextCurrentRecord, PrintDialogOption.TextAllRecords
                 gPrintText.PrintSimpleTextReport(PrintRecords(tblObj, keyID, selectedOption = PrintDialogOption.TextCurrentRecord), tblObj._tableName, "",
                                                  tblObj._fldNames, tblObj._fldTypes, tblObj._fldFormats, tblObj._formTitle, params(0).ToString, CInt(params(1)))
         End Select
-        Return doc
+    End Sub
+
+    ''' <summary>
+    ''' The calendar (option 150: margins, orientation, settings "title1#title2#title font#grid
+    ''' font#date field#subject field#footers") or the labels (option 160: margins, preview, template,
+    ''' copies, label type, first label, font, colour, unique, current record only) of the table.
+    ''' </summary>
+    Friend Function CreatePrintDocument(tblObj As objTbl, keyID As String, selectedOption As Integer, params() As Object) As cPrintPages
+        If selectedOption = PrintDialogOption.Calendar Then
+            Dim settings() As String = params(2).ToString.Split("#"c)
+            Dim calDoc As New cCalendarDoc(PrintRecords(tblObj, keyID, False), settings(4), settings(5)) With {
+                .Title1 = settings(0), .Title2 = settings(1), .MarginsText = params(0).ToString, .Landscape = CInt(params(1)) = 1, .Footers = settings(6).Split("|"c)}
+            calDoc.TitleFont = gText.ConvertTextToFont(settings(2), calDoc.TitleColor, calDoc.TitleFont)
+            calDoc.GridFont = gText.ConvertTextToFont(settings(3), calDoc.GridColor, calDoc.GridFont)
+            Return calDoc
+        End If
+        Dim lblDoc As New cLabelDoc(params(4).ToString) With {.MarginsText = params(0).ToString, .LabelFont = CType(params(6), Font), .LabelColor = Color.FromArgb(CInt(params(7)))}
+        For i As Integer = 2 To CInt(params(5))
+            lblDoc.LabelTexts.Add("")
+        Next
+        Dim seen As New List(Of String)
+        For Each dRow As DataRow In PrintRecords(tblObj, keyID, CBool(params(9))).Rows
+            Dim labelText As String = FillLabelTemplate(params(2).ToString, dRow, tblObj)
+            If CBool(params(8)) AndAlso seen.Contains(labelText) Then Continue For
+            seen.Add(labelText)
+            For c As Integer = 1 To Math.Max(CInt(params(3)), 1)
+                lblDoc.LabelTexts.Add(labelText)
+            Next
+        Next
+        Return lblDoc
     End Function
 
     ''' <summary>
@@ -207,8 +212,7 @@ Partial Module gBase
             If tblObj Is Nothing Then Continue For
             Dim names() As String = tblObj._fldNames.Split("|"c)
             Dim visible() As String = tblObj._fldVisible.Split("|"c)
-            Dim formats() As String = tblObj._fldFormats.Split("|"c)
-            Dim shown As List(Of String) = names.Where(Function(n, i) i < visible.Length AndAlso visible(i) = "x" AndAlso formats(i) <> "sys").ToList
+            Dim shown As List(Of String) = names.Where(Function(n, i) i < visible.Length AndAlso visible(i) = "x" AndAlso Not ("|" & mData.SystemFields & "|").Contains("|" & n & "|")).ToList
             Dim singleLayout As String = String.Join(vbCrLf, shown.Select(Function(n) FieldLabel(n, tblObj._fldNames, tblObj._fldLabels) & ": [" & n & "]"))
             Dim listLayout As String = String.Join("  |  ", {tblObj._navigatorFld}.Concat(shown.Where(Function(n) n <> tblObj._navigatorFld).Take(3)).Select(Function(n) "[" & n & "]"))
             For Each report As String() In {New String() {tblObj._formTitle & " - Record", "Yes", singleLayout}, New String() {tblObj._formTitle & " - List", "No", listLayout}}

@@ -4,11 +4,6 @@
 ''' </summary>
 Public Class RecordTests
 
-    Private Shared Function TableObject(tableName As String) As objTbl
-        Dim wasInit As Boolean = False
-        Return gBase.ReferenceToTableObject(wasInit, tableName)
-    End Function
-
     <Fact>
     Public Sub AuditActivityIsSavedWithItsCalculationsAndChecks()
         NewDatabase()

@@ -27,6 +27,39 @@ Friend Module TestDatabase
         Return dbPath
     End Function
 
+    ''' <summary>
+    ''' Runs the action on the program's next modal dialog of this type once it is shown (as the
+    ''' user would click through it).
+    ''' </summary>
+    Friend Sub WhenShown(Of T As Form)(action As Action(Of T))
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   Dim dlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+                                   If dlg Is Nothing Then Exit Sub
+                                   timer.Stop()
+                                   action(dlg)
+                               End Sub
+        timer.Start()
+    End Sub
+
+    Friend Function TableObject(tableName As String) As objTbl
+        Dim wasInit As Boolean = False
+        Return gBase.ReferenceToTableObject(wasInit, tableName)
+    End Function
+
+    ''' <summary>
+    ''' Saves an audit with the name and planned dates; returns its row.
+    ''' </summary>
+    Friend Function SaveAudit(auditName As String, plannedStart As Date, plannedEnd As Date) As DataRow
+        Dim audits As objTbl = TableObject(gApp._tblAuditActivity)
+        Dim audit As DataRow = audits.CreateNewRecord(True, False)
+        audit("Audit_Name") = auditName
+        audit("Planned_Start_Date") = plannedStart
+        audit("Planned_End_Date") = plannedEnd
+        Assert.Equal(1, audits.SaveDataRow(audit, True, False, True))
+        Return audit
+    End Function
+
     Friend ReadOnly Property ConfigHome As String
         Get
             Return _configHome
