@@ -24,7 +24,7 @@ Module gApp
 #End Region
 #Region "Table Names that have class defined below for form and other functions access"
     Friend TABLES_SYSTEM As String = gBase.TABLES_SYSTEM
-    Friend TABLES_CUSTOM As String = "Audit_Activity|Audit_Fieldwork|Audit_Findings|Corrective_Actions|Audit_Images|Library_Process|Library_Risk|Library_Control|Library_Control_Frequency|Library_Standard|Library_Users"
+    Friend TABLES_CUSTOM As String = "Audit_Activity|Audit_Fieldwork|Audit_Findings|Corrective_Actions|Audit_Images|Library_Process|Library_Risk|Library_Control|Library_Control_Frequency|Library_Standard|Library_Standard_Issue|Library_Users"
     Friend TABLES_PARENT As String = "Audit_Activity"           'list of primary parent tables in the event a global search is performed from the main menu
     'the following variables define the table field from which a sticky note button will be added to the top right corner of the form
     'StickyNoteKeyFld = KeyID of parent table; StickyNoteTable = table linked to StickyNoteKeyFld
@@ -90,7 +90,7 @@ Module gApp
         Try
             If includeSystemTables Then
                 ' The result is pipe-delimited, with system tables, then system designs, then
-                ' custom tables. When includeSystemTables is False, only the eleven custom names
+                ' custom tables. When includeSystemTables is False, only the twelve custom names
                 ' are returned.
                 outVal = gBase.TABLES_SYSTEM & "|" & gBase.TABLES_SYSTEM_DESIGNS & "|" & TABLES_CUSTOM
             Else

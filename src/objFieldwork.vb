@@ -18,8 +18,8 @@ Class objFieldwork : Inherits objTbl
     ''' </summary>
     Private _fldLabelsEx As String = "System Key|Record Is Active|Marked For Deletion|Is Edited|Last Editor|Last Edited On|Created By / Date||Audit Name|Section / SubSection||Current Status|Document Type|Start Date / End Date||Subject|Comments|Process Name|SubProcess|Process Objective|Risk Group|Risk Category|Risk Name|Inherent Likelihood / Inherent Impact||Residual Likelihood / Residual Impact||Control Group|Control Category|Control Name|Supporting Files|Person Assigned|Reviewer|Approval Level|Review - Approval History|Description|COSO Reference|Assertions|Control Type|Control Objective|Control Operator|In Scope|Specialized Skills|Key Control|Key Control Description|Control Operator Procedures|Entity Control Effectiveness|Source Documents|Control Method|Frequency / Sample Size||Test Dates|Testing Procedures|Process No|Risk No.|Control No.|Workpaper No.|Audit Key|DupCheck|Record ID"
     Private _fldTypesEx As String = "VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|NUMERIC|VARCHAR|DATETIME|VARCHAR|VARCHAR|INT|VARCHAR|VARCHAR|DATETIME|DATETIME|VARCHAR|TEXT|VARCHAR|VARCHAR|TEXT|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|INT|VARCHAR|VARCHAR|VARCHAR|TEXT|TEXT|TEXT|TEXT|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|TEXT|TEXT|TEXT|TEXT|VARCHAR|VARCHAR|INT|TEXT|TEXT|INT|INT|INT|INT|VARCHAR|VARCHAR|VARCHAR"
-    Private _fldLengthsEx As String = "100|4|4|4|50|0|50|0|255|10|0|50|30|0|0|150|0|50|50|0|50|50|150|10|10|10|10|50|50|150|0|100|50|50|0|0|0|0|50|50|50|50|50|50|0|0|0|0|50|50|n0|0|0|0|0|0|0|50|255|255"
-    Private _fldFormatsEx As String = "sys|sys|sys|sys|sys|sys||dt|||nt|||d|d||nogrid|||nogrid||||nogrid|nogrid|nogrid|nogrid||||n0||||nogrid||||nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid||nogrid||nt|nt|nt|nt|||"
+    Private _fldLengthsEx As String = "100|4|4|4|50|0|50|0|255|10|0|50|30|0|0|150|0|50|50|0|50|50|150|10|10|10|10|50|50|150|0|100|50|50|0|0|0|0|50|50|50|50|50|50|0|0|0|0|50|50|0|0|0|0|0|0|0|50|255|255"
+    Private _fldFormatsEx As String = "sys|sys|sys|sys|sys|sys||dt|||nt|||d|d||nogrid|||nogrid||||nogrid|nogrid|nogrid|nogrid||||n0||||nogrid||||nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|nogrid|n0|nogrid||nt|nt|nt|nt|||"
     Private _fldRequiredEx As String = "||||||nh|nh|x|x|x|x||||nh||nh|nh||nh|nh|nh|||||nh|nh|nh||||||||||||||||||||||||||||||"
     ''' <summary>
     ''' The per-type rules in ChangeUIFormatByWPType overwrite the entries of type-prefixed,
@@ -918,6 +918,7 @@ Class objFieldwork : Inherits objTbl
 
                                     _cFlds.SetFieldValue(sampleSize.ToString, "Control_Sample_Size", "n0")
                                     _cFlds.SetFieldValue(testDates, "Control_Test_Dates", "")
+                                    GoTo EndSub
 
                                 Case "Workpaper_Approval_Level"
                                     'Add the user name, date and time into the History Field Control
@@ -977,7 +978,7 @@ Class objFieldwork : Inherits objTbl
                                     GoTo EndSub
                             End Select
 
-                            If usesControl = False And parentFld.Length = 0 Then selKey = _cFlds.GetFieldValue(parentFld)
+                            If usesControl = False And parentFld.Length > 0 Then selKey = _cFlds.GetFieldValue(parentFld)
                             Dim keyStr As String = gBase.AddEditRecord(selKey, usesControl, False, False, parentTable, "", "")
                             If keyStr.Length > 0 Then
                                 _cFlds.SetFieldValue(keyStr, fieldName, "")
@@ -1494,12 +1495,12 @@ EndSub:
         Dim rowCnt As Integer = 0
         Try
             'Find Current Type - for available options we can add
+            If gApp.ProcessAuditEnabled Then
+                allOptions = "NEW Process|NEW Audit Program|NEW Checklist"
+            Else
+                allOptions = "NEW Audit Program|NEW Checklist"
+            End If
             If curIdx > -1 Then
-                If gApp.ProcessAuditEnabled Then
-                    allOptions = "NEW Process|NEW Audit Program|NEW Checklist"
-                Else
-                    allOptions = "NEW Audit Program|NEW Checklist"
-                End If
 
                 If _sheet.DataGridView1.Rows.Count > 0 Then
                     pKey = _sheet.DataGridView1.Rows(curIdx).Cells(0).Value.ToString
@@ -1511,7 +1512,7 @@ EndSub:
                             subSectionNo = pDataRow("Workpaper_SubSection")
 
                             wpSubject = pDataRow("Fieldwork_Subject").ToString
-                            wpDesc = pDataRow("Workpaper_Description")
+                            wpDesc = pDataRow("Workpaper_Description").ToString
                             ' The selected row's numbers become the parents passed to
                             ' UpdateSortNumbers. A Control added under risk P 2, R 1 gets a C_No
                             ' one above that risk's highest. A Workpaper under Program P 3 is

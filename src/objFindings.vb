@@ -554,6 +554,7 @@ Friend Class objFindings
                                 Dim rspEmail As String = gApp.UserEmailAddress(rsp)
                                 _cFlds.SetFieldValue(rspEmail, "Person_Responsible_Email", "")
                             End If
+                            Exit Function
 
                         Case "Finding_Approval_Level"
                             Dim reviewer As String = _cFlds.GetFieldValue("Finding_Reviewer")
@@ -645,7 +646,7 @@ Friend Class objFindings
                             Exit Function
                     End Select
 
-                    If Not insertBlank Then keyValue = _cFlds.GetFieldValue(keyFldAlt)
+                    If Not insertBlank And keyFldAlt.Length > 0 Then keyValue = _cFlds.GetFieldValue(keyFldAlt)
                     Dim nValue As String = gBase.AddEditRecord(keyValue, insertBlank, False, False, tbl, "", "")
                     If nValue.Length > 0 Then
                         _cFlds.SetFieldValue(nValue, fieldName, "")

@@ -31,10 +31,10 @@ Friend Module TestDatabase
     ''' Runs the action on the program's next modal dialog of this type once it is shown (as the
     ''' user would click through it).
     ''' </summary>
-    Friend Sub WhenShown(Of T As Form)(action As Action(Of T))
+    Friend Sub WhenShown(Of T As Form)(action As Action(Of T), Optional formTitle As String = Nothing)
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
-                                   Dim dlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+                                   Dim dlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible AndAlso (formTitle Is Nothing OrElse f.Text = formTitle OrElse f.Name = formTitle))
                                    If dlg Is Nothing Then Exit Sub
                                    timer.Stop()
                                    action(dlg)

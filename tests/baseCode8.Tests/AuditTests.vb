@@ -1,0 +1,115 @@
+''' <summary>
+''' The audit work of the fieldwork and findings tables through their editors, and attachments.
+''' </summary>
+Public Class AuditTests
+
+    Private Shared Function SaveWorkpaper(audit As DataRow, subject As String) As DataRow
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        Dim wp As DataRow = fieldwork.CreateNewRecord(True, False)
+        wp("Audit_Activity_KeyID") = audit("KeyID")
+        wp("Audit_Activity_ID") = audit("Audit_Activity_ID")
+        wp("Workpaper_Section") = "A"
+        wp("Workpaper_SubSection") = 10000
+        wp("Fieldwork_Subject") = subject
+        wp("Task_Start_Date") = #1/12/2027#
+        wp("Task_End_Date") = #1/20/2027#
+        For Each numberField As String In {"P_No", "R_No", "C_No", "WP_No"}
+            wp(numberField) = 0
+        Next
+        Assert.Equal(1, fieldwork.SaveDataRow(wp, True, False, True))
+        Return wp
+    End Function
+
+    <Fact>
+    Public Sub TaskDatesOutsideTheAuditAreSetBackAndAnEndBeforeTheStartIsMovedUp()
+        NewDatabase()
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        Dim endAfterCheck As String = ""
+        WhenShown(Of Form)(Sub(msg) msg.Close(), "Invalid Date Range")
+        WhenShown(Of Form)(Sub(editor)
+                               Dim key As String = fieldwork._cFlds.GetFieldValue("KeyID")
+                               For Each change As String() In {New String() {"Task_Start_Date", "1/15/2027"}, New String() {"Task_End_Date", "1/20/2027"}, New String() {"Task_End_Date", "3/1/2027"}}
+                                   fieldwork._cFlds.SetFieldValue(change(1), change(0), "")
+                                   fieldwork.RunToolsOption(change(0), "", change(1), 100, key)
+                               Next
+                               endAfterCheck = fieldwork._cFlds.GetFieldValue("Task_End_Date")
+                               editor.Close()
+                           End Sub, "Audit_Fieldwork-Editor")
+        fieldwork.AddEditRecord("", True, False, False, audit("KeyID").ToString, "", True, True)
+        Assert.Equal(#1/20/2027#.ToShortDateString, endAfterCheck)
+
+        Dim wp As DataRow = SaveWorkpaper(audit, "Payroll controls")
+        wp("Task_End_Date") = #1/5/2027#
+        Assert.Equal(1, fieldwork.SaveDataRow(wp, False, False, True))
+        Assert.Equal(#1/12/2027#, CDate(fieldwork.ReadDataRow(wp("KeyID").ToString, "", "", False)("Task_End_Date")))
+    End Sub
+
+    <Fact>
+    Public Sub ChosenControlFrequencyFillsSampleSizeAndTestDates()
+        NewDatabase()
+        Dim frequencies As objTbl = TableObject(gApp._tblLibControlFreq)
+        Dim frequency As DataRow = frequencies.CreateNewRecord(True, False)
+        frequency("Control_Frequency") = "Monthly"
+        frequency("Control_Sample_Size") = 3
+        frequency("Control_Test_Dates") = "1/31/2027" & vbCrLf & "2/28/2027"
+        Assert.Equal(1, frequencies.SaveDataRow(frequency, True, False, True))
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        Dim wp As DataRow = SaveWorkpaper(audit, "Payroll controls")
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        Dim sampleSize As String = "", testDates As String = ""
+        WhenShown(Of Form)(Sub(editor)
+                               fieldwork._cFlds.SetFieldValue("Monthly", "Control_Frequency", "")
+                               fieldwork.RunToolsOption("Control_Frequency", "", "Monthly", 200, wp("KeyID").ToString)
+                               sampleSize = fieldwork._cFlds.GetFieldValue("Control_Sample_Size")
+                               testDates = fieldwork._cFlds.GetFieldValue("Control_Test_Dates")
+                               editor.Close()
+                           End Sub, "Audit_Fieldwork-Editor")
+        fieldwork.AddEditRecord(wp("KeyID").ToString, False, False, False, "", "", True, True)
+        Assert.Equal("3", sampleSize)
+        Assert.Equal("1/31/2027" & vbCrLf & "2/28/2027", testDates)
+    End Sub
+
+    <Fact>
+    Public Sub FindingAndImageAddedFromAWorkpaperCarryItsKeys()
+        NewDatabase()
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        Dim wp As DataRow = SaveWorkpaper(audit, "Payroll controls")
+        Dim wpName As String = wp("Audit_Fieldwork_ID").ToString
+        WhenShown(Of Form)(Sub(editor) CType(editor.Controls.Find("btnSave", True)(0), Button).PerformClick(), "Audit_Findings-Editor")
+        gApp.AddFindingFromWorkpaper(wp("KeyID").ToString, wpName, "Workpaper", audit("KeyID").ToString, audit("Audit_Activity_ID").ToString)
+        Dim finding As DataRow = gBase.ReadDataRow(gApp._tblAuditFindings, "", wp("KeyID").ToString, "Audit_Fieldwork_KeyID")
+        Assert.NotNull(finding)
+        Assert.Equal(audit("KeyID"), finding("Audit_Activity_KeyID"))
+        Assert.Equal(wpName, finding("Audit_Fieldwork_ID"))
+
+        Dim images As objTbl = TableObject(gApp._tblAuditImages)
+        WhenShown(Of Form)(Sub(editor)
+                               images._cFlds.SetFieldValue("Cash count photo", "Image_Subject", "")
+                               CType(editor.Controls.Find("btnSave", True)(0), Button).PerformClick()
+                           End Sub, "Audit_Images-Editor")
+        gApp.AddImageFromWorkpaper(wp("KeyID").ToString, wpName, "Workpaper", audit("KeyID").ToString, audit("Audit_Activity_ID").ToString)
+        Dim image As DataRow = gBase.ReadDataRow(gApp._tblAuditImages, "", wp("KeyID").ToString, "Audit_Fieldwork_KeyID")
+        Assert.NotNull(image)
+        Assert.Equal(audit("KeyID"), image("Audit_Activity_KeyID"))
+        Assert.Equal("Workpaper", image("Workpaper_Type"))
+    End Sub
+
+    <Fact>
+    Public Sub AttachmentIsStoredZippedAndComesBackUnchanged()
+        NewDatabase()
+        Dim source As String = IO.Path.Combine(ConfigHome, "evidence.txt")
+        Dim content(50000) As Byte
+        Dim rnd As New Random(7)
+        rnd.NextBytes(content)
+        IO.File.WriteAllBytes(source, content)
+        Dim attachKey As String = gBase.AddAttachmentFromSourceTable(source, "evidence.txt", "REC1", gApp._tblAuditImages, gApp._tblAuditImages & " Documents", "", "", "")
+        Assert.NotEqual("", attachKey)
+        Dim stored As DataRow = gBase.ReadDataRow(gBase._tblSysAttach, attachKey, "", "")
+        Assert.Equal(content.Length, CInt(stored("File_Size")))
+        Dim restored As String = gBase.DetachAttachmentFromDataRow(stored, False, True, True, "", False)
+        Assert.Equal("evidence.txt", IO.Path.GetFileName(restored))
+        Assert.Equal(content, IO.File.ReadAllBytes(restored))
+    End Sub
+
+End Class
