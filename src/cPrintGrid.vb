@@ -215,9 +215,9 @@ Friend Class cPrintGrid
                     _topPos.Add(th)
                     _pgWid.Add(colPos(colIdx) + 8)
                     _pgHt.Add(rowPos(rowIdx) + 8)
-                    tw = colPos(colIdx) - 4
+                    tw = colPos.Take(colIdx + 1).Sum() - 4
                 Next
-                th = rowPos(rowIdx) - 4
+                th = rowPos.Take(rowIdx + 1).Sum() - 4
                 tw = 0
             Next
 
@@ -292,7 +292,7 @@ Friend Class cPrintGrid
 
             If _pageCount = 1 Then
                 'has setup been called?
-                If _leftPos.Count = 0 Then SetupPrintPreview()
+                If _leftPos.Count = 0 Then SetupPrintPreview() : _pageCount = 1
 
                 'print report title
                 If _reportTitle.Length > 0 Then

@@ -1888,7 +1888,7 @@ addItemRow:
         '.........................................................
 
         Dim optList As New ArrayList
-        Dim lastFilter As String = gPrefs.UserPrefRead(_sectionKey, "FilterField", False)
+        Dim lastFilter As String = gPrefs.UserPrefRead(_sectionKey & "-" & _tableName, "FilterField", False)
 
         Try
             ' Field names are shown with spaces in place of underscores and converted back, so the

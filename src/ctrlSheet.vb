@@ -467,7 +467,8 @@ Friend Class ctrlSheet
         If _tblObj Is Nothing OrElse cboFilterField.SelectedItem Is Nothing Then Exit Sub
         gPrefs.UserPrefSave(_userPrefsKey, "FilterField", cboFilterField.SelectedItem.ToString, False)
         cboFilterValue.Items.Clear()
-        Dim values As ArrayList = gBase.ReadFieldList(_tableName, cboFilterField.SelectedItem.ToString, If(_parentFilter.Length > 0, _parentFilter, ""), "", False, False)
+        Dim fld As String = cboFilterField.SelectedItem.ToString
+        Dim values As ArrayList = If(fld = _tblObj._parentNavFld, gBase.ReadFieldList(_tblObj._parentTable, fld, mData.FILTER_ACTIVE, "", False, False), gBase.ReadFieldList(_tableName, fld, _parentFilter, "", False, False))
         If values IsNot Nothing Then cboFilterValue.Items.AddRange(values.ToArray)
     End Sub
 

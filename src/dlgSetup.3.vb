@@ -35,6 +35,7 @@ Partial Friend Class dlgSetup
             _listTables.Add(_fieldWorkTblName)
             _listTables.Add(_findingsTblName)
             If gApp.ProcessAuditEnabled Then _listTables.Add(_PATblName)
+            If gApp.IssueTrackingEnabled Then _listTables.Add(_CorrectiveActionsTblName)
 
             ShowInTaskbar = True
             Me.Icon = fMain.Icon
@@ -112,7 +113,7 @@ Partial Friend Class dlgSetup
 
     End Function
 
-    Private Sub btnSaveSettings_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub btnSaveSettings_Click(sender As Object, e As EventArgs)
         On Error Resume Next
         Dim pos As Integer = 0
 
@@ -165,7 +166,7 @@ Partial Friend Class dlgSetup
         ' login, so it can never be saved as "1" while security is "0".
         If Not chkSecurityEnable.Checked Then chkSecurityWinLogin.Checked = False
 
-        _generalChanged = True
+        If _isLoaded Then _generalChanged = True
         EnableDisableButtons()
     End Sub
 
@@ -197,6 +198,7 @@ Partial Friend Class dlgSetup
             ' Security options count as on only when security is enabled and the current user is
             ' an admin. A non-admin always sees them cleared and disabled.
             chkSecurityEnable.Checked = (netBiosEnabled And isAdmin)
+            chkSecurityEnable.Enabled = isAdmin
             chkSecurityWinLogin.Enabled = (netBiosEnabled And isAdmin)
             If gBase.SecurityWindowsLoginEnabled Then chkSecurityWinLogin.Checked = (netBiosEnabled And isAdmin)
             btnSecurity.Enabled = (netBiosEnabled And isAdmin)
@@ -239,12 +241,11 @@ Partial Friend Class dlgSetup
                         tableLayout = pnlAudit
                     Case _PATblName
                         ' The process-audit panel holds three groups of lists, joined into one
-                        ' "|"-separated key. Its lookups are read with _fieldWorkFldsWP in place
-                        ' of a table name. SaveListValues makes the same substitution, and the two
-                        ' must stay identical or saved values will not load back.
+                        ' "|"-separated key. Its lookups are read under the fieldwork table, where
+                        ' SaveListValues saves them and the fieldwork editor reads them.
                         settingKey = _PAFldsControl & "|" & _PAFldsRisk & "|" & _PAFldsProcess
                         tableLayout = pnlProcessAudit
-                        tblName = _fieldWorkFldsWP
+                        tblName = _fieldWorkTblName
                     Case _fieldWorkTblName
                         settingKey = _fieldWorkFldsWP
                         tableLayout = pnlFieldwork
@@ -326,11 +327,11 @@ Partial Friend Class dlgSetup
             If tblName = "General" Then
                 Dim val As String = "0"
                 If chkSecurityEnable.Checked Then val = "1"
-                gBase.SaveSystemSetting("NetBIOS", val, False, "", False)
+                If chkSecurityEnable.Enabled Then gBase.SaveSystemSetting("NetBIOS", val, False, "", False)
 
                 val = "0"
                 If chkSecurityWinLogin.Checked Then val = "1"
-                gBase.SaveSystemSetting("WinBIOS", val, False, "", False)
+                If chkSecurityEnable.Enabled Then gBase.SaveSystemSetting("WinBIOS", val, False, "", False)
 
                 _generalChanged = False
 
@@ -345,7 +346,7 @@ Partial Friend Class dlgSetup
                         ' of its lists failed.
                         gBase.SaveSystemSetting("OrgStructureHierarchy", value, False, "", False)
                         If SaveSettings Then _auditChanged = False
-                    Case _fieldWorkTblName
+                    Case _fieldWorkTblName, _PATblName
                         If SaveSettings Then _fieldworkChanged = False
                     Case _findingsTblName
                         If SaveSettings Then _findingsChanged = False
@@ -385,9 +386,8 @@ Partial Friend Class dlgSetup
                 Case _PATblName
                     settingKey = _PAFldsControl & "|" & _PAFldsRisk & "|" & _PAFldsProcess
                     pnlLayout = pnlProcessAudit
-                    ' This must match the substitution in ReadSettings so that values saved here
-                    ' are the ones read back.
-                    tblName = _fieldWorkFldsWP
+                    ' Saved under the fieldwork table, where ReadSettings and the editor read them.
+                    tblName = _fieldWorkTblName
 
                 Case _fieldWorkTblName
                     settingKey = _fieldWorkFldsWP
@@ -463,7 +463,7 @@ Partial Friend Class dlgSetup
                         _auditChanged = True
                     ' Fieldwork, Audit_Controls and process-audit edits share one flag, and so
                     ' share one enabled state for their save buttons.
-                    Case _fieldWorkTblName, "Audit_Controls", _PATblName
+                    Case _fieldWorkTblName, "Audit_Controls", "Process_Audits"
                         _fieldworkChanged = True
                     Case _findingsTblName
                         _findingsChanged = True
@@ -543,7 +543,7 @@ Partial Friend Class dlgSetup
                             Select Case TabControl1.SelectedTab.Name
                                 Case _auditTblName
                                     _auditChanged = True
-                                Case _fieldWorkTblName, "Audit_Controls", _PATblName
+                                Case _fieldWorkTblName, "Audit_Controls", "Process_Audits"
                                     _fieldworkChanged = True
                                 Case _findingsTblName
                                     _findingsChanged = True

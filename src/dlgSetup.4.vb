@@ -446,7 +446,7 @@ Partial Friend Class dlgSetup
 
         Try
 
-            Dim tmp As Control = pnlFindings.Controls("lbl" & ctlName)
+            Dim tmp As Control = pnlAudit.Controls("lbl" & ctlName)
             ' Without a matching label, the prompt uses the control name with underscores turned
             ' to spaces.
             If tmp IsNot Nothing Then fieldTxt = tmp.Text
@@ -514,11 +514,7 @@ Partial Friend Class dlgSetup
         End Try
     End Sub
 
-    ''' <summary>
-    ''' btnControlsSave is also handled by RAFieldProcRiskSave_Click, so one click of it runs both
-    ''' handlers.
-    ''' </summary>
-    Private Sub FieldworkSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFieldworkSave.Click, btnControlsSave.Click
+    Private Sub FieldworkSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFieldworkSave.Click
         On Error Resume Next
 
         ' The button is disabled only when SaveSettings returns True. Otherwise it stays enabled
@@ -569,8 +565,8 @@ Partial Friend Class dlgSetup
     Private Sub RAFieldProcRiskSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRASave.Click, btnControlsSave.Click
         On Error Resume Next
 
-        If SaveSettings(_fieldWorkTblName) Then
-            btnFieldworkSave.Enabled = False
+        If SaveSettings(_PATblName) Then
+            btnRASave.Enabled = False
             btnControlsSave.Enabled = False
         Else
             'nothing to save
@@ -578,10 +574,10 @@ Partial Friend Class dlgSetup
     End Sub
 
     ''' <summary>
-    ''' Shared handler for the control list buttons. Blank, cancelled and duplicate entries are
-    ''' ignored.
+    ''' Shared handler for the control, process and risk list buttons (the list is on the button's
+    ''' panel). Blank, cancelled and duplicate entries are ignored.
     ''' </summary>
-    Private Sub RAControlsAddItem(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnControl_Key.Click, _
+    Private Sub RAControlsAddItem(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnControl_Key.Click, btnProcess_Subject.Click, btnProcess_SubProcess.Click, btnRisk_Group.Click, btnRisk_Category.Click, _
         btnControl_In_Scope.Click, btnControl_Specialized_Skills.Click, btnControl_Operator.Click, btnControl_Objective.Click, _
         btnControl_Frequency.Click, btnControl_Name.Click, btnControl_COSO_Reference.Click, btnControl_Assertions.Click, btnControl_Type.Click, btnControl_Method.Click, btnControl_Category.Click, btnControl_Group.Click
         Dim btn As Button = CType(sender, Button)
@@ -591,12 +587,12 @@ Partial Friend Class dlgSetup
         Dim newItem As String = ""
         Try
 
-            Dim tmp As Control = pnlControls.Controls("lbl" & ctlName)
+            Dim tmp As Control = btn.Parent.Controls("lbl" & ctlName)
             If tmp IsNot Nothing Then fieldTxt = tmp.Text
 
             newItem = InputBox("Enter a new " & fieldTxt & ":", "Add List Value", "", -1, -1)
             If newItem.Length > 0 Then
-                tmp = pnlControls.Controls(ctlName)
+                tmp = btn.Parent.Controls(ctlName)
                 If tmp IsNot Nothing Then
                     objLb = CType(tmp, ListBox) 'reference our list
                     With objLb
@@ -665,8 +661,8 @@ Partial Friend Class dlgSetup
     Private Sub btnCorrectiveActionsSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCorrectiveActionsSave.Click
         On Error Resume Next
 
-        If SaveSettings(_findingsTblName) Then
-            btnFindingsSave.Enabled = False
+        If SaveSettings(_CorrectiveActionsTblName) Then
+            btnCorrectiveActionsSave.Enabled = False
         Else
             'nothing to save
         End If
@@ -674,7 +670,7 @@ Partial Friend Class dlgSetup
 
     ''' <summary>
     ''' Shared handler for the corrective action list buttons. The lists and labels are looked up in
-    ''' pnlFindings.
+    ''' pnlCorrectiveActions.
     ''' </summary>
     Private Sub CorrectiveActionsButtonsAddItem(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPerson_Assigned.Click, btnAction_Status.Click
 
@@ -685,12 +681,12 @@ Partial Friend Class dlgSetup
         Dim newItem As String = ""
         Try
 
-            Dim tmp As Control = pnlFindings.Controls("lbl" & ctlName)
+            Dim tmp As Control = pnlCorrectiveActions.Controls("lbl" & ctlName)
             If tmp IsNot Nothing Then fieldTxt = tmp.Text
 
             newItem = InputBox("Enter a new " & fieldTxt & ":", "Add List Value", "", -1, -1)
             If newItem.Length > 0 Then
-                tmp = pnlFindings.Controls(ctlName)
+                tmp = pnlCorrectiveActions.Controls(ctlName)
                 If tmp IsNot Nothing Then
                     objLb = CType(tmp, ListBox) 'reference our list
                     With objLb

@@ -179,10 +179,10 @@ Partial Friend Class dlgSetup
                         If bSetStandardLibraryHiddenFields2 Then
                             If sField.Length > 0 Then sField &= "|Category" Else sField = "Category"
                         End If
-                        ' Runs on every Program refresh and overwrites the stored value. The
-                        ' result is "Group", "Category", "Group|Category", or an empty string when
-                        ' neither field is disabled.
-                        gBase.SaveSystemSetting("StandardLibraryHiddenFields", sField, False, "", False)
+                        ' Saved only when the Program form has these fields. The result is
+                        ' "Group", "Category", "Group|Category", or an empty string when neither
+                        ' field is disabled.
+                        If _fieldworkFieldsProgram.Contains("Fieldwork_Group") OrElse _fieldworkFieldsProgram.Contains("Fieldwork_Category") Then gBase.SaveSystemSetting("StandardLibraryHiddenFields", sField, False, "", False)
                     End If
                 End If
                 '---------------------------------------------------------------------------------------------------
@@ -197,10 +197,10 @@ Partial Friend Class dlgSetup
                         For i = 0 To _PAFieldsProcess.GetUpperBound(0)
                             Dim sFld As String = _PAFieldsProcess(i)
                             If listFields.Contains("|" & sFld & "|") Then
-                                Dim ctl As Control = pnlControls.Controls("lbl" & sFld)
+                                Dim ctl As Control = pnlProcessAudit.Controls("lbl" & sFld)
                                 If ctl IsNot Nothing Then
                                     Dim bEnabled As Boolean = _PAVisibleProcess(i) = "x"
-                                    ' Process captions on pnlControls use the btnRiskColor
+                                    ' Process captions on pnlProcessAudit use the btnRiskColor
                                     ' colours, not the fieldwork ones.
                                     Dim rForeClr As Color = btnRiskColor.ForeColor
                                     If Not Me.Enabled Then rForeClr = Color.Gray
@@ -211,7 +211,7 @@ Partial Friend Class dlgSetup
                                     ctl.Text = _PALabelsProcess(i)
                                     ctl.Enabled = bEnabled
                                     ctl.ForeColor = rForeClr
-                                    Dim btn As Control = pnlControls.Controls("btn" & sFld)
+                                    Dim btn As Control = pnlProcessAudit.Controls("btn" & sFld)
                                     If btn IsNot Nothing Then
                                         btn.Enabled = bEnabled
                                         btn.ForeColor = rForeClr
@@ -219,7 +219,7 @@ Partial Friend Class dlgSetup
                                     End If
 
                                     ' Also do the drop-down list control
-                                    Dim dd As Control = pnlControls.Controls(sFld)
+                                    Dim dd As Control = pnlProcessAudit.Controls(sFld)
                                     If dd IsNot Nothing Then
                                         dd.Enabled = bEnabled
                                         dd.ForeColor = rForeClr
@@ -241,7 +241,7 @@ Partial Friend Class dlgSetup
                         For i = 0 To _PAFieldsRisk.GetUpperBound(0)
                             Dim sFld As String = _PAFieldsRisk(i)
                             If listFields.Contains("|" & sFld & "|") Then
-                                Dim ctl As Control = pnlControls.Controls("lbl" & sFld)
+                                Dim ctl As Control = pnlProcessAudit.Controls("lbl" & sFld)
                                 If ctl IsNot Nothing Then
                                     Dim bEnabled As Boolean = _PAVisibleRisk(i) = "x"
                                     Dim rForeClr As Color = btnRiskColor.ForeColor
@@ -253,7 +253,7 @@ Partial Friend Class dlgSetup
                                     ctl.Text = _PALabelsRisk(i)
                                     ctl.Enabled = bEnabled
                                     ctl.ForeColor = rForeClr
-                                    Dim btn As Control = pnlControls.Controls("btn" & sFld)
+                                    Dim btn As Control = pnlProcessAudit.Controls("btn" & sFld)
                                     If btn IsNot Nothing Then
                                         btn.Enabled = bEnabled
                                         btn.ForeColor = rForeClr
@@ -261,7 +261,7 @@ Partial Friend Class dlgSetup
                                     End If
 
                                     ' Also do the drop-down list control
-                                    Dim dd As Control = pnlControls.Controls(sFld)
+                                    Dim dd As Control = pnlProcessAudit.Controls(sFld)
                                     If dd IsNot Nothing Then
                                         dd.Enabled = bEnabled
                                         dd.ForeColor = rForeClr
@@ -277,9 +277,9 @@ Partial Friend Class dlgSetup
                 ' Control
                 '---------------------------------------------------------------------------------------------------
                 If sectionTag = "Control" Then
-                    ' Control fields are filtered by _fieldworkListFlds rather than
-                    ' _fieldWorkFldsWP, and coloured with btnFieldworkColor.
-                    listFields = "|" & _fieldworkListFlds & "|"
+                    ' Control fields are filtered by _PAFldsControl and coloured with
+                    ' btnFieldworkColor.
+                    listFields = "|" & _PAFldsControl & "|"
                     If _PAFieldsControl IsNot Nothing Then
                         For i = 0 To _PAFieldsControl.GetUpperBound(0)
                             Dim sFld As String = _PAFieldsControl(i)

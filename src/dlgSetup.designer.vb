@@ -1730,7 +1730,7 @@ Partial Class dlgSetup
         Me.lblFinding_Status.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblFinding_Status.ForeColor = System.Drawing.Color.Black
         Me.lblFinding_Status.Location = New System.Drawing.Point(421, 41)
-        Me.lblFinding_Status.Name = "lblFinding_Status"
+        Me.lblFinding_Status.Name = "lblFinding_Category"
         Me.lblFinding_Status.Size = New System.Drawing.Size(101, 15)
         Me.lblFinding_Status.TabIndex = 14
         Me.lblFinding_Status.Text = "Finding Category"

@@ -107,8 +107,8 @@ Friend Class fMain
         gPlanner._parentStartDateField = "Planned_Start_Date"
         gPlanner._parentEndDateField = "Planned_End_Date"
         gPlanner._parentFilter = mData.FILTER_ACTIVE
-        gPlanner._childFilter = mData.FILTER_ACTIVE
-        gPlanner._sortText = "Workpaper_Section ASC, Workpaper_SubSection ASC"
+        gPlanner._childFilter = mData.FILTER_ACTIVE & " AND Task_Start_Date IS NOT NULL AND Task_End_Date IS NOT NULL"
+        gPlanner._sortText = "Audit_Activity_ID ASC, Audit_Activity_KeyID ASC, Workpaper_Section ASC, Workpaper_SubSection ASC"
         Dim taskCount As ArrayList = gBase.ReadFieldList(gApp._tblAuditFieldwork, mData.FLD_KEYID, mData.FILTER_ACTIVE, "", False, False)
         gPlanner._begRecordCount = If(taskCount Is Nothing, 0, taskCount.Count)
         gPlanner.ShowSchedule()

@@ -40,11 +40,6 @@ Friend NotInheritable Class gPlanner
        Friend Shared PLANNER_STATUS_COLOR As String = "-128|-8323200|-8323073|-16744193|-32576|-4499086"
        Friend Shared PLANNER_STATUS_FIELD As String = "Task_Status"
 
-       'Item Task Schedule
-       Friend Shared SchedulerStatusList As String = ""
-       Friend Shared SchedulerStatusColors As String = ""
-       Friend Shared SchedulerStatusField As String = ""
-
        Private Shared _isChildTable As Boolean = False
        Private Shared _sDlg As Form = Nothing
        Private Shared _scheduleIsOpen As Boolean = False
@@ -80,12 +75,12 @@ Friend NotInheritable Class gPlanner
                End If
            Else
                If _tObj IsNot Nothing Then
-                   ' When updateUI is False the row is saved as part of a batch. Afterwards the
-                   ' flag is left equal to updateUI, not set back to the value it had before.
+                   ' When updateUI is False the row is saved as part of a batch. Afterwards batch
+                   ' editing is switched off again.
                    _tObj._isBatchEditing = Not updateUI
                    Dim i As Integer = _tObj.SaveDataRow(dRow, isNewRecord, False, True)
                    saveSuccess = i > -1
-                   _tObj._isBatchEditing = updateUI
+                   _tObj._isBatchEditing = False
                End If
            End If
        End Sub
@@ -103,7 +98,7 @@ Friend NotInheritable Class gPlanner
        Friend Shared Sub ShowSchedule()
            Try
                If _tObj Is Nothing Then
-                   _tObj = ReferenceToTableObject(_wasInit, _itemTblName)
+                   _tObj = gBase.ReferenceToTableObject(_wasInit, _itemTblName)
                End If
                ' This is a child table only when both a parent table name and a parent key field
                ' are set.
@@ -112,7 +107,7 @@ Friend NotInheritable Class gPlanner
 
                If _isChildTable Then
                    If _pObj Is Nothing Then
-                       _pObj = ReferenceToTableObject(_wasInit, _parentTableName)
+                       _pObj = gBase.ReferenceToTableObject(_wasInit, _parentTableName)
                    End If
                End If
                ' If there is no form, the open flag is cleared so a new form is built below.
@@ -318,7 +313,7 @@ Friend NotInheritable Class gPlanner
 
            Try
                If _tObj Is Nothing Then
-                   _tObj = ReferenceToTableObject(_wasInit, _itemTblName)
+                   _tObj = gBase.ReferenceToTableObject(_wasInit, _itemTblName)
                End If
 
                If _colorField.Length > 0 Then

@@ -84,4 +84,13 @@ Module gPrefs
         End Set
     End Property
 
+    ''' <summary>
+    ''' The "Backup Options / User Preferences" dialog (always modal; every caller passes True).
+    ''' </summary>
+    Friend Sub ShowPreferences(ByVal showModal As Boolean)
+        Using dlg As New dlgPreferences
+            dlg.ShowPreferences()
+        End Using
+    End Sub
+
 End Module
