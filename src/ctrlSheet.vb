@@ -197,6 +197,8 @@ Friend Class ctrlSheet
         Dim mnuMore As New ToolStripDropDownButton("More")
         AddHandler mnuMore.DropDownItems.Add("Print...").Click, Sub() PrintCurrentRecord()
         If _tblObj._fldControls.Split("|"c).Contains("att") Then AddHandler mnuMore.DropDownItems.Add("Print with Attachments (PDF)...").Click, Sub() PrintWithAttachments()
+        If _colorFld.Length > 0 Then AddHandler mnuMore.DropDownItems.Add("Row Colors...").Click, Sub() EditColors(_colorFld, "ColorField", gBase.ReadFieldList(_tableName, _colorFld, "", "", False, False))
+        If _tblObj._condFmtValueField.Length > 0 Then AddHandler mnuMore.DropDownItems.Add(_tblObj._condFmtValueField.Replace("_", " ") & " Colors...").Click, Sub() EditColors(_tblObj._condFmtValueField, "CondFmt", New ArrayList(_tblObj._condFmtFieldValues.Split("|"c)))
         AddHandler mnuMore.DropDownItems.Add("Copy as Picture").Click, Sub() gPrintGrid.ConvertDataTableToBitmap(VisibleTable(), "", True, "", True)
         AddHandler mnuMore.DropDownItems.Add("Save as Picture...").Click, Sub()
                                                                               Dim bitmapPath As String = gDialogs.ShowSaveDialog("Save the Worksheet as a Picture", ".bmp")
@@ -301,9 +303,9 @@ Friend Class ctrlSheet
     ''' </summary>
     Private Sub ApplyColors()
         If _tblObj Is Nothing Then Exit Sub
-        Dim condFld As String = _tblObj._condFmtValueField
-        Dim condValues() As String = _tblObj._condFmtFieldValues.Split("|"c)
-        Dim condColors() As String = _tblObj._condFmtFieldColors.Split("|"c)
+        Dim condFld As String = If(gPrefs.UserPrefRead(_userPrefsKey, "CondFmtDisabled", False) = "1", "", _tblObj._condFmtValueField)
+        Dim condValues() As String = If(gPrefs.UserPrefRead(_userPrefsKey, "CondFmtValues", False).Length > 0, gPrefs.UserPrefRead(_userPrefsKey, "CondFmtValues", False), _tblObj._condFmtFieldValues).Split("|"c)
+        Dim condColors() As String = If(gPrefs.UserPrefRead(_userPrefsKey, "CondFmtColors", False).Length > 0, gPrefs.UserPrefRead(_userPrefsKey, "CondFmtColors", False), _tblObj._condFmtFieldColors).Split("|"c)
         Dim rowValues() As String = gPrefs.UserPrefRead(_userPrefsKey, "ColorFieldValues", False).Split("|"c)
         Dim rowColors() As String = gPrefs.UserPrefRead(_userPrefsKey, "ColorFieldColors", False).Split("|"c)
         Dim rowColorsOff As Boolean = gPrefs.UserPrefRead(_userPrefsKey, "ColorFieldDisabled", False) = "1"
@@ -318,6 +320,26 @@ Friend Class ctrlSheet
             End If
             If DataGridView1.Columns.Contains("IsDeleted") AndAlso dgvRow.Cells("IsDeleted").Value.ToString = "Yes" Then dgvRow.DefaultCellStyle.ForeColor = Color.Gray
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Lets the user colour the values of a field (the row colour field, or the conditional-format
+    ''' field) and keeps the colours in the worksheet's preferences; the table object hears of new
+    ''' conditional-format colours.
+    ''' </summary>
+    Private Sub EditColors(fieldName As String, prefPrefix As String, values As ArrayList)
+        Dim labels As String = gPrefs.UserPrefRead(_userPrefsKey, prefPrefix & "Values", False)
+        Dim colors As String = gPrefs.UserPrefRead(_userPrefsKey, prefPrefix & "Colors", False)
+        If prefPrefix = "CondFmt" AndAlso labels.Length = 0 Then labels = _tblObj._condFmtFieldValues : colors = _tblObj._condFmtFieldColors
+        Dim disabled As Boolean = gPrefs.UserPrefRead(_userPrefsKey, prefPrefix & "Disabled", False) = "1"
+        Using dlg As New dlgNavColors
+            If Not dlg.PromptForNavColors(If(values, New ArrayList), labels, colors, disabled, fieldName, "", _tableName, prefPrefix = "CondFmt" AndAlso _tblObj._condFmtLockFieldValues, False) Then Exit Sub
+        End Using
+        gPrefs.UserPrefSave(_userPrefsKey, prefPrefix & "Values", labels, False)
+        gPrefs.UserPrefSave(_userPrefsKey, prefPrefix & "Colors", colors, False)
+        gPrefs.UserPrefSave(_userPrefsKey, prefPrefix & "Disabled", If(disabled, "1", "0"), False)
+        If prefPrefix = "CondFmt" Then _tblObj.ConditionalFormattingUpdated(If(disabled, "1", "0"), labels, colors, fieldName)
+        LoadData(False)
     End Sub
 
     Private Sub DataGridView1_Sorted(sender As Object, e As EventArgs) Handles DataGridView1.Sorted

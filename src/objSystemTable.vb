@@ -108,6 +108,27 @@ Friend Class objSystemTable
         If _newTbl Is Nothing Then _newTbl = mData.CreateEmptyTable(_fldNames, _fldTypes, _tableName, False)
     End Sub
 
+    ''' <summary>
+    ''' The security table's "Set Password" (kept as a salted hash) and the attachments table's
+    ''' "Open File".
+    ''' </summary>
+    Friend Overrides Function RunToolsOption(fieldName As String, buttonText As String, fieldValue As String, ctrlAction As Integer, currentKeyID As String) As Boolean
+        Select Case buttonText
+            Case "Set Password"
+                Dim loginName As String = _cFlds.GetFieldValue("User_Name"), password As String = ""
+                If gBase.ShowLoginDialog(loginName, password, False) Then
+                    Dim salt As String = gBase.NewPasswordSalt()
+                    _cFlds.SetFieldValue(salt, "Password_Salt", "")
+                    _cFlds.SetFieldValue(gBase.HashPassword(password, salt), "User_Password", "")
+                End If
+                Return True
+            Case "Open File"
+                gBase.DetachAttachmentFromDataRow(gBase.ReadDataRow(_tableName, currentKeyID, "", ""), True, True, True, "", True)
+                Return True
+        End Select
+        Return MyBase.RunToolsOption(fieldName, buttonText, fieldValue, ctrlAction, currentKeyID)
+    End Function
+
     Private Function DesignList(column As Integer) As String
         Return String.Join("|", _designRows.Select(Function(d) d(column)))
     End Function
