@@ -204,6 +204,9 @@ Friend Class ctrlSheet
                                                                               Dim bitmapPath As String = gDialogs.ShowSaveDialog("Save the Worksheet as a Picture", ".bmp")
                                                                               If bitmapPath.Length > 0 Then gPrintGrid.ConvertDataTableToBitmap(VisibleTable(), bitmapPath, True, "", True)
                                                                           End Sub
+        AddHandler mnuMore.DropDownItems.Add("Export to Excel...").Click, Sub() ExportRows("xlsx")
+        AddHandler mnuMore.DropDownItems.Add("Export to CSV...").Click, Sub() ExportRows("csv")
+        AddHandler mnuMore.DropDownItems.Add("Import Records...").Click, Sub() ImportRows()
         ToolStrip1.Items.Add(mnuMore)
     End Sub
 #End Region
@@ -479,6 +482,27 @@ Friend Class ctrlSheet
         If keyID.Length = 0 Then Exit Sub
         Dim pdfPath As String = gPrintAttachments.PrintReportWithAttachments(_tableName, _tableName, _keyFld & " = '" & keyID.Replace("'", "''") & "'", "", keyID, _userPrefsKey)
         If pdfPath.Length > 0 Then gFiles.LaunchFile(pdfPath, 0, False)
+    End Sub
+
+    ''' <summary>
+    ''' Exports the rows the sheet shows to a file the user names.
+    ''' </summary>
+    Private Sub ExportRows(exportType As String)
+        If _tblObj Is Nothing Then Exit Sub
+        gData.DataExportFromTable(_dataTable, CurrentFilter(), _tblObj._tableName, _tblObj._fldNames, _tblObj._fldTypes, _tblObj._fldLengths, exportType, "", False, True)
+    End Sub
+
+    ''' <summary>
+    ''' Imports records from a file the user picks into this table (under the sheet's parent record)
+    ''' and reloads the sheet.
+    ''' </summary>
+    Private Sub ImportRows()
+        If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
+        Dim sourceConn As String = "", fieldMatchText As String = "", recalculate As Boolean = False
+        Dim parentKeyFld As String = If(_parentKeyID.Length > 0, _tblObj._parentKeyFld, "")
+        Dim imported As Integer = gData.ImportRecords(sourceConn, Nothing, fieldMatchText, recalculate, _tblObj._tableName, _tblObj._fldNames, _tblObj._keyFld, "", parentKeyFld, _parentKeyID)
+        If imported >= 0 AndAlso sourceConn.Length > 0 Then MessageBox.Show(imported.ToString & " records were imported.", "Import Records", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        If imported > 0 Then LoadData(False)
     End Sub
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick

@@ -1291,11 +1291,11 @@ Friend NotInheritable Class gMSExcel
       gWait.ShowProgressBar("Saving Worksheet...")
 
       'close the workbook    ' should be modified to reflect the table name changes to all table worksheets in this workbook
-      If System.IO.File.Exists(saveAsSpreadsheetPath) Then
-        exlWorkbooks.Item(1).Save()    'save just the one workbook
+      If System.IO.File.Exists(saveAsSpreadsheetPath) And Not bNewWorkSheet Then
+        exlWorkBook.Save()    'save just the one workbook
       Else
         ' Format 51 writes the Open XML workbook format, whatever extension the path carries.
-        exlWorkbooks.Item(1).SaveAs(saveAsSpreadsheetPath, 51)    'xlOpenXMLWorkbook
+        exlWorkBook.SaveAs(saveAsSpreadsheetPath, 51)    'xlOpenXMLWorkbook
       End If
 
       exlWorkbooks.Close

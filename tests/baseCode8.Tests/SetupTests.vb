@@ -77,6 +77,7 @@ Public Class SetupTests
         Assert.Equal("auditor", gBase.UserName())
         Assert.False(gBase.LoginUser("auditor", "wrong"))
         gBase.SaveSystemSetting("NetBIOS", "0", False, "", False)
+        Assert.True(gBase.LoginAtStart())
     End Sub
 
     <Fact>
