@@ -1,0 +1,98 @@
+Imports System.Reflection
+
+''' <summary>
+''' The planner of the audits' fieldwork tasks, and its grid printed across pages.
+''' </summary>
+Public Class PlannerTests
+
+    ''' <summary>
+    ''' Sends a mouse event to the grid as the user's mouse would.
+    ''' </summary>
+    Private Shared Sub GridMouse(grid As DataGridView, handlerName As String, rowIdx As Integer, colIdx As Integer)
+        Dim args As New DataGridViewCellMouseEventArgs(colIdx, rowIdx, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        GetType(DataGridView).GetMethod(handlerName, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid, {args})
+    End Sub
+
+    <Fact>
+    Public Sub PlannerShowsTheTasksAndSavesADraggedTask()
+        NewDatabase()
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/4/2027#, #3/31/2027#)
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        Dim task As DataRow = fieldwork.CreateNewRecord(True, False)
+        task("Audit_Activity_KeyID") = audit("KeyID")
+        task("Audit_Activity_ID") = audit("Audit_Activity_ID")
+        task("Fieldwork_Subject") = "Walkthrough"
+        task("Workpaper_Section") = "A"
+        task("Workpaper_SubSection") = 10000
+        task("Task_Start_Date") = #1/11/2027#
+        task("Task_End_Date") = #1/15/2027#
+        Assert.Equal(1, fieldwork.SaveDataRow(task, True, False, True))
+
+        Using main As New fMain
+            main.Show()
+            CType(main.Controls("btnPlanner"), Button).PerformClick()
+            Application.DoEvents()
+            Dim schedule As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = "Project Schedule")
+            Dim planner As ctrlSched = schedule.Controls.OfType(Of ctrlSched).Single
+            Dim grid As DataGridView = planner.DataGridView1
+            Assert.Equal(2, grid.Rows.Count)
+            Dim taskRow As DataGridViewRow = grid.Rows(1)
+            Dim barColumns As List(Of Integer) = Enumerable.Range(0, grid.Columns.Count).Where(Function(c) taskRow.Cells(c).Style.BackColor <> Color.White AndAlso taskRow.Cells(c).Style.BackColor <> Color.Empty).ToList
+            Assert.Equal(5, barColumns.Count)
+
+            Dim fromCol As Integer = barColumns(2)
+            GridMouse(grid, "OnCellMouseDown", 1, fromCol)
+            For col As Integer = fromCol + 1 To fromCol + 3
+                GridMouse(grid, "OnCellMouseMove", 1, col)
+            Next
+            GridMouse(grid, "OnCellMouseUp", 1, fromCol + 3)
+            planner.btnSave.PerformClick()
+            schedule.Close()
+            main.Close()
+        End Using
+        Dim saved As DataRow = fieldwork.ReadDataRow(task("KeyID").ToString, "", "", False)
+        Assert.Equal(#1/14/2027#, CDate(saved("Task_Start_Date")))
+        Assert.Equal(#1/18/2027#, CDate(saved("Task_End_Date")))
+        Assert.False(fieldwork._isBatchEditing)
+    End Sub
+
+    <Fact>
+    Public Sub GridWiderThanTwoPagesPrintsEachPartOnce()
+        Using host As New Form With {.Size = New Size(3400, 300), .StartPosition = FormStartPosition.Manual, .Location = New Point(0, 0)}
+            Dim grid As New DataGridView With {.Dock = DockStyle.Fill, .RowHeadersVisible = False, .AllowUserToAddRows = False}
+            host.Controls.Add(grid)
+            host.Show()
+            For c As Integer = 0 To 29
+                grid.Columns.Add("C" & c, "")
+                grid.Columns(c).Width = 100
+                grid.Columns(c).DefaultCellStyle.BackColor = Color.FromArgb(255, 40 + c * 7, 255 - c * 7, 128)
+            Next
+            grid.Rows.Add(3)
+            Dim doc As New cPrintGrid(grid) With {.ReportTitle = "Wide grid"}
+            Dim onPages As New List(Of HashSet(Of Integer))
+            Dim more As Boolean = True
+            Do While more AndAlso onPages.Count < 20
+                Using bmp As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.White)
+                    Dim args As New Printing.PrintPageEventArgs(g, New Rectangle(50, 50, 750, 1000), New Rectangle(0, 0, 850, 1100), doc.DefaultPageSettings)
+                    GetType(cPrintGrid).GetMethod("OnPrintPage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(doc, {args})
+                    more = args.HasMorePages
+                    Dim seen As New HashSet(Of Integer)
+                    For x As Integer = 0 To bmp.Width - 1 Step 5
+                        For y As Integer = 0 To bmp.Height - 1 Step 10
+                            Dim px As Color = bmp.GetPixel(x, y)
+                            If px.B = 128 AndAlso px.G > 0 Then seen.Add((px.R - 40) \ 7)
+                        Next
+                    Next
+                    onPages.Add(seen)
+                End Using
+            Loop
+            Assert.True(onPages.Count > 2)
+            For c As Integer = 0 To 29
+                Assert.True(onPages.Any(Function(p) p.Contains(c)), "column " & c)
+            Next
+            Assert.True(onPages.Sum(Function(p) p.Count) <= 30 + onPages.Count, "columns printed twice")
+        End Using
+    End Sub
+
+End Class
