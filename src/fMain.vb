@@ -32,6 +32,7 @@ Friend Class fMain
         AddButton("btnNewDatabase", "New Database", pos + 4, Sub() OpenOrCreateDatabase(True))
         AddButton("btnOpenDatabase", "Open Database", pos + 5, Sub() OpenOrCreateDatabase(False))
         AddButton("btnRecentDatabases", "Recent Databases", pos + 6, Sub() OpenDBFromList())
+        AddButton("btnImportPrevious", "Import From Previous Version", pos + 7, Sub() ImportFromPreviousVersion())
         chkFloat.Location = New Point(12, 62 + ((pos + 9) \ 3) * 40)
         Me.ClientSize = New Size(3 * 200 + 24, chkFloat.Bottom + 12)
         AddHandler chkFloat.CheckedChanged, Sub()
@@ -65,6 +66,17 @@ Friend Class fMain
 
     Friend Overrides Sub ShowLoginName(loginName As String)
         lblLogin.Text = "User: " & loginName
+    End Sub
+
+    ''' <summary>
+    ''' Copies the records of a database of a previous version into the current one, keys kept.
+    ''' </summary>
+    Friend Overrides Sub ImportFromPreviousVersion()
+        Dim oldPath As String = gDialogs.ShowOpenDialog("Choose the Database of the Previous Version", "SQLite database (*.db;*.sqlite)|*.db;*.sqlite|All files|*.*", gPrefs.PrefsFolder, False)
+        If oldPath.Length = 0 Then Exit Sub
+        Dim rowsCopied As Integer = gBase.ReplicateDatabase(mData.CurrentConnectionString, mData.CreateSQLiteConnectionString(oldPath))
+        MessageBox.Show(rowsCopied.ToString & " records were imported from" & vbCrLf & oldPath, "Import From Previous Version", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        OpenPage()
     End Sub
 
     Friend Overrides Sub OpenCustomSettings()

@@ -56,13 +56,13 @@ Partial Module gBase
 
     ''' <summary>
     ''' Creates each table of the program in the target database from its design and copies the
-    ''' current database's rows into it (a row whose key is there already is updated); returns the
-    ''' number of rows copied.
+    ''' rows of the source database (the current one when none is given) into it (a row whose key
+    ''' is there already is updated); returns the number of rows copied.
     ''' </summary>
-    Friend Function ReplicateDatabase(targetConn As String) As Integer
+    Friend Function ReplicateDatabase(targetConn As String, Optional sourceConn As String = "") As Integer
         Dim rowsCopied As Integer = 0
         Try
-            Dim sourceConn As String = mData.CurrentConnectionString
+            If sourceConn.Length = 0 Then sourceConn = mData.CurrentConnectionString
             For Each tableName As String In gApp.AppAllTables(True).Split("|"c)
                 Dim wasInit As Boolean = False
                 Dim tblObj As objTbl = ReferenceToTableObject(wasInit, tableName)
