@@ -88,7 +88,7 @@ Public Class PlannerTests
                 End Using
             Loop
             Assert.True(onPages.Count > 2)
-            For c As Integer = 0 To 29
+            For Each c As Integer In Enumerable.Range(0, 30)
                 Assert.True(onPages.Any(Function(p) p.Contains(c)), "column " & c)
             Next
             Assert.True(onPages.Sum(Function(p) p.Count) <= 30 + onPages.Count, "columns printed twice")
