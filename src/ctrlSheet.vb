@@ -113,7 +113,7 @@ Friend Class ctrlSheet
         _tblObj = tblObj
         InitializeControl(tblObj._parentTable, tblObj._parentKeyFld, tblObj._tableName, tblObj._keyFld, tblObj._navigatorFld, tblObj._fldNames, tblObj._fldLabels,
                           tblObj._fldTypes, tblObj._fldFormats, tblObj._fldVisible, tblObj._fldControls, tblObj._colorFld, tblObj._defSort, 0, True)
-        _fldWidths = tblObj._fldWidths.Split("|"c)
+        _fldWidths = PadList(tblObj._fldWidths, _fldNames.Length)
         _userPrefsKey = tblObj._tableName & "-Worksheet"
         BuildToolbar()
     End Sub

@@ -398,7 +398,8 @@ Friend Class objLibStandard
                             End Select
 
                         Case mCtrlAction.beforeListOpen
-                            Select Case fieldName
+                            ' "Edit File" on Template_File_Name opens the attachment's editor.
+                            Select Case If(buttonText = "Edit File", "Template_Description", fieldName)
                                 Case "Template_File_Name"
                                     Dim attachKeyID As String = _cFlds.GetFieldValue("Attachment_KeyID")
                                     Dim fName As String = _cFlds.GetFieldValue(fieldName)
