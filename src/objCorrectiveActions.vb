@@ -291,17 +291,4 @@ Friend Class objCorrectiveActions
         Return retValue
     End Function
 
-    Friend Overrides Function ValidateDataRow(ByRef dRow As System.Data.DataRow, ByVal isNewRecord As Boolean, ByVal promptUser As Boolean) As Boolean
-        Dim retValue As Boolean = False
-
-        Try
-            retValue = gBase.ValidateInput(dRow, _fldNames, _fldTypes, _fldLabels, _fldFormats, _fldLengths, _fldRequired, _fldCalcs, _fldControls, isNewRecord, promptUser)
-        Catch ex As System.Exception
-            gLogs.WriteToLog(ex, True, "")
-            retValue = False
-        End Try
-
-        Return retValue
-    End Function
-
 End Class

@@ -177,94 +177,6 @@ Friend Class objLibUsers
         Return mData.CurrentConnectionString
     End Function
 
-    Friend Overrides Sub CloseTableObject()
-        'On Error Resume Next
-    End Sub
-
-    ''' <summary>
-    ''' Fills the list controls of visible fields only; the names handled here are passed on to
-    ''' FillListBoxes, which fills the remaining cbo-as and chklst fields from the system lookups.
-    ''' </summary>
-    Friend Overrides Sub FillLists(ByRef cFlds As ctrlFlds)
-        Dim theList As New System.Collections.ArrayList
-        Dim fillParent As New System.Collections.ArrayList
-        Dim sArrNames As String() = _fldNames.Split(CChar("|"))
-        Dim sArrControls As String() = _fldControls.Split(CChar("|"))
-        Dim sArrVisible As String() = _fldVisible.Split(CChar("|"))
-
-        Try
-            Dim cFld As String = ""
-            Dim incBlank As Boolean = True
-            Dim addItem As Boolean = True
-
-            Dim iPos As Integer = 0
-            For iPos = 0 To sArrControls.GetUpperBound(0)
-                If sArrVisible(iPos) = "x" Then
-                    cFld = sArrNames(iPos)
-                    incBlank = True
-                    addItem = True
-                    '--it's visible so fill it
-                    If sArrControls(iPos) = "cbo-refresh" Or sArrControls(iPos) = "cbo-refresh-" Then
-                        RunToolsOption(cFld, "", "", 300, "")
-                    ElseIf sArrControls(iPos) = "txt" Or sArrControls(iPos).StartsWith("txt") Then
-                        TypeAheadFillList(cFld)
-                    Else
-                        cFld = ""
-                    End If
-
-                    If cFld.Length > 0 Then
-                        fillParent.Add(cFld)
-                        If Not theList Is Nothing Then
-                            If theList.Count > 0 Then
-                                cFlds.FillComboListBox(theList, cFld, incBlank, addItem)
-                                theList.Clear()
-                            End If
-                        End If
-                    End If
-                End If
-            Next
-
-            FillListBoxes(cFlds, fillParent)
-
-        Catch ex As System.Exception
-            gLogs.WriteToLog(ex, True, "")
-        Finally
-            If Not theList Is Nothing Then
-                theList.Clear()
-                theList = Nothing
-            End If
-            If Not fillParent Is Nothing Then
-                fillParent.Clear()
-                fillParent = Nothing
-            End If
-            sArrNames = Nothing
-            sArrControls = Nothing
-            sArrVisible = Nothing
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' Handles the editor's actions for this table; the return value is always False.
-    ''' </summary>
-    Friend Overrides Function RunToolsOption(ByVal fieldName As String, ByVal buttonText As String, ByVal fieldValue As String,
-                                             ByVal ctrlAction As Integer, currentKeyID As String) As Boolean
-        Dim retValue As Boolean = False
-
-        Try
-            Select Case ctrlAction
-                Case mCtrlAction.colorList
-                    gBase.ShowColorDialog(_cFlds, fieldName, fieldValue)
-            End Select
-
-        Catch ex As System.Exception
-            ' Logged without a message, so a failed action never interrupts the editor.
-            gLogs.WriteToLog(ex, False, "")
-            retValue = False
-        End Try
-
-        Return retValue
-    End Function
-
     ''' <summary>
     ''' A new or renamed user appears in gApp.UserNames at once.
     ''' </summary>
@@ -275,18 +187,5 @@ Friend Class objLibUsers
     Friend Overrides Sub RowDeletedOrUndeleted(ByRef dRow As DataRow, isDeletedValue As String, purgeRecords As Boolean)
         gApp.RefreshUserTable()
     End Sub
-
-    Friend Overrides Function ValidateDataRow(ByRef dRow As System.Data.DataRow, ByVal isNewRecord As Boolean, ByVal promptUser As Boolean) As Boolean
-        Dim retValue As Boolean = False
-
-        Try
-            retValue = gBase.ValidateInput(dRow, _fldNames, _fldTypes, _fldLabels, _fldFormats, _fldLengths, _fldRequired, _fldCalcs, _fldControls, isNewRecord, promptUser)
-        Catch ex As System.Exception
-            gLogs.WriteToLog(ex, True, "")
-            retValue = False
-        End Try
-
-        Return retValue
-    End Function
 
 End Class
