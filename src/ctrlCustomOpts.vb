@@ -49,11 +49,11 @@ Friend Class ctrlCustomOpts
             _tableName = tableName
             _sectionTag = sectionTag
             Dim names() As String = fldNames.Split("|"c)
-            Dim labelsDef() As String = PartsOf(fldLabelsDef, names.Length)
-            Dim visibleDef() As String = PartsOf(fldVisibleDef, names.Length)
-            Dim required() As String = PartsOf(If(fldRequiredXNH.Length > 0, fldRequiredXNH, fldRequired), names.Length)
-            _labels = PartsOf(fldLabels, names.Length)
-            _visible = PartsOf(fldVisible, names.Length)
+            Dim labelsDef() As String = mData.DesignParts(fldLabelsDef, names.Length)
+            Dim visibleDef() As String = mData.DesignParts(fldVisibleDef, names.Length)
+            Dim required() As String = mData.DesignParts(If(fldRequiredXNH.Length > 0, fldRequiredXNH, fldRequired), names.Length)
+            _labels = mData.DesignParts(fldLabels, names.Length)
+            _visible = mData.DesignParts(fldVisible, names.Length)
             _lblTitle.Text = "Form: " & formTitle.Replace("&&", "&")
             _pnlRows.SuspendLayout()
             _pnlRows.Controls.Clear()
@@ -88,14 +88,6 @@ Friend Class ctrlCustomOpts
         End Try
         SetChanged(False)
     End Sub
-
-    Private Shared Function PartsOf(designText As String, count As Integer) As String()
-        Dim parts As New List(Of String)(designText.Split("|"c))
-        Do While parts.Count < count
-            parts.Add("")
-        Loop
-        Return parts.ToArray
-    End Function
 
     Private Shared Function HeaderLabel(caption As String, x As Integer, y As Integer) As Label
         Return New Label With {.Text = caption, .Location = New Point(x, y), .AutoSize = True, .Font = New Font("Arial", 9.0!, FontStyle.Bold Or FontStyle.Underline)}

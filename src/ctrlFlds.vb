@@ -37,15 +37,15 @@ Friend Class ctrlFlds
         Me.Controls.Clear()
         _ctrls.Clear() : _labels.Clear() : _ctrlTypes.Clear() : _fldFormats.Clear() : _tableLists.Clear() : _listKeys.Clear()
         Dim names() As String = tblObj._fldNames.Split("|"c)
-        Dim labels() As String = Part(tblObj._fldLabels, names.Length)
-        Dim types() As String = Part(tblObj._fldTypes, names.Length)
-        Dim formats() As String = Part(tblObj._fldFormats, names.Length)
-        Dim controls() As String = Part(tblObj._fldControls, names.Length)
-        Dim visible() As String = Part(tblObj._fldVisible, names.Length)
-        Dim required() As String = Part(tblObj._fldRequired, names.Length)
-        Dim buttons() As String = Part(tblObj._fldButtons, names.Length)
-        Dim groups() As String = Part(tblObj._fldGroups, names.Length)
-        Dim sections() As String = Part(tblObj._fldSections, names.Length)
+        Dim labels() As String = mData.DesignParts(tblObj._fldLabels, names.Length)
+        Dim types() As String = mData.DesignParts(tblObj._fldTypes, names.Length)
+        Dim formats() As String = mData.DesignParts(tblObj._fldFormats, names.Length)
+        Dim controls() As String = mData.DesignParts(tblObj._fldControls, names.Length)
+        Dim visible() As String = mData.DesignParts(tblObj._fldVisible, names.Length)
+        Dim required() As String = mData.DesignParts(tblObj._fldRequired, names.Length)
+        Dim buttons() As String = mData.DesignParts(tblObj._fldButtons, names.Length)
+        Dim groups() As String = mData.DesignParts(tblObj._fldGroups, names.Length)
+        Dim sections() As String = mData.DesignParts(tblObj._fldSections, names.Length)
         Dim width1 As Integer = Math.Max(tblObj._defaultColumnWidth, 200), width2 As Integer = Math.Max(tblObj._defaultColumnWidth2, 200)
         Dim x1 As Integer = 8, x2 As Integer = x1 + width1 + 16
         Dim y1 As Integer = 6, y2 As Integer = 6
@@ -98,14 +98,6 @@ Friend Class ctrlFlds
         Loop
         Me.ResumeLayout()
     End Sub
-
-    Private Shared Function Part(designText As String, count As Integer) As String()
-        Dim parts As New List(Of String)(designText.Split("|"c))
-        Do While parts.Count < count
-            parts.Add("")
-        Loop
-        Return parts.ToArray
-    End Function
 
     ''' <summary>
     ''' Adds one field's control (and its buttons) in a slot; returns the height it takes.

@@ -113,7 +113,7 @@ Friend Class ctrlSheet
         _tblObj = tblObj
         InitializeControl(tblObj._parentTable, tblObj._parentKeyFld, tblObj._tableName, tblObj._keyFld, tblObj._navigatorFld, tblObj._fldNames, tblObj._fldLabels,
                           tblObj._fldTypes, tblObj._fldFormats, tblObj._fldVisible, tblObj._fldControls, tblObj._colorFld, tblObj._defSort, 0, True)
-        _fldWidths = PadList(tblObj._fldWidths, _fldNames.Length)
+        _fldWidths = mData.DesignParts(tblObj._fldWidths, _fldNames.Length)
         _userPrefsKey = tblObj._tableName & "-Worksheet"
         BuildToolbar()
     End Sub
@@ -129,10 +129,10 @@ Friend Class ctrlSheet
             _keyFld = If(keyFld.Length > 0, keyFld, mData.FLD_KEYID)
             _fldNames = fldNames.Split("|"c)
             Dim n As Integer = _fldNames.Length
-            _fldLabels = PadList(fldLabels, n)
-            _fldFormats = PadList(fldFmts, n)
-            _fldVisible = PadList(fldVisible, n)
-            _fldWidths = PadList("", n)
+            _fldLabels = mData.DesignParts(fldLabels, n)
+            _fldFormats = mData.DesignParts(fldFmts, n)
+            _fldVisible = mData.DesignParts(fldVisible, n)
+            _fldWidths = mData.DesignParts("", n)
             _colorFld = colorFld
             _sortText = defSort
             If _userPrefsKey.Length = 0 Then _userPrefsKey = tableName & "-Worksheet"
@@ -142,14 +142,6 @@ Friend Class ctrlSheet
             gLogs.WriteToLog(ex, True, "")
         End Try
         Return False
-    End Function
-
-    Private Shared Function PadList(designText As String, count As Integer) As String()
-        Dim parts As New List(Of String)(designText.Split("|"c))
-        Do While parts.Count < count
-            parts.Add("")
-        Loop
-        Return parts.ToArray
     End Function
 
     Private Sub BuildToolbar()

@@ -38,17 +38,10 @@ Friend NotInheritable Class gDataSQLite
 
     ''' <summary>
     ''' An INSERT, or an UPDATE with the given WHERE clause, whose values are the parameters @p0,
-    ''' @p1... in field order.
+    ''' @p1... in field order (the same text as the other engines').
     ''' </summary>
     Friend Shared Function CreateUpdateQuery(ByVal whereClause As String, ByVal tableName As String, ByVal fldNames As String, ByVal isNewRecord As Boolean) As String
-        Dim names() As String = fldNames.Split("|"c)
-        If isNewRecord Then
-            Return "INSERT INTO [" & tableName & "] ([" & String.Join("], [", names) & "]) VALUES (" &
-                String.Join(", ", names.Select(Function(n, i) "@p" & i.ToString)) & ")"
-        End If
-        Dim qry As String = "UPDATE [" & tableName & "] SET " & String.Join(", ", names.Select(Function(n, i) "[" & n & "] = @p" & i.ToString))
-        If whereClause.Length > 0 Then qry &= " WHERE " & whereClause
-        Return qry
+        Return gDataOLEDB.CreateUpdateQuery(whereClause, tableName, fldNames, isNewRecord)
     End Function
 
     Private Shared Sub BindRow(ByVal cmd As SQLiteCommand, ByVal dRow As DataRow, ByVal names() As String, ByVal types() As String)

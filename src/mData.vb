@@ -145,6 +145,17 @@ Friend NotInheritable Class mData
         Return CType(values, String())
     End Function
 
+    ''' <summary>
+    ''' The entries of a "|" design string, at least count of them (missing ones empty).
+    ''' </summary>
+    Friend Shared Function DesignParts(ByVal designText As String, ByVal count As Integer) As String()
+        Dim parts As New List(Of String)(designText.Split("|"c))
+        Do While parts.Count < count
+            parts.Add("")
+        Loop
+        Return parts.ToArray
+    End Function
+
     Friend Shared Function SystemTypeForField(ByVal fieldType As String) As Type
         Select Case fieldType.ToUpper
             Case FLDTYPE_DATE, "DATE" : Return GetType(Date)
