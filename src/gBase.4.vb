@@ -145,12 +145,12 @@ Partial Module gBase
         Dim tblObj As objTbl = ReferenceToTableObject(wasInit, tableName)
         Dim isSingle As Boolean = reportRow("Is_SingleReport").ToString = "Yes"
         Dim doc As New cReportDoc(reportTitle)
-        For Each setting As String In {"Report: Company Name", "Report: Company Address"}
+        For Each setting As String In {SETTING_REPORT_COMPANY, SETTING_REPORT_ADDRESS}
             Dim settingText As String = ReadSystemSetting(setting, False, False)
             If settingText.Length > 0 Then doc.HeaderLines.Add(settingText)
         Next
         doc.HeaderLines.Add(Date.Today.ToLongDateString)
-        doc.ReportFooter = ReadSystemSetting("Report: Footer", False, False)
+        doc.ReportFooter = ReadSystemSetting(SETTING_REPORT_FOOTER, False, False)
         Dim records As DataTable = PrintRecords(tblObj, keyID, isSingle)
         For Each dRow As DataRow In records.Rows
             doc.Lines.AddRange(FillTemplate(reportRow("Report_Layout").ToString, dRow).Split({vbCrLf, vbLf}, StringSplitOptions.None))
