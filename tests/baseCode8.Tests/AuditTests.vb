@@ -112,4 +112,28 @@ Public Class AuditTests
         Assert.Equal(content, IO.File.ReadAllBytes(restored))
     End Sub
 
+    <Fact>
+    Public Sub FolderZippedAndUnzippedKeepsItsFiles()
+        Dim source As String = IO.Path.Combine(ConfigHome, "Evidence-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(source, "Cash"))
+        IO.File.WriteAllText(IO.Path.Combine(source, "memo.txt"), "memo")
+        IO.File.WriteAllText(IO.Path.Combine(source, "Cash", "count.txt"), "count")
+        Dim zipFile As String = source & ".zip"
+        Assert.True(gFileZip.CompressFolder(source, zipFile))
+        Dim target As String = source & "-restored"
+        Assert.True(gFileZip.UncompressFolder(zipFile, target))
+        Assert.Equal("memo", IO.File.ReadAllText(IO.Path.Combine(target, "memo.txt")))
+        Assert.Equal("count", IO.File.ReadAllText(IO.Path.Combine(target, "Cash", "count.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub TestDatesListedFromTheControlFrequency()
+        Dim dates As ArrayList = Nothing
+        WhenShown(Of dlgAddDates)(Sub(dlg) CType(dlg.AcceptButton, Button).PerformClick())
+        Using dlg As New dlgAddDates
+            Assert.True(dlg.GenerateDateList(dates, "Quarterly", "1/31/2027"))
+        End Using
+        Assert.Equal({#1/31/2027#, #4/30/2027#, #7/31/2027#, #10/31/2027#}.Select(Function(d) d.ToShortDateString), dates.Cast(Of String))
+    End Sub
+
 End Class

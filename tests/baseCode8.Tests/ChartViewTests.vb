@@ -81,4 +81,20 @@ Public Class ChartViewTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TableDrawnAsABitmapShowsItsColumnsAtTheGivenWidths()
+        Dim data As New DataTable("Sales")
+        data.Columns.Add("Region", GetType(String))
+        data.Columns.Add("Amount", GetType(Double))
+        data.Rows.Add("North", 10.0)
+        data.Rows.Add("South", 5.5)
+        Dim bitmapPath As String = IO.Path.Combine(ConfigHome, Guid.NewGuid.ToString("N") & ".bmp")
+        Assert.True(gPrintGrid.ConvertDataTableToBitmap(data, bitmapPath, False, "150|90", False))
+        Using bmp As New Bitmap(bitmapPath)
+            Dim y As Integer = bmp.Height - 6
+            Dim gridLines As List(Of Integer) = Enumerable.Range(0, bmp.Width).Where(Function(x) bmp.GetPixel(x, y) = bmp.GetPixel(1, y)).ToList
+            Assert.Equal({150, 90}, {gridLines(2) - gridLines(1), gridLines(3) - gridLines(2)})
+        End Using
+    End Sub
+
 End Class
