@@ -112,6 +112,55 @@ Public Class AuditTests
         Assert.Equal(content, IO.File.ReadAllBytes(restored))
     End Sub
 
+    ''' <summary>
+    ''' Double-clicks the library item (a document node of the tree) as the user does.
+    ''' </summary>
+    Private Shared Sub ChooseLibraryItem(tree As ctrlTreeview, itemText As String)
+        Dim node As TreeNode = tree.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).SelectMany(Function(category) category.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text.Trim.StartsWith(itemText))
+        tree.TreeView1.SelectedNode = node
+        GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tree.TreeView1, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 2, 0, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub LibraryPickerAddsAProcessItsRiskAndControlsToTheAudit()
+        NewDatabase()
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        For Each item As String() In {New String() {gApp._tblLibProcess, "Process_Subject=Payroll|Process_SubProcess=Payments"},
+                                      New String() {gApp._tblLibRisk, "Risk_Group=Fraud|Risk_Category=Payments|Risk_Subject=Ghost employees"},
+                                      New String() {gApp._tblLibControl, "Control_Group=Review|Control_Category=Payments|Control_Subject=Payroll reconciliation"}}
+            Dim library As objTbl = TableObject(item(0))
+            Dim libRow As DataRow = library.CreateNewRecord(True, False)
+            For Each pair As String In item(1).Split("|"c)
+                libRow(pair.Split("="c)(0)) = pair.Split("="c)(1)
+            Next
+            Assert.Equal(1, library.SaveDataRow(libRow, True, False, True))
+        Next
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        gApp.ProcessAuditEnabled = True
+        Try
+            gBase.OpenNextPage(gApp._tblAuditFieldwork, "", True, "")
+            fieldwork.ReloadWorksheetByFilter("Audit_Activity_KeyID = '" & audit("KeyID").ToString & "'", audit("KeyID").ToString, False, "")
+            WhenShown(Of Form)(Sub(list)
+                                   list.Controls.OfType(Of ListBox).Single.SelectedItem = "NEW Process"
+                                   CType(list.AcceptButton, Button).PerformClick()
+                               End Sub, "Choose the Document Type To Add")
+            fieldwork.RunToolsOption("", "Add Document", "", 750, "")
+            Dim picker As dlgLibrary = Application.OpenForms.OfType(Of dlgLibrary).Single
+            Dim trees As List(Of ctrlTreeview) = picker.Controls(0).Controls.OfType(Of ctrlTreeview).ToList
+            ChooseLibraryItem(trees(0), "Payroll - Payments")
+            ChooseLibraryItem(trees(1), "Fraud: Payments - Ghost employees")
+            ChooseLibraryItem(trees(2), "Review: Payments - Payroll reconciliation")
+            CType(picker.Controls.Find("btnAdd", True)(0), Button).PerformClick()
+            picker.Close()
+            fieldwork.CloseObject()
+        Finally
+            gApp.ProcessAuditEnabled = False
+        End Try
+        Dim added As DataTable = gBase.ReadTableData(gApp._tblAuditFieldwork, False, 0, "Audit_Activity_KeyID = '" & audit("KeyID").ToString & "'", "Workpaper_SubSection ASC", False, False)
+        Assert.Equal({"Process", "Risk", "Control"}, added.Rows.Cast(Of DataRow).Select(Function(r) r("Workpaper_Type").ToString))
+        Assert.Equal({"Payroll", "Ghost employees", "Payroll reconciliation"}, added.Rows.Cast(Of DataRow).Select(Function(r) r("Fieldwork_Subject").ToString))
+    End Sub
+
     <Fact>
     Public Sub FolderZippedAndUnzippedKeepsItsFiles()
         Dim source As String = IO.Path.Combine(ConfigHome, "Evidence-" & Guid.NewGuid.ToString("N"))
