@@ -96,6 +96,46 @@ Public Class AuditTests
     End Sub
 
     <Fact>
+    Public Sub FindingFillsTheEmailTheHistoryAndTheStandardIssueTemplate()
+        NewDatabase()
+        Dim users As objTbl = TableObject(gApp._tblUserLibrary)
+        Dim user As DataRow = users.CreateNewRecord(True, False)
+        user("User_Name") = "Grace Hopper"
+        user("User_Email_Address") = "grace@example.org"
+        Assert.Equal(1, users.SaveDataRow(user, True, False, True))
+        Dim issues As objTbl = TableObject(gApp._tblStandardLibIssue)
+        Dim issue As DataRow = issues.CreateNewRecord(True, False)
+        For Each pair As String In "Finding_Group=Payroll|Finding_Category=Approval|Finding_Type=Control gap|Finding_Subject=Unapproved overtime|Finding_Recommendation=Approve overtime in advance".Split("|"c)
+            issue(pair.Split("="c)(0)) = pair.Split("="c)(1)
+        Next
+        Assert.Equal(1, issues.SaveDataRow(issue, True, False, True))
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        Dim findings As objTbl = TableObject(gApp._tblAuditFindings)
+        Dim values As New Dictionary(Of String, String)
+        WhenShown(Of Form)(Sub(editor)
+                               Dim key As String = findings._cFlds.GetFieldValue("KeyID")
+                               findings._cFlds.SetFieldValue("Grace Hopper", "Person_Responsible", "")
+                               findings.RunToolsOption("Person_Responsible", "", "Grace Hopper", 200, key)
+                               findings._cFlds.SetFieldValue("Grace Hopper", "Finding_Reviewer", "")
+                               findings.RunToolsOption("Finding_Approval_Level", "", "Level 1", 200, key)
+                               WhenShown(Of Form)(Sub(list)
+                                                      list.Controls.OfType(Of ListBox).Single.SelectedIndex = 0
+                                                      CType(list.AcceptButton, Button).PerformClick()
+                                                  End Sub, "Select from the Standard Issue Library")
+                               findings.RunToolsOption("Finding_Group", "", "", 600, key)
+                               For Each fld As String In {"Person_Responsible_Email", "Finding_History", "Finding_Subject", "Finding_Recommendation"}
+                                   values(fld) = findings._cFlds.GetFieldValue(fld)
+                               Next
+                               editor.Close()
+                           End Sub, "Audit_Findings-Editor")
+        findings.AddEditRecord("", True, False, False, audit("KeyID").ToString, "", True, True)
+        Assert.Equal("grace@example.org", values("Person_Responsible_Email"))
+        Assert.EndsWith(":  Grace Hopper (Level 1)", values("Finding_History"))
+        Assert.Equal("Unapproved overtime", values("Finding_Subject"))
+        Assert.Equal("Approve overtime in advance", values("Finding_Recommendation"))
+    End Sub
+
+    <Fact>
     Public Sub AttachmentIsStoredZippedAndComesBackUnchanged()
         NewDatabase()
         Dim source As String = IO.Path.Combine(ConfigHome, "evidence.txt")
