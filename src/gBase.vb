@@ -209,10 +209,6 @@ Partial Module gBase
 #End Region
 
 #Region "System settings and drop-down lists"
-    Private Function SystemTableConnection() As String
-        Return mData.CurrentConnectionString
-    End Function
-
     Friend Function ReadSystemSetting(settingName As String, showMessage As Boolean, useCache As Boolean) As String
         If mData.CurrentConnectionString.Length = 0 Then Return ""
         Dim tbl As DataTable = ReadTableData(_tblSysSettings, False, 1, "System_Settings_ID = '" & settingName.Replace("'", "''") & "' AND IsDeleted = 'No'", "", False, False)
