@@ -32,14 +32,22 @@ Friend MustInherit Class cPrintPages
         MyBase.OnBeginPrint(e)
     End Sub
 
+    ''' <summary>
+    ''' Prints the page as RenderPages renders it, so that the printed page is the previewed one
+    ''' (Mono's printer graphics place text further out than lines).
+    ''' </summary>
     Protected Overrides Sub OnPrintPage(e As PrintPageEventArgs)
-        e.HasMorePages = DrawPage(e.Graphics, PageMargins(e.PageBounds.Size), _pageIndex)
+        Dim more As Boolean = False
+        Using page As Bitmap = RenderPage(e.PageBounds.Size, _pageIndex, more)
+            e.Graphics.DrawImage(page, e.PageBounds)
+        End Using
+        e.HasMorePages = more
         _pageIndex += 1
         MyBase.OnPrintPage(e)
     End Sub
 
     ''' <summary>
-    ''' Each page drawn on a letter-size bitmap (200 pixels an inch, drawn in hundredths of an inch).
+    ''' Each page drawn on a letter-size bitmap.
     ''' </summary>
     Friend Function RenderPages() As List(Of Bitmap)
         Dim pages As New List(Of Bitmap)
@@ -47,17 +55,25 @@ Friend MustInherit Class cPrintPages
         Dim more As Boolean = True
         Dim pageIndex As Integer = 0
         Do While more AndAlso pageIndex < 500
-            Dim bmp As New Bitmap(pageSize.Width * 2, pageSize.Height * 2)
-            bmp.SetResolution(100, 100)
-            Using g As Graphics = Graphics.FromImage(bmp)
-                g.Clear(Color.White)
-                g.ScaleTransform(2, 2)
-                more = DrawPage(g, PageMargins(pageSize), pageIndex)
-            End Using
-            pages.Add(bmp)
+            pages.Add(RenderPage(pageSize, pageIndex, more))
             pageIndex += 1
         Loop
         Return pages
+    End Function
+
+    ''' <summary>
+    ''' Page pageIndex drawn on a bitmap of the page size (200 pixels an inch, drawn in hundredths
+    ''' of an inch); more is True when another page follows.
+    ''' </summary>
+    Private Function RenderPage(pageSize As Size, pageIndex As Integer, ByRef more As Boolean) As Bitmap
+        Dim bmp As New Bitmap(pageSize.Width * 2, pageSize.Height * 2)
+        bmp.SetResolution(100, 100)
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            g.ScaleTransform(2, 2)
+            more = DrawPage(g, PageMargins(pageSize), pageIndex)
+        End Using
+        Return bmp
     End Function
 
     ''' <summary>
@@ -105,6 +121,40 @@ Friend MustInherit Class cPrintPages
             Case Else : Return footerTag
         End Select
     End Function
+
+    ''' <summary>
+    ''' Draws the lines of page pageIndex, each wrapped to the area's width, as many as the
+    ''' area holds; True when lines are left for another page.
+    ''' </summary>
+    Protected Shared Function DrawLines(g As Graphics, textLines As List(Of String), textFont As Font, area As RectangleF, pageIndex As Integer) As Boolean
+        Dim wrapped As New List(Of String)
+        For Each textLine As String In textLines
+            wrapped.AddRange(WrapLine(g, textLine, textFont, area.Width))
+        Next
+        Dim lineHeight As Single = textFont.GetHeight(g)
+        Dim perPage As Integer = Math.Max(CInt(Math.Floor(area.Height / lineHeight)), 1)
+        Dim first As Integer = pageIndex * perPage
+        For i As Integer = first To Math.Min(first + perPage, wrapped.Count) - 1
+            g.DrawString(wrapped(i), textFont, Brushes.Black, area.Left, area.Top + (i - first) * lineHeight)
+        Next
+        Return first + perPage < wrapped.Count
+    End Function
+
+    Private Shared Function WrapLine(g As Graphics, text As String, textFont As Font, width As Single) As List(Of String)
+        Dim outLines As New List(Of String)
+        Dim current As String = ""
+        For Each word As String In text.Split(" "c)
+            Dim candidate As String = If(current.Length = 0, word, current & " " & word)
+            If current.Length > 0 AndAlso g.MeasureString(candidate, textFont).Width > width Then
+                outLines.Add(current)
+                current = word
+            Else
+                current = candidate
+            End If
+        Next
+        outLines.Add(current)
+        Return outLines
+    End Function
 End Class
 
 ''' <summary>
@@ -120,7 +170,6 @@ Friend Class cReportDoc
     Friend ReportFooter As String = ""
     Private ReadOnly _bodyFont As New Font("Arial", 10.0!)
     Private ReadOnly _titleFont As New Font("Arial", 14.0!, FontStyle.Bold)
-    Private _pageStarts As List(Of Integer) = Nothing
 
     Friend Sub New(reportTitle As String)
         Title = reportTitle
@@ -137,37 +186,31 @@ Friend Class cReportDoc
         y += _titleFont.GetHeight(g) * 1.5F
         g.DrawLine(Pens.Gray, marginBounds.Left, y - 6, marginBounds.Right, y - 6)
         Dim footerTop As Single = marginBounds.Bottom - _bodyFont.GetHeight(g)
-        Dim lineHeight As Single = _bodyFont.GetHeight(g)
-        Dim wrapped As New List(Of String)
-        For Each bodyLine As String In Lines
-            wrapped.AddRange(WrapLine(g, bodyLine, marginBounds.Width))
-        Next
-        Dim perPage As Integer = Math.Max(CInt(Math.Floor((footerTop - y - lineHeight) / lineHeight)), 1)
-        Dim first As Integer = pageIndex * perPage
-        For i As Integer = first To Math.Min(first + perPage, wrapped.Count) - 1
-            g.DrawString(wrapped(i), _bodyFont, Brushes.Black, marginBounds.Left, y)
-            y += lineHeight
-        Next
+        Dim more As Boolean = DrawLines(g, Lines, _bodyFont, New RectangleF(marginBounds.Left, y, marginBounds.Width, footerTop - _bodyFont.GetHeight(g) - y), pageIndex)
         g.DrawString(ReportFooter, _bodyFont, Brushes.DimGray, marginBounds.Left, footerTop)
         Dim pageText As String = "Page " & (pageIndex + 1).ToString
         g.DrawString(pageText, _bodyFont, Brushes.DimGray, marginBounds.Right - g.MeasureString(pageText, _bodyFont).Width, footerTop)
-        Return first + perPage < wrapped.Count
+        Return more
     End Function
+End Class
 
-    Private Function WrapLine(g As Graphics, text As String, width As Integer) As List(Of String)
-        Dim outLines As New List(Of String)
-        Dim current As String = ""
-        For Each word As String In text.Split(" "c)
-            Dim candidate As String = If(current.Length = 0, word, current & " " & word)
-            If current.Length > 0 AndAlso g.MeasureString(candidate, _bodyFont).Width > width Then
-                outLines.Add(current)
-                current = word
-            Else
-                current = candidate
-            End If
-        Next
-        outLines.Add(current)
-        Return outLines
+''' <summary>
+''' A text report: its lines in its font, wrapped within the margins, as many pages as they take.
+''' </summary>
+Friend Class cTextDoc
+    Inherits cPrintPages
+
+    Private ReadOnly _lines As List(Of String)
+    Private ReadOnly _textFont As Font
+
+    Friend Sub New(text As String, textFont As Font)
+        _lines = New List(Of String)(text.Split({vbCrLf, vbLf}, StringSplitOptions.None))
+        _textFont = textFont
+        DocumentName = "Text Report"
+    End Sub
+
+    Friend Overrides Function DrawPage(g As Graphics, marginBounds As Rectangle, pageIndex As Integer) As Boolean
+        Return DrawLines(g, _lines, _textFont, marginBounds, pageIndex)
     End Function
 End Class
 

@@ -391,11 +391,11 @@ Partial Class dlgPrint
             ' footer text - make a list of all
             ' correct the field names for the tables
             f1 = ConvertFooterStringForSaving(Me.cboCalF1.Text, usesFld)
-            If (usesFld) Then f1 = Me.cboCalF1.Text
+            If (usesFld) Then f1 = Me.txtCalF1.Text
             f2 = ConvertFooterStringForSaving(Me.cboCalF2.Text, usesFld)
-            If (usesFld) Then f2 = Me.cboCalF2.Text
+            If (usesFld) Then f2 = Me.txtCalF2.Text
             f3 = ConvertFooterStringForSaving(Me.cboCalF3.Text, usesFld)
-            If (usesFld) Then f3 = Me.cboCalF3.Text
+            If (usesFld) Then f3 = Me.txtCalF3.Text
 
             _footerText = f1 & "|" & f2 & "|" & f3
             gPrefs.UserPrefSave(_tableName, "CalendarFooterText", _footerText, False)

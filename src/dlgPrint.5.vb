@@ -341,11 +341,11 @@ Private Sub ValidateCalendar()
         Dim f2 As String
         Dim f3 As String
         f1 = ConvertFooterStringForSaving(cboCalF1.Text, isUserDefined)
-        If isUserDefined Then f1 = cboCalF1.Text
+        If isUserDefined Then f1 = txtCalF1.Text
         f2 = ConvertFooterStringForSaving(cboCalF2.Text, isUserDefined)
-        If isUserDefined Then f2 = cboCalF2.Text
+        If isUserDefined Then f2 = txtCalF2.Text
         f3 = ConvertFooterStringForSaving(cboCalF3.Text, isUserDefined)
-        If isUserDefined Then f3 = cboCalF3.Text
+        If isUserDefined Then f3 = txtCalF3.Text
         ' Footers are joined with "|" inside a setting whose fields are joined with "#". No title
         ' or footer text may contain "#".
         footerChoices = f1 & "|" & f2 & "|" & f3

@@ -48,12 +48,12 @@ Partial Module gBase
     Friend Sub RunPrintParams(tblObj As objTbl, keyID As String, selectedOption As Integer, params() As Object, printerSettings As Printing.PrinterSettings)
         Select Case selectedOption
             Case PrintDialogOption.Reports
-                RunReports(CType(params(0), ArrayList), CType(params(1), ArrayList), keyID, tblObj._tableName, CBool(params(2)), CBool(params(3)), "", True, False)
+                RunReports(CType(params(0), ArrayList), CType(params(1), ArrayList), keyID, tblObj._tableName, CBool(params(2)), CBool(params(3)), "", True, False, printerSettings)
             Case PrintDialogOption.Calendar, PrintDialogOption.Labels
                 CreatePrintDocument(tblObj, keyID, selectedOption, params).PreviewOrPrint(CBool(params(If(selectedOption = PrintDialogOption.Labels, 1, 3))), printerSettings)
             Case PrintDialogOption.TextCurrentRecord, PrintDialogOption.TextAllRecords
                 gPrintText.PrintSimpleTextReport(PrintRecords(tblObj, keyID, selectedOption = PrintDialogOption.TextCurrentRecord), tblObj._tableName, "",
-                                                 tblObj._fldNames, tblObj._fldTypes, tblObj._fldFormats, tblObj._formTitle, params(0).ToString, CInt(params(1)))
+                                                 tblObj._fldNames, tblObj._fldTypes, tblObj._fldFormats, tblObj._formTitle, params(0).ToString, CInt(params(1)), printerSettings)
         End Select
     End Sub
 
@@ -163,10 +163,10 @@ Partial Module gBase
     ''' <summary>
     ''' Renders the chosen reports for the record (single reports) or the table (list reports):
     ''' into PDF files in outputFolder when one is given, to the mailbox folder as PDF files, or to
-    ''' the preview or the printer.
+    ''' the preview or the printer chosen (the default one when none is given).
     ''' </summary>
     Friend Sub RunReports(singleReports As ArrayList, forms As ArrayList, keyID As String, tableName As String, showPreview As Boolean, addToMailbox As Boolean,
-                          outputFolder As String, showMessage As Boolean, openFiles As Boolean)
+                          outputFolder As String, showMessage As Boolean, openFiles As Boolean, Optional printerSettings As Printing.PrinterSettings = Nothing)
         Try
             Dim allReports As New List(Of String)
             If singleReports IsNot Nothing Then allReports.AddRange(singleReports.Cast(Of Object).Select(Function(r) r.ToString))
@@ -179,7 +179,7 @@ Partial Module gBase
                     Dim pdfPath As String = IO.Path.Combine(outputFolder, gText.CleanupTableName(reportTitle, True) & " " & Now.ToString("yyyyMMdd-HHmmss") & ".pdf")
                     If doc.SaveAsPDF(pdfPath) AndAlso openFiles Then gFiles.LaunchFile(pdfPath, 0, False)
                 Else
-                    doc.PreviewOrPrint(showPreview, Nothing)
+                    doc.PreviewOrPrint(showPreview, printerSettings)
                 End If
             Next
             If addToMailbox AndAlso showMessage Then MessageBox.Show("The reports were saved as PDF files in the mailbox folder:" & vbCrLf & outputFolder, "Send to Mailbox", MessageBoxButtons.OK, MessageBoxIcon.Information)

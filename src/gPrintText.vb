@@ -29,13 +29,14 @@ Friend NotInheritable Class gPrintText
 											ByVal fieldFrmtsPrint As String, _
 											ByVal formTitle As String, _
 											Optional ByVal prtSettings As String = "", _
-											Optional ByVal pgOrientation As Integer = 0)
+											Optional ByVal pgOrientation As Integer = 0, _
+											Optional ByVal printerChoice As PrinterSettings = Nothing)
 		Dim fontPrint As New Font("Courier New", 9, FontStyle.Regular)
 		Try
 			If dtTbl IsNot Nothing Then
 				Dim textData As String = gText.ConvertDataToText(dtTbl, fieldNamesPrint, fieldTypesPrint, fieldFrmtsPrint, 9, pgOrientation, formTitle, True, 0)
 				If textData.Length > 0 Then
-					gPrintText.PrintText(textData, fontPrint, False, prtSettings, formTitle, pgOrientation)
+					gPrintText.PrintText(textData, fontPrint, False, prtSettings, formTitle, pgOrientation, printerChoice)
 				End If
 			End If
 		Catch ex As Exception
@@ -54,7 +55,8 @@ Friend NotInheritable Class gPrintText
 									Optional ByVal textIsRTF As Boolean = False, _
 									Optional ByVal printSettings As String = "", _
 									Optional ByVal documentName As String = "", _
-									Optional ByVal pgOrientation As Integer = 0)
+									Optional ByVal pgOrientation As Integer = 0, _
+									Optional ByVal printerChoice As PrinterSettings = Nothing)
 		Dim printPanel As New ctrlRichText
 		Dim newRTF As String = ""
 		Try
@@ -90,6 +92,7 @@ Friend NotInheritable Class gPrintText
 				' them.
 				printPanel.OrientationSetting = pgOrientation
 				printPanel.PrintSettings = printSettings
+				printPanel.PrinterChoice = printerChoice
 				printPanel.PrintRTFText(newRTF)
 			End If
 		Catch ex As Exception

@@ -29,6 +29,7 @@ Public Class PrintTests
                                    dlg.TabControl1.SelectedTab = dlg.TabControl1.TabPages.Cast(Of TabPage).First(Function(t) t.Text = "Labels")
                                    dlg.txtLbl0.Text = "[Audit_Name]"
                                    dlg.txtLbl1.Text = "Starts [Planned_Start_Date]"
+                                   dlg.txtLbl2.Text = "Ends [Planned_End_Date]"
                                    dlg.cboLblType.Text = "Shipping (10)"
                                    dlg.cboLblNo.Text = "3"
                                    dlg.txtLblNum.Text = "1"
@@ -42,9 +43,14 @@ Public Class PrintTests
         Assert.True(CBool(params(1)))
         Dim labels As cLabelDoc = CType(gBase.CreatePrintDocument(audits, audit("KeyID").ToString, PrintDialogOption.Labels, params), cLabelDoc)
         Assert.Equal({"", ""}, labels.LabelTexts.Take(2))
-        Assert.Equal({"Payroll 2027" & vbCrLf & "Starts " & #1/10/2027#.ToShortDateString, "Treasury 2027" & vbCrLf & "Starts " & #3/1/2027#.ToShortDateString}, labels.LabelTexts.Skip(2).OrderBy(Function(l) l))
+        Assert.Equal({"Payroll 2027" & vbCrLf & "Starts " & #1/10/2027#.ToShortDateString & vbCrLf & "Ends " & #2/10/2027#.ToShortDateString,
+                      "Treasury 2027" & vbCrLf & "Starts " & #3/1/2027#.ToShortDateString & vbCrLf & "Ends " & #4/1/2027#.ToShortDateString}, labels.LabelTexts.Skip(2).OrderBy(Function(l) l))
         Assert.Equal(10, labels.LabelsPerSheet)
         Assert.True(labels.LabelBounds(3).Top > labels.LabelBounds(1).Top)
+        ' Printed, each label of the second row (left and right) holds its three lines.
+        Dim page As Bitmap = PrintedPages(Sub() labels.PreviewOrPrint(False, Nothing)).Single
+        Assert.Equal(3, InkLines(page, Rectangle.Round(labels.LabelBounds(2))))
+        Assert.Equal(3, InkLines(page, Rectangle.Round(labels.LabelBounds(3))))
     End Sub
 
     <Fact>
@@ -74,7 +80,9 @@ Public Class PrintTests
     <Fact>
     Public Sub TextReportHoldsAFieldValueLineForEveryField()
         NewDatabase()
-        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        SaveAudit("Treasury 2027", #3/1/2027#, #4/1/2027#)
+        SaveAudit("Procurement 2027", #5/1/2027#, #6/1/2027#)
         Dim audits As objTbl = TableObject(gApp._tblAuditActivity)
         Dim text As String = gText.ConvertDataToText(audits.ReadTableData(False, 0, "", "", False, False, False), audits._fldNames, audits._fldTypes, audits._fldFormats, 9, 0, audits._formTitle, True, 0)
         For Each fld As String In audits._fldNames.Split("|"c)
@@ -82,6 +90,10 @@ Public Class PrintTests
         Next
         Assert.Contains("Payroll 2027", text)
         Assert.Contains(#1/10/2027#.ToShortDateString, text)
+        ' Printed, every line of the report of all records reaches paper.
+        Dim pages As List(Of Bitmap) = PrintedPages(Sub() gBase.RunPrintParams(audits, "", PrintDialogOption.TextAllRecords, {"50|50|50|50", 0}, Nothing))
+        Dim lineCount As Integer = text.Split({vbCrLf, vbLf}, StringSplitOptions.None).Count(Function(l) l.Trim.Length > 0)
+        Assert.Equal(lineCount, pages.Sum(Function(p) InkLines(p, New Rectangle(Point.Empty, p.Size))))
     End Sub
 
 End Class

@@ -60,6 +60,47 @@ Friend Module TestDatabase
         Return audit
     End Function
 
+    ''' <summary>
+    ''' Runs the print and returns the pages the printer stand-in (stubs/pdf-printer.sh) wrote to
+    ''' ~/PDF, as images of 100 pixels an inch (one pixel a hundredth of an inch).
+    ''' </summary>
+    Friend Function PrintedPages(print As Action) As List(Of Bitmap)
+        Dim pdfFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before As String() = IO.Directory.GetFiles(pdfFolder, "*.pdf")
+        print()
+        Dim imageRoot As String = IO.Path.Combine(_configHome, Guid.NewGuid.ToString("N"))
+        For tries As Integer = 1 To 60
+            Threading.Thread.Sleep(500)
+            Dim printed As String = IO.Directory.GetFiles(pdfFolder, "*.pdf").FirstOrDefault(Function(f) Not before.Contains(f))
+            If printed Is Nothing Then Continue For
+            Using pdftoppm As Process = Process.Start(New ProcessStartInfo("pdftoppm", "-r 100 -png """ & printed & """ """ & imageRoot & """") With {.UseShellExecute = False})
+                pdftoppm.WaitForExit()
+                If pdftoppm.ExitCode = 0 Then Exit For
+            End Using
+        Next
+        Return IO.Directory.GetFiles(_configHome, IO.Path.GetFileName(imageRoot) & "-*.png").OrderBy(Function(f) f).Select(Function(f) New Bitmap(f)).ToList
+    End Function
+
+    ''' <summary>
+    ''' The lines of text in an area of a page image: the runs of pixel rows that hold any ink.
+    ''' </summary>
+    Friend Function InkLines(page As Bitmap, area As Rectangle) As Integer
+        Dim lines As Integer = 0
+        Dim inLine As Boolean = False
+        For y As Integer = Math.Max(area.Top, 0) To Math.Min(area.Bottom, page.Height) - 1
+            Dim ink As Boolean = False
+            For x As Integer = Math.Max(area.Left, 0) To Math.Min(area.Right, page.Width) - 1
+                If page.GetPixel(x, y).GetBrightness < 0.94 Then
+                    ink = True
+                    Exit For
+                End If
+            Next
+            If ink AndAlso Not inLine Then lines += 1
+            inLine = ink
+        Next
+        Return lines
+    End Function
+
     Friend ReadOnly Property ConfigHome As String
         Get
             Return _configHome
