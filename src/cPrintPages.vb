@@ -34,12 +34,15 @@ Friend MustInherit Class cPrintPages
 
     ''' <summary>
     ''' Prints the page as RenderPages renders it, so that the printed page is the previewed one
-    ''' (Mono's printer graphics place text further out than lines).
+    ''' (Mono's printer graphics place text further out than lines, and give a landscape page
+    ''' the portrait bounds).
     ''' </summary>
     Protected Overrides Sub OnPrintPage(e As PrintPageEventArgs)
         Dim more As Boolean = False
-        Using page As Bitmap = RenderPage(e.PageBounds.Size, _pageIndex, more)
-            e.Graphics.DrawImage(page, e.PageBounds)
+        Dim pageSize As Size = e.PageBounds.Size
+        If e.PageSettings.Landscape AndAlso pageSize.Width < pageSize.Height Then pageSize = New Size(pageSize.Height, pageSize.Width)
+        Using page As Bitmap = RenderPage(pageSize, _pageIndex, more)
+            e.Graphics.DrawImage(page, New Rectangle(Point.Empty, pageSize))
         End Using
         e.HasMorePages = more
         _pageIndex += 1
