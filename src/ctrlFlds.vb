@@ -346,11 +346,14 @@ Friend Class ctrlFlds
 
     ''' <summary>
     ''' Writes the controls' values into the row, each converted to its column's type (empty text
-    ''' in a date or number column becomes NULL).
+    ''' in a date or number column becomes NULL); a value still shown as the row holds it keeps
+    ''' its stored value (a date and time shown to the minute keeps its seconds).
     ''' </summary>
     Friend Sub WriteValuesToRow(dRow As DataRow)
         For Each fieldName As String In _ctrls.Keys
-            If dRow.Table.Columns.Contains(fieldName) Then gBase.SetRowValue(dRow, fieldName, GetFieldValue(fieldName))
+            If Not dRow.Table.Columns.Contains(fieldName) Then Continue For
+            Dim value As String = GetFieldValue(fieldName)
+            If value <> RowValueText(dRow, fieldName) Then gBase.SetRowValue(dRow, fieldName, value)
         Next
     End Sub
 
@@ -365,13 +368,14 @@ Friend Class ctrlFlds
         If TypeOf ctrl Is CheckedListBox Then Return String.Join(vbCrLf, CType(ctrl, CheckedListBox).CheckedItems.Cast(Of Object).Select(Function(o) o.ToString))
         If TypeOf ctrl Is ctrlAttach Then Return CType(ctrl, ctrlAttach).AttachmentCount.ToString
         If _ctrlTypes(fieldName) = "lst-table" Then Return CType(ctrl, ListBox).Items.Count.ToString
-        If TypeOf ctrl Is ListBox Then Return String.Join(vbCrLf, CType(ctrl, ListBox).Items.Cast(Of Object).Select(Function(o) o.ToString))
+        If TypeOf ctrl Is ListBox Then Return String.Join("; ", CType(ctrl, ListBox).Items.Cast(Of Object).Select(Function(o) o.ToString))
         Return ctrl.Text
     End Function
 
     ''' <summary>
-    ''' Puts a value in the field's control (a list takes one item per line), or into the row when
-    ''' the field has no control; format "d" shows a date, "n0" a whole number.
+    ''' Puts a value in the field's control (a list takes its items parted by ";" as its value reads,
+    ''' a checked list one item per line), or into the row when the field has no control; format
+    ''' "d" shows a date, "n0" a whole number.
     ''' </summary>
     Friend Sub SetFieldValue(value As String, fieldName As String, format As String)
         If fieldName Is Nothing OrElse fieldName.Length = 0 Then Exit Sub
@@ -398,7 +402,9 @@ Friend Class ctrlFlds
             Exit Sub
         ElseIf TypeOf ctrl Is ListBox Then
             CType(ctrl, ListBox).Items.Clear()
-            CType(ctrl, ListBox).Items.AddRange(items)
+            For Each itm As String In value.Split({";", vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                If itm.Trim.Length > 0 Then CType(ctrl, ListBox).Items.Add(itm.Trim)
+            Next
         Else
             ctrl.Text = value
         End If

@@ -2168,8 +2168,8 @@ addItemRow:
 
                 Dim CBox As New Bitmap(colWd, schedHt)
                 .DrawToBitmap(CBox, New Rectangle(0, 0, colWd, schedHt))
+                ' Not disposed: Mono reads the clipboard's picture only when a paste asks for it.
                 Clipboard.SetImage(CBox)
-                CBox.Dispose()
                 CBox = Nothing
 
                 .Height = rowHt

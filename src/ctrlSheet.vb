@@ -159,6 +159,7 @@ Friend Class ctrlSheet
         AddHandler ToolStrip1.Items.Add("Copy").Click, Sub() CopySelectedRows()
         AddHandler ToolStrip1.Items.Add("Delete").Click, Sub() DeleteSelectedRows("Yes")
         AddHandler ToolStrip1.Items.Add("Undelete").Click, Sub() DeleteSelectedRows("No")
+        AddHandler ToolStrip1.Items.Add("Purge").Click, AddressOf PurgeSelectedRows
         ToolStrip1.Items.Add(btnShowDeleted)
         AddHandler btnShowDeleted.Click, Sub() LoadData(False)
         ToolStrip1.Items.Add(New ToolStripSeparator)
@@ -367,10 +368,15 @@ Friend Class ctrlSheet
             DataGridView1.Dock = DockStyle.None
             DataGridView1.ScrollBars = ScrollBars.None
             DataGridView1.Size = New Size(gridWidth, gridHeight)
-            Using bmp As New Bitmap(gridWidth, gridHeight)
-                DataGridView1.DrawToBitmap(bmp, New Rectangle(0, 0, gridWidth, gridHeight))
-                If saveBitmapPath.Length > 0 Then bmp.Save(saveBitmapPath, Imaging.ImageFormat.Bmp) Else Clipboard.SetImage(bmp)
-            End Using
+            ' The picture on the clipboard stays alive: Mono reads it only when a paste asks for it.
+            Dim bmp As New Bitmap(gridWidth, gridHeight)
+            DataGridView1.DrawToBitmap(bmp, New Rectangle(0, 0, gridWidth, gridHeight))
+            If saveBitmapPath.Length > 0 Then
+                bmp.Save(saveBitmapPath, Imaging.ImageFormat.Bmp)
+                bmp.Dispose()
+            Else
+                Clipboard.SetImage(bmp)
+            End If
             DataGridView1.Dock = DockStyle.Fill
             DataGridView1.ScrollBars = ScrollBars.Both
             Return True
@@ -392,8 +398,13 @@ Friend Class ctrlSheet
         Dim dgvRow As DataGridViewRow = ReadDataRowByKey(keyID)
         If dgvRow Is Nothing Then Exit Sub
         DataGridView1.ClearSelection()
-        Dim firstVisible As DataGridViewColumn = DataGridView1.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
-        If firstVisible IsNot Nothing Then DataGridView1.CurrentCell = dgvRow.Cells(firstVisible.Index)
+        ' The current cell goes to the row's first visible cell (Mono's GetFirstColumn finds none).
+        For Each col As DataGridViewColumn In DataGridView1.Columns
+            If col.Visible Then
+                DataGridView1.CurrentCell = dgvRow.Cells(col.Index)
+                Exit For
+            End If
+        Next
         dgvRow.Selected = True
     End Sub
 
@@ -457,6 +468,23 @@ Friend Class ctrlSheet
                            _tblObj._formTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
         For Each keyID As String In keys
             _tblObj.DeleteRecord(keyID, isDeletedValue, False)
+        Next
+        LoadData(False)
+    End Sub
+
+    ''' <summary>
+    ''' Removes the selected rows marked deleted for good, after asking.
+    ''' </summary>
+    Private Sub PurgeSelectedRows(sender As Object, e As EventArgs)
+        If _tblObj Is Nothing OrElse _isViewOnly OrElse Not DataGridView1.Columns.Contains("IsDeleted") Then Exit Sub
+        Dim keys As New ArrayList
+        For Each keyID As String In SelectedRowIDs
+            If ReadDataRowByKey(keyID).Cells("IsDeleted").Value.ToString = "Yes" Then keys.Add(keyID)
+        Next
+        If keys.Count = 0 Then Exit Sub
+        If MessageBox.Show("Purge " & keys.Count.ToString & " deleted record(s)? They cannot be restored.", "Purge Deleted Records", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then Exit Sub
+        For Each keyID As String In keys
+            _tblObj.DeleteRecord(keyID, "Yes", True)
         Next
         LoadData(False)
     End Sub

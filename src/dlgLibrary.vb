@@ -24,14 +24,16 @@ Friend Class dlgLibrary
     Public Sub New()
         Me.Text = "Add From the Libraries"
         Me.Name = "dlgLibrary"
-        Me.Size = New Size(1000, 600)
+        ' Two columns of two, each wide and high enough for a tree's minimum size (575 x 325).
+        Me.MinimumSize = New Size(1200, 760)
+        Me.Size = Me.MinimumSize
         Me.StartPosition = FormStartPosition.Manual
         Me.Font = New Font("Arial", 9.0!)
-        Dim grid As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 4, .RowCount = 2}
-        For i As Integer = 0 To 3
-            grid.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 25))
+        Dim grid As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .RowCount = 3}
+        For i As Integer = 0 To 1
+            grid.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 50))
+            grid.RowStyles.Add(New RowStyle(SizeType.Percent, 50))
         Next
-        grid.RowStyles.Add(New RowStyle(SizeType.Percent, 100))
         grid.RowStyles.Add(New RowStyle(SizeType.Absolute, 40))
         Dim chosen As New Panel With {.Dock = DockStyle.Fill}
         chosen.Controls.Add(lstControls)
@@ -44,16 +46,16 @@ Friend Class dlgLibrary
         Next
         grid.Controls.Add(tvProcess, 0, 0)
         grid.Controls.Add(tvRisk, 1, 0)
-        grid.Controls.Add(tvControl, 2, 0)
-        grid.Controls.Add(chosen, 3, 0)
+        grid.Controls.Add(tvControl, 0, 1)
+        grid.Controls.Add(chosen, 1, 1)
         Dim bar As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.RightToLeft}
         Dim btnClose As New Button With {.Text = "Close", .AutoSize = True, .Name = "btnClose"}
         Dim btnAdd As New Button With {.Text = "Add To Audit", .AutoSize = True, .Name = "btnAdd"}
         AddHandler btnClose.Click, Sub() Me.Close()
         AddHandler btnAdd.Click, Sub() AddToAudit()
         bar.Controls.AddRange({btnClose, btnAdd, New Label With {.Text = "Double-click a library item to choose it.", .AutoSize = True, .Padding = New Padding(0, 8, 20, 0)}})
-        grid.Controls.Add(bar, 0, 1)
-        grid.SetColumnSpan(bar, 4)
+        grid.Controls.Add(bar, 0, 2)
+        grid.SetColumnSpan(bar, 2)
         Me.Controls.Add(grid)
         ShowChoices()
     End Sub

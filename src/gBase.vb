@@ -401,7 +401,7 @@ Partial Module gBase
                 gForms.LocateMe(page, False, "", False, True)
                 page.Show()
             End If
-            tblObj._sheet.SetParentFilter(filter, "")
+            If filter.Length > 0 Then tblObj._sheet.SetParentFilter(filter, "")
             tblObj._sheet.LoadData(True, keyID)
             tblObj._fPage.Activate()
         Catch ex As Exception
@@ -420,19 +420,20 @@ Partial Module gBase
 
     ''' <summary>
     ''' The parent record the user is working in: the one its child worksheets are filtered by, or
-    ''' else the row selected on the parent table's page.
+    ''' else the row selected on the parent table's page, or else the key handed in.
     ''' </summary>
     Friend Sub ParentKeyAndName(ByRef parentKeyID As String, ByRef parentName As String, parentTable As String)
-        parentKeyID = ""
+        Dim foundKeyID As String = ""
         For Each tableName As String In gApp.AppAllTables(False).Split("|"c)
             Dim childObj As objTbl = gApp.ReferenceToTableObject(tableName)
             If childObj IsNot Nothing AndAlso childObj._parentTable = parentTable AndAlso childObj._sheet IsNot Nothing AndAlso childObj._sheet.CurrentParentKeyID.Length > 0 Then
-                parentKeyID = childObj._sheet.CurrentParentKeyID
+                foundKeyID = childObj._sheet.CurrentParentKeyID
                 Exit For
             End If
         Next
         Dim parentObj As objTbl = gApp.ReferenceToTableObject(parentTable)
-        If parentKeyID.Length = 0 AndAlso parentObj IsNot Nothing AndAlso parentObj._sheet IsNot Nothing Then parentKeyID = parentObj._sheet.CurrentRecordKeyID
+        If foundKeyID.Length = 0 AndAlso parentObj IsNot Nothing AndAlso parentObj._sheet IsNot Nothing Then foundKeyID = parentObj._sheet.CurrentRecordKeyID
+        If foundKeyID.Length > 0 Then parentKeyID = foundKeyID
         Dim wasInit As Boolean = False
         parentObj = ReferenceToTableObject(wasInit, parentTable)
         parentName = If(parentKeyID.Length > 0 AndAlso parentObj IsNot Nothing, ReadFieldValueByKey(parentTable, parentObj._navigatorFld, parentKeyID, False), "")

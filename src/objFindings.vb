@@ -529,6 +529,14 @@ Friend Class objFindings
                     Call ShowAlertSettings()
                     Exit Function
 
+                Case "View Action Plans"
+                    ' The finding's corrective action plans open on the child table's page.
+                    If currentKeyID.Length > 0 Then
+                        gBase.OpenNextPage(_childTables, "", True, "")
+                        gBase.ChildLoadWorksheet(_childTables, "Audit_Findings_KeyID = '" & Replace(currentKeyID, "'", "''") & "'", currentKeyID, False)
+                    End If
+                    Exit Function
+
             End Select
 
 

@@ -46,6 +46,62 @@ Public Class AuditTests
     End Sub
 
     <Fact>
+    Public Sub DeletedProcessPurgedFromThePageTakesItsRiskAndControl()
+        NewDatabase()
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        Dim process As DataRow = SaveWorkpaper(audit, "Payroll")
+        For Each doc As String() In {New String() {"Process", "1", "0", "0"}, New String() {"Risk", "1", "1", "0"}, New String() {"Control", "1", "1", "1"}}
+            Dim wp As DataRow = If(doc(0) = "Process", process, SaveWorkpaper(audit, doc(0) & " of payroll"))
+            wp("Workpaper_Type") = doc(0)
+            wp("P_No") = CInt(doc(1))
+            wp("R_No") = CInt(doc(2))
+            wp("C_No") = CInt(doc(3))
+            Assert.Equal(1, fieldwork.SaveDataRow(wp, False, False, True))
+        Next
+        Assert.True(fieldwork.DeleteRecord(process("KeyID").ToString, "Yes", False))
+        gBase.OpenNextPage(gApp._tblAuditFieldwork, "", True, "")
+        Try
+            ClickToolbar(fieldwork._sheet, "Show Deleted")
+            fieldwork._sheet.SelectRowByKey(process("KeyID").ToString, False)
+            WhenShown(Of Form)(Sub(msg) msg.DialogResult = DialogResult.Yes, "Purge Deleted Records")
+            ClickToolbar(fieldwork._sheet, "Purge")
+            Assert.Equal(0, fieldwork._sheet.DataGridView1.Rows.Count)
+        Finally
+            fieldwork.CloseObject()
+        End Try
+        Assert.Equal(0, gBase.ReadTableData(gApp._tblAuditFieldwork, False, 0, "", "", False, False).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AddDocumentFromTheFieldworkPageAloneAddsItUnderTheSelectedRowsAudit()
+        NewDatabase()
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        Dim wp As DataRow = SaveWorkpaper(audit, "Payroll controls")
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        gBase.OpenNextPage(gApp._tblAuditFieldwork, "", True, "")
+        Try
+            fieldwork._sheet.SelectRowByKey(wp("KeyID").ToString, False)
+            WhenShown(Of Form)(Sub(list)
+                                   list.Controls.OfType(Of ListBox).Single.SelectedItem = "NEW Audit Program"
+                                   CType(list.AcceptButton, Button).PerformClick()
+                               End Sub, "Choose the Document Type To Add")
+            Dim editedKey As String = ""
+            WhenShown(Of Form)(Sub(editor)
+                                   editedKey = fieldwork._cFlds.GetFieldValue("KeyID")
+                                   editor.Close()
+                               End Sub, "Audit_Fieldwork-Editor")
+            ClickToolbar(fieldwork._sheet, "Add Document")
+            Dim program As DataRow = gBase.ReadDataRow(gApp._tblAuditFieldwork, "", "Program", "Workpaper_Type")
+            Assert.NotNull(program)
+            Assert.Equal(audit("KeyID"), program("Audit_Activity_KeyID"))
+            Assert.Equal(program("KeyID").ToString, editedKey)
+        Finally
+            fieldwork.CloseObject()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ChosenControlFrequencyFillsSampleSizeAndTestDates()
         NewDatabase()
         Dim frequencies As objTbl = TableObject(gApp._tblLibControlFreq)
@@ -57,17 +113,22 @@ Public Class AuditTests
         Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
         Dim wp As DataRow = SaveWorkpaper(audit, "Payroll controls")
         Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
-        Dim sampleSize As String = "", testDates As String = ""
+        Dim sampleSize As String = "", testDates As String = "", history As String = ""
         WhenShown(Of Form)(Sub(editor)
                                fieldwork._cFlds.SetFieldValue("Monthly", "Control_Frequency", "")
                                fieldwork.RunToolsOption("Control_Frequency", "", "Monthly", 200, wp("KeyID").ToString)
                                sampleSize = fieldwork._cFlds.GetFieldValue("Control_Sample_Size")
                                testDates = fieldwork._cFlds.GetFieldValue("Control_Test_Dates")
+                               fieldwork._cFlds.SetFieldValue(testDates, "Workpaper_History", "")
+                               fieldwork.RunToolsOption("Workpaper_History", "Delete", testDates, 600, wp("KeyID").ToString)
+                               history = fieldwork._cFlds.GetFieldValue("Workpaper_History")
                                editor.Close()
                            End Sub, "Audit_Fieldwork-Editor")
         fieldwork.AddEditRecord(wp("KeyID").ToString, False, False, False, "", "", True, True)
         Assert.Equal("3", sampleSize)
         Assert.Equal("1/31/2027" & vbCrLf & "2/28/2027", testDates)
+        ' The history's Delete takes its first entry only.
+        Assert.Equal("2/28/2027", history)
     End Sub
 
     <Fact>

@@ -83,4 +83,29 @@ Public Class RecordTests
         Assert.Equal("x", visible(Array.IndexOf(names, "Template_Category")))
     End Sub
 
+    <Fact>
+    Public Sub EditAfterCopyOnThePageOpensTheCopyAndKeepsItsCreatedDate()
+        NewDatabase()
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        SaveAudit("Treasury 2027", #3/1/2027#, #4/1/2027#)
+        Dim audits As objTbl = TableObject(gApp._tblAuditActivity)
+        gBase.OpenNextPage(gApp._tblAuditActivity, "", True, "")
+        Try
+            audits._sheet.SelectRowByKey(audit("KeyID").ToString, False)
+            ClickToolbar(audits._sheet, "Copy")
+            Dim copy As DataRow = gBase.ReadDataRow(gApp._tblAuditActivity, "", "Payroll 2027 (Copy)", "Audit_Name")
+            Dim created As String = CDate(copy("Created_Date")).ToString("yyyy-MM-dd HH:mm:ss")
+            Dim editedKey As String = ""
+            WhenShown(Of Form)(Sub(editor)
+                                   editedKey = audits._cFlds.GetFieldValue("KeyID")
+                                   CType(editor.Controls.Find("btnSave", True)(0), Button).PerformClick()
+                               End Sub, "Audit_Activity-Editor")
+            ClickToolbar(audits._sheet, "Edit")
+            Assert.Equal(copy("KeyID").ToString, editedKey)
+            Assert.Equal(created, CDate(gBase.ReadDataRow(gApp._tblAuditActivity, editedKey, "", "")("Created_Date")).ToString("yyyy-MM-dd HH:mm:ss"))
+        Finally
+            audits.CloseObject()
+        End Try
+    End Sub
+
 End Class

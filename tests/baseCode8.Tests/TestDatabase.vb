@@ -101,6 +101,13 @@ Friend Module TestDatabase
         Return lines
     End Function
 
+    ''' <summary>
+    ''' Clicks a button of the page's toolbar as the user does.
+    ''' </summary>
+    Friend Sub ClickToolbar(sheet As ctrlSheet, caption As String)
+        sheet.ToolStrip1.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = caption).PerformClick()
+    End Sub
+
     Friend ReadOnly Property ConfigHome As String
         Get
             Return _configHome
