@@ -1437,9 +1437,16 @@ Friend Class ctrlSched
                     .Columns(colIdx).HeaderCell.Style.WrapMode = DataGridViewTriState.True
                     .Columns(colIdx).AutoSizeMode = DataGridViewAutoSizeColumnMode.ColumnHeader
 
-                    ' Month and quarter columns step by 30 and 90 days rather than by calendar
-                    ' months. Each header comes from whatever date the step lands on.
-                    onDate = DateAdd(DateInterval.Day, dayIncr, onDate)
+                    ' Month and quarter columns step by calendar months, so each month or quarter
+                    ' has one column.
+                    Select Case _viewStyle
+                        Case VIEW_STYLE_MONTH
+                            onDate = DateAdd(DateInterval.Month, 1, onDate)
+                        Case VIEW_STYLE_QTR
+                            onDate = DateAdd(DateInterval.Month, 3, onDate)
+                        Case Else
+                            onDate = DateAdd(DateInterval.Day, dayIncr, onDate)
+                    End Select
 
                 Loop
 

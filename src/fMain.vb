@@ -79,6 +79,7 @@ Friend Class fMain
     Friend Overrides Sub OpenCustomSettings()
         Dim wizard As New dlgSetup
         If wizard.ShowSetupWizard() Then
+            gApp.IsOrgStructureHierarchy()
             PreferencesUpdated()
             OpenPage()
         End If

@@ -57,7 +57,9 @@ Partial Module gBase
     ''' <summary>
     ''' Creates each table of the program in the target database from its design and copies the
     ''' rows of the source database (the current one when none is given) into it (a row whose key
-    ''' is there already is updated); returns the number of rows copied.
+    ''' is there already is updated; a system row whose name is there already under another key,
+    ''' such as a default report every database makes, is left out); returns the number of rows
+    ''' copied.
     ''' </summary>
     Friend Function ReplicateDatabase(targetConn As String, Optional sourceConn As String = "") As Integer
         Dim rowsCopied As Integer = 0
@@ -69,12 +71,19 @@ Partial Module gBase
                 If tblObj Is Nothing Then Continue For
                 Dim fldsUpdated As Boolean = False
                 If Not gData.ValidateTable(fldsUpdated, targetConn, tblObj._tableName, tblObj._fldNames, tblObj._fldTypes, tblObj._fldLengths, True, False) Then Continue For
+                Dim nameFld As String = If(TypeOf tblObj Is objSystemTable, tblObj._dupCheckFld, "")
                 Dim sourceRows As DataTable = gData.ReadDataTable(sourceConn, "SELECT * FROM " & tblObj._tableName, "", tblObj._tableName, "", "", "", "", "", 0, False)
-                Dim targetKeys As DataTable = gData.ReadDataTable(targetConn, "SELECT " & tblObj._keyFld & " FROM " & tblObj._tableName, "", tblObj._tableName, "", "", "", "", "", 0, False)
+                Dim targetKeys As DataTable = gData.ReadDataTable(targetConn, "SELECT " & tblObj._keyFld & If(nameFld.Length > 0, ", " & nameFld, "") & " FROM " & tblObj._tableName, "", tblObj._tableName, "", "", "", "", "", 0, False)
                 If sourceRows Is Nothing OrElse targetKeys Is Nothing Then Continue For
-                Dim existingKeys As New HashSet(Of String)(targetKeys.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
+                Dim existingKeys As New HashSet(Of String)
+                Dim existingNames As New HashSet(Of String)
+                For Each targetRow As DataRow In targetKeys.Rows
+                    existingKeys.Add(targetRow(0).ToString)
+                    If nameFld.Length > 0 Then existingNames.Add(targetRow(1).ToString)
+                Next
                 For Each dRow As DataRow In sourceRows.Rows
                     Dim isNew As Boolean = Not existingKeys.Contains(dRow(tblObj._keyFld).ToString)
+                    If isNew AndAlso nameFld.Length > 0 AndAlso existingNames.Contains(dRow(nameFld).ToString) Then Continue For
                     If gData.SaveDataRow(dRow, targetConn, tblObj._tableName, tblObj._fldNames, tblObj._fldTypes, isNew, False) > 0 Then rowsCopied += 1
                 Next
             Next

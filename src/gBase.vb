@@ -89,7 +89,9 @@ Partial Module gBase
 
     ''' <summary>
     ''' Opens a database: it becomes the current one, every table is created or brought up to date
-    ''' from its design, and it heads the recent list.
+    ''' from its design, and it heads the recent list. In place of another database, the login of
+    ''' that one is cleared and this one's login is asked as at the start; where it is refused, the
+    ''' other database stays open with its login.
     ''' </summary>
     Friend Function OpenDatabase(connStr As String) As Boolean
         Try
@@ -97,27 +99,50 @@ Partial Module gBase
                 MessageBox.Show("The database file was not found:" & vbCrLf & mData.DatabaseNameFromConnStr(connStr), "Open Database", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return False
             End If
-            For Each tableName As String In gApp.AppAllTables(False).Split("|"c)
-                gApp.CloseAppObject(tableName)
-            Next
-            For Each sysObj As objTbl In _systemObjects.Values
-                sysObj.CloseObject()
-            Next
-            _systemObjects.Clear()
-            mData.CurrentConnectionString = connStr
-            If Not ValidateAppTables() Then Return False
-            CreateDefaultReports()
+            Dim previousConn As String = mData.CurrentConnectionString
+            Dim previousUserName As String = _userName
+            Dim previousUserIsAdmin As Boolean = _userIsAdmin
+            Dim previousUserLoggedIn As Boolean = _userLoggedIn
+            If Not UseDatabase(connStr) Then Return False
+            If previousConn.Length > 0 Then
+                If Not LoginAtStart() Then
+                    UseDatabase(previousConn)
+                    _userName = previousUserName
+                    _userIsAdmin = previousUserIsAdmin
+                    _userLoggedIn = previousUserLoggedIn
+                    Return False
+                End If
+                gApp.IsOrgStructureHierarchy()
+            End If
             Dim recent As New List(Of String)(RecentConnections)
             recent.Remove(connStr)
             recent.Insert(0, connStr)
             gPrefs.UserPrefSave("DataSettings", "RecentConnections", String.Join("|", recent.Take(10)), False)
             gPrefs.UserPrefSave("DataSettings", "LastConnection", connStr, False)
-            gApp.RefreshUserTable()
             Return True
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, connStr)
         End Try
         Return False
+    End Function
+
+    ''' <summary>
+    ''' Makes the database the current one: the table objects of the one before are closed, every
+    ''' table is created or brought up to date, and the default reports and the users are read.
+    ''' </summary>
+    Private Function UseDatabase(connStr As String) As Boolean
+        For Each tableName As String In gApp.AppAllTables(False).Split("|"c)
+            gApp.CloseAppObject(tableName)
+        Next
+        For Each sysObj As objTbl In _systemObjects.Values
+            sysObj.CloseObject()
+        Next
+        _systemObjects.Clear()
+        mData.CurrentConnectionString = connStr
+        If Not ValidateAppTables() Then Return False
+        CreateDefaultReports()
+        gApp.RefreshUserTable()
+        Return True
     End Function
 
     ''' <summary>

@@ -110,8 +110,8 @@ Friend NotInheritable Class gPlanner
                        _pObj = gBase.ReferenceToTableObject(_wasInit, _parentTableName)
                    End If
                End If
-               ' If there is no form, the open flag is cleared so a new form is built below.
-               If _sDlg Is Nothing Then
+               ' If there is no form, or it was closed, the open flag is cleared so a new one is built.
+               If _sDlg Is Nothing OrElse _sDlg.IsDisposed Then
                    _scheduleIsOpen = False
                End If
                ' Loading 10 or more records asks first. Answering No leaves without opening the

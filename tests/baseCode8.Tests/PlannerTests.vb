@@ -57,6 +57,40 @@ Public Class PlannerTests
     End Sub
 
     <Fact>
+    Public Sub MonthViewHasEachMonthOnceAndAFebruaryTaskInFebruary()
+        NewDatabase()
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #12/1/2026#, #4/30/2027#)
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        Dim task As DataRow = fieldwork.CreateNewRecord(True, False)
+        task("Audit_Activity_KeyID") = audit("KeyID")
+        task("Audit_Activity_ID") = audit("Audit_Activity_ID")
+        task("Fieldwork_Subject") = "Walkthrough"
+        task("Workpaper_Section") = "A"
+        task("Workpaper_SubSection") = 10000
+        task("Task_Start_Date") = #2/10/2027#
+        task("Task_End_Date") = #2/12/2027#
+        Assert.Equal(1, fieldwork.SaveDataRow(task, True, False, True))
+        Using main As New fMain
+            main.Show()
+            CType(main.Controls("btnPlanner"), Button).PerformClick()
+            Application.DoEvents()
+            Dim schedule As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = "Project Schedule")
+            Dim planner As ctrlSched = schedule.Controls.OfType(Of ctrlSched).Single
+            planner.btnMonth.PerformClick()
+            Dim grid As DataGridView = planner.DataGridView1
+            Dim headers As List(Of String) = grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText).ToList
+            Assert.Equal({"2026 - NOV", "2026 - DEC", "2027 - JAN", "2027 - FEB", "2027 - MAR", "2027 - APR", "2027 - MAY"}, headers)
+            Dim taskRow As DataGridViewRow = grid.Rows(1)
+            Dim barColumns As List(Of String) = headers.Where(Function(h, c) taskRow.Cells(c).Style.BackColor <> Color.White AndAlso taskRow.Cells(c).Style.BackColor <> Color.Empty).ToList
+            Assert.Equal({"2027 - FEB"}, barColumns)
+            planner.btnDay.PerformClick()
+            schedule.Close()
+            main.Close()
+        End Using
+    End Sub
+
+
+    <Fact>
     Public Sub GridWiderThanTwoPagesPrintsEachPartOnce()
         Using host As New Form With {.Size = New Size(3400, 300), .StartPosition = FormStartPosition.Manual, .Location = New Point(0, 0)}
             Dim grid As New DataGridView With {.Dock = DockStyle.Fill, .RowHeadersVisible = False, .AllowUserToAddRows = False}

@@ -113,4 +113,43 @@ Public Class SetupTests
         Assert.Equal(1, gData.ReadDataTable(targetConn, "SELECT * FROM Audit_Activity", "", "Audit_Activity", "", "", "", "", "", 0, False).Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub OpeningADatabaseWithSecurityOnAsksItsLoginAndARefusalKeepsTheOneOpen()
+        Dim secured As String = NewDatabase()
+        Dim security As objTbl = TableObject(gBase._tblSysSecurity)
+        Dim user As DataRow = security.CreateNewRecord(True, False)
+        user("User_Name") = "auditor"
+        user("Password_Salt") = gBase.NewPasswordSalt()
+        user("User_Password") = gBase.HashPassword("s3cret", user("Password_Salt").ToString)
+        Assert.Equal(1, security.SaveDataRow(user, True, False, True))
+        Assert.True(gBase.SaveSystemSetting("NetBIOS", "1", False, "", False))
+        Dim first As String = NewDatabase()
+        Dim securedConn As String = mData.CreateSQLiteConnectionString(secured)
+        WhenShown(Of Form)(Sub(dlg) CType(dlg.Controls("btnCancel"), Button).PerformClick(), "baseCode8 Login")
+        Assert.False(gBase.OpenDatabase(securedConn))
+        Assert.Equal(first, mData.CurrentDatabase)
+        Assert.True(gBase.UserIsLoggedIn())
+        WhenShown(Of Form)(Sub(dlg)
+                               dlg.Controls("txtUserName").Text = "auditor"
+                               dlg.Controls("txtPassword").Text = "s3cret"
+                               CType(dlg.Controls("btnOK"), Button).PerformClick()
+                           End Sub, "baseCode8 Login")
+        Assert.True(gBase.OpenDatabase(securedConn))
+        Assert.Equal("auditor", gBase.UserName())
+        Assert.False(gBase.UserIsAdmin())
+        gBase.SaveSystemSetting("NetBIOS", "0", False, "", False)
+    End Sub
+
+    <Fact>
+    Public Sub ImportFromAPreviousVersionKeepsOneOfEachDefaultReport()
+        Dim previous As String = NewDatabase()
+        SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
+        NewDatabase()
+        Dim reportCount As Integer = gBase.ReadTableData(gBase._tblSysReports, False, 0, "", "", False, False).Rows.Count
+        Assert.True(gBase.ReplicateDatabase(mData.CurrentConnectionString, mData.CreateSQLiteConnectionString(previous)) > 0)
+        Assert.Equal(reportCount, gBase.ReadTableData(gBase._tblSysReports, False, 0, "", "", False, False).Rows.Count)
+        Assert.NotNull(gBase.ReadDataRow(gApp._tblAuditActivity, "", "Payroll 2027", "Audit_Name"))
+    End Sub
+
+
 End Class
