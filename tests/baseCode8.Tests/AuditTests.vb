@@ -3,23 +3,6 @@
 ''' </summary>
 Public Class AuditTests
 
-    Private Shared Function SaveWorkpaper(audit As DataRow, subject As String) As DataRow
-        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
-        Dim wp As DataRow = fieldwork.CreateNewRecord(True, False)
-        wp("Audit_Activity_KeyID") = audit("KeyID")
-        wp("Audit_Activity_ID") = audit("Audit_Activity_ID")
-        wp("Workpaper_Section") = "A"
-        wp("Workpaper_SubSection") = 10000
-        wp("Fieldwork_Subject") = subject
-        wp("Task_Start_Date") = #1/12/2027#
-        wp("Task_End_Date") = #1/20/2027#
-        For Each numberField As String In {"P_No", "R_No", "C_No", "WP_No"}
-            wp(numberField) = 0
-        Next
-        Assert.Equal(1, fieldwork.SaveDataRow(wp, True, False, True))
-        Return wp
-    End Function
-
     <Fact>
     Public Sub TaskDatesOutsideTheAuditAreSetBackAndAnEndBeforeTheStartIsMovedUp()
         NewDatabase()

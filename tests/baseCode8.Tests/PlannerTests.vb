@@ -17,16 +17,8 @@ Public Class PlannerTests
     Public Sub PlannerShowsTheTasksAndSavesADraggedTask()
         NewDatabase()
         Dim audit As DataRow = SaveAudit("Payroll 2027", #1/4/2027#, #3/31/2027#)
+        Dim task As DataRow = SaveWorkpaper(audit, "Walkthrough", #1/11/2027#, #1/15/2027#)
         Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
-        Dim task As DataRow = fieldwork.CreateNewRecord(True, False)
-        task("Audit_Activity_KeyID") = audit("KeyID")
-        task("Audit_Activity_ID") = audit("Audit_Activity_ID")
-        task("Fieldwork_Subject") = "Walkthrough"
-        task("Workpaper_Section") = "A"
-        task("Workpaper_SubSection") = 10000
-        task("Task_Start_Date") = #1/11/2027#
-        task("Task_End_Date") = #1/15/2027#
-        Assert.Equal(1, fieldwork.SaveDataRow(task, True, False, True))
 
         Using main As New fMain
             main.Show()
@@ -60,16 +52,7 @@ Public Class PlannerTests
     Public Sub MonthViewHasEachMonthOnceAndAFebruaryTaskInFebruary()
         NewDatabase()
         Dim audit As DataRow = SaveAudit("Payroll 2027", #12/1/2026#, #4/30/2027#)
-        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
-        Dim task As DataRow = fieldwork.CreateNewRecord(True, False)
-        task("Audit_Activity_KeyID") = audit("KeyID")
-        task("Audit_Activity_ID") = audit("Audit_Activity_ID")
-        task("Fieldwork_Subject") = "Walkthrough"
-        task("Workpaper_Section") = "A"
-        task("Workpaper_SubSection") = 10000
-        task("Task_Start_Date") = #2/10/2027#
-        task("Task_End_Date") = #2/12/2027#
-        Assert.Equal(1, fieldwork.SaveDataRow(task, True, False, True))
+        SaveWorkpaper(audit, "Walkthrough", #2/10/2027#, #2/12/2027#)
         Using main As New fMain
             main.Show()
             CType(main.Controls("btnPlanner"), Button).PerformClick()

@@ -61,6 +61,26 @@ Friend Module TestDatabase
     End Function
 
     ''' <summary>
+    ''' Saves a workpaper of the audit with the subject and task dates; returns its row.
+    ''' </summary>
+    Friend Function SaveWorkpaper(audit As DataRow, subject As String, Optional taskStart As Date = #1/12/2027#, Optional taskEnd As Date = #1/20/2027#) As DataRow
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        Dim wp As DataRow = fieldwork.CreateNewRecord(True, False)
+        wp("Audit_Activity_KeyID") = audit("KeyID")
+        wp("Audit_Activity_ID") = audit("Audit_Activity_ID")
+        wp("Workpaper_Section") = "A"
+        wp("Workpaper_SubSection") = 10000
+        wp("Fieldwork_Subject") = subject
+        wp("Task_Start_Date") = taskStart
+        wp("Task_End_Date") = taskEnd
+        For Each numberField As String In {"P_No", "R_No", "C_No", "WP_No"}
+            wp(numberField) = 0
+        Next
+        Assert.Equal(1, fieldwork.SaveDataRow(wp, True, False, True))
+        Return wp
+    End Function
+
+    ''' <summary>
     ''' Runs the print and returns the pages the printer stand-in (stubs/pdf-printer.sh) wrote to
     ''' ~/PDF, as images of 100 pixels an inch (one pixel a hundredth of an inch).
     ''' </summary>
