@@ -43,11 +43,16 @@ Friend NotInheritable Class gDataAccess
                 Dim len As Integer = 255
                 If IsNumeric(fieldLength) AndAlso CInt(fieldLength) > 0 AndAlso CInt(fieldLength) < 255 Then len = CInt(fieldLength)
                 Return "TEXT(" & len.ToString & ")"
-            Case FLDTYPE_MEMO : Return "MEMO"
-            Case FLDTYPE_DATE : Return "DATETIME"
-            Case FLDTYPE_INT, FLDTYPE_BIGINT : Return "INTEGER"
-            Case FLDTYPE_IMAGE : Return "LONGBINARY"
-            Case Else : Return "DOUBLE"
+            Case FLDTYPE_MEMO
+                Return "MEMO"
+            Case FLDTYPE_DATE
+                Return "DATETIME"
+            Case FLDTYPE_INT, FLDTYPE_BIGINT
+                Return "INTEGER"
+            Case FLDTYPE_IMAGE
+                Return "LONGBINARY"
+            Case Else
+                Return "DOUBLE"
         End Select
     End Function
 
@@ -66,12 +71,18 @@ Friend NotInheritable Class gDataAccess
                     fieldNames(i, 0) = tableName
                     fieldNames(i, 1) = cols.Rows(i)("COLUMN_NAME").ToString
                     Select Case oleType
-                        Case 7, 133, 135 : fieldNames(i, 2) = FLDTYPE_DATE
-                        Case 2, 3, 16, 17, 18, 19 : fieldNames(i, 2) = FLDTYPE_INT
-                        Case 20, 21 : fieldNames(i, 2) = FLDTYPE_BIGINT
-                        Case 4, 5, 6, 14, 131 : fieldNames(i, 2) = FLDTYPE_NUMERIC
-                        Case 128, 204, 205 : fieldNames(i, 2) = FLDTYPE_IMAGE
-                        Case Else : fieldNames(i, 2) = If(IsDBNull(cols.Rows(i)("CHARACTER_MAXIMUM_LENGTH")) OrElse CLng(cols.Rows(i)("CHARACTER_MAXIMUM_LENGTH")) > 255, FLDTYPE_MEMO, FLDTYPE_VARCHAR)
+                        Case 7, 133, 135
+                            fieldNames(i, 2) = FLDTYPE_DATE
+                        Case 2, 3, 16, 17, 18, 19
+                            fieldNames(i, 2) = FLDTYPE_INT
+                        Case 20, 21
+                            fieldNames(i, 2) = FLDTYPE_BIGINT
+                        Case 4, 5, 6, 14, 131
+                            fieldNames(i, 2) = FLDTYPE_NUMERIC
+                        Case 128, 204, 205
+                            fieldNames(i, 2) = FLDTYPE_IMAGE
+                        Case Else
+                            fieldNames(i, 2) = If(IsDBNull(cols.Rows(i)("CHARACTER_MAXIMUM_LENGTH")) OrElse CLng(cols.Rows(i)("CHARACTER_MAXIMUM_LENGTH")) > 255, FLDTYPE_MEMO, FLDTYPE_VARCHAR)
                     End Select
                     fieldNames(i, 3) = If(includeFieldLengths AndAlso Not IsDBNull(cols.Rows(i)("CHARACTER_MAXIMUM_LENGTH")), cols.Rows(i)("CHARACTER_MAXIMUM_LENGTH").ToString, "0")
                     fieldNames(i, 4) = ""
@@ -88,30 +99,35 @@ Friend NotInheritable Class gDataAccess
     Friend Shared Function ValidateTable(ByVal connStr As String, ByVal tableName As String, ByVal fieldNames As String, ByVal fieldTypes As String, ByVal fieldLengths As String,
                                          ByVal shouldAddTable As Boolean, ByVal removeUnusedFields As Boolean) As Boolean
         Dim names() As String = fieldNames.Split("|"c), types() As String = fieldTypes.Split("|"c), lengths() As String = fieldLengths.Split("|"c)
-        Dim existing As Object(,) = Nothing
-        If ReadFieldNames(existing, tableName, connStr, False, False) Then
-            Dim have As New List(Of String)
-            For i As Integer = 0 To existing.GetUpperBound(0)
-                have.Add(existing(i, 1).ToString.ToUpper)
-            Next
-            For i As Integer = 0 To names.GetUpperBound(0)
-                If names(i).Length > 0 AndAlso Not have.Contains(names(i).ToUpper) Then
-                    If gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, "ALTER TABLE [" & tableName & "] ADD COLUMN [" & names(i) & "] " & ColumnDefinition(types(i), If(i <= lengths.GetUpperBound(0), lengths(i), "")), True) < 0 Then Return False
-                End If
-            Next
-            If removeUnusedFields Then
-                For Each colName As String In have
-                    If Not names.Any(Function(n) n.ToUpper = colName) Then gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, "ALTER TABLE [" & tableName & "] DROP COLUMN [" & colName & "]", True)
+        Try
+            Dim existing As Object(,) = Nothing
+            If ReadFieldNames(existing, tableName, connStr, False, False) Then
+                Dim have As New List(Of String)
+                For i As Integer = 0 To existing.GetUpperBound(0)
+                    have.Add(existing(i, 1).ToString.ToUpper)
                 Next
+                For i As Integer = 0 To names.GetUpperBound(0)
+                    If names(i).Length > 0 AndAlso Not have.Contains(names(i).ToUpper) Then
+                        If gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, "ALTER TABLE [" & tableName & "] ADD COLUMN [" & names(i) & "] " & ColumnDefinition(types(i), If(i <= lengths.GetUpperBound(0), lengths(i), "")), True) < 0 Then Return False
+                    End If
+                Next
+                If removeUnusedFields Then
+                    For Each colName As String In have
+                        If Not mData.DesignHasFieldName(names, colName) Then gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, "ALTER TABLE [" & tableName & "] DROP COLUMN [" & colName & "]", True)
+                    Next
+                End If
+                Return True
             End If
-            Return True
-        End If
-        If Not shouldAddTable Then Return False
-        Dim cols As New List(Of String)
-        For i As Integer = 0 To names.GetUpperBound(0)
-            If names(i).Length > 0 Then cols.Add("[" & names(i) & "] " & ColumnDefinition(types(i), If(i <= lengths.GetUpperBound(0), lengths(i), "")) & If(names(i) = FLD_KEYID, " PRIMARY KEY", ""))
-        Next
-        Return gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, "CREATE TABLE [" & tableName & "] (" & String.Join(", ", cols) & ")", True) >= 0
+            If Not shouldAddTable Then Return False
+            Dim cols As New List(Of String)
+            For i As Integer = 0 To names.GetUpperBound(0)
+                If names(i).Length > 0 Then cols.Add("[" & names(i) & "] " & ColumnDefinition(types(i), If(i <= lengths.GetUpperBound(0), lengths(i), "")) & If(names(i) = FLD_KEYID, " PRIMARY KEY", ""))
+            Next
+            Return gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, "CREATE TABLE [" & tableName & "] (" & String.Join(", ", cols) & ")", True) >= 0
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+        Return False
     End Function
 
 End Class

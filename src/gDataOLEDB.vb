@@ -23,10 +23,18 @@ Friend NotInheritable Class gDataOLEDB
     Friend Shared Function CreateUpdateQuery(ByVal whereClause As String, ByVal tableName As String, ByVal fldNames As String, ByVal isNewRecord As Boolean) As String
         Dim names() As String = fldNames.Split("|"c)
         If isNewRecord Then
+            Dim paramNames As New List(Of String)
+            For i As Integer = 0 To names.GetUpperBound(0)
+                paramNames.Add("@p" & i.ToString)
+            Next
             Return "INSERT INTO [" & tableName & "] ([" & String.Join("], [", names) & "]) VALUES (" &
-                String.Join(", ", names.Select(Function(n, i) "@p" & i.ToString)) & ")"
+                String.Join(", ", paramNames) & ")"
         End If
-        Dim qry As String = "UPDATE [" & tableName & "] SET " & String.Join(", ", names.Select(Function(n, i) "[" & n & "] = @p" & i.ToString))
+        Dim setPairs As New List(Of String)
+        For i As Integer = 0 To names.GetUpperBound(0)
+            setPairs.Add("[" & names(i) & "] = @p" & i.ToString)
+        Next
+        Dim qry As String = "UPDATE [" & tableName & "] SET " & String.Join(", ", setPairs)
         If whereClause.Length > 0 Then qry &= " WHERE " & whereClause
         Return qry
     End Function
@@ -176,7 +184,10 @@ Friend NotInheritable Class gDataOLEDB
     Friend Shared Function TableExists(ByVal connStr As String, ByVal tableName As String) As Boolean
         Dim names As ArrayList = TablesReadNames(connStr, False)
         If names Is Nothing Then Return False
-        Return names.Cast(Of String).Any(Function(n) String.Compare(n, tableName, True) = 0)
+        For Each n As String In names
+            If String.Compare(n, tableName, True) = 0 Then Return True
+        Next
+        Return False
     End Function
 
 End Class

@@ -20,10 +20,14 @@ Friend NotInheritable Class gDataSQL
                 Dim len As Integer = 255
                 If IsNumeric(fieldLength) AndAlso CInt(fieldLength) > 0 Then len = CInt(fieldLength)
                 Return "NVARCHAR(" & len.ToString & ")"
-            Case FLDTYPE_MEMO : Return "NVARCHAR(MAX)"
-            Case FLDTYPE_NUMERIC, FLDTYPE_DECIMAL : Return "DECIMAL(28, 8)"
-            Case FLDTYPE_IMAGE : Return "VARBINARY(MAX)"
-            Case Else : Return fieldType.ToUpper
+            Case FLDTYPE_MEMO
+                Return "NVARCHAR(MAX)"
+            Case FLDTYPE_NUMERIC, FLDTYPE_DECIMAL
+                Return "DECIMAL(28, 8)"
+            Case FLDTYPE_IMAGE
+                Return "VARBINARY(MAX)"
+            Case Else
+                Return fieldType.ToUpper
         End Select
     End Function
 
@@ -74,11 +78,16 @@ Friend NotInheritable Class gDataSQL
             Dim maxLen As String = cols.Rows(i)("CHARACTER_MAXIMUM_LENGTH").ToString
             Dim fldType As String = cols.Rows(i)("DATA_TYPE").ToString.ToUpper
             Select Case fldType
-                Case "NVARCHAR", "VARCHAR", "NCHAR", "CHAR" : fldType = If(maxLen = "-1", FLDTYPE_MEMO, FLDTYPE_VARCHAR)
-                Case "NTEXT", "TEXT" : fldType = FLDTYPE_MEMO
-                Case "DATETIME", "DATETIME2", "DATE", "SMALLDATETIME" : fldType = FLDTYPE_DATE
-                Case "VARBINARY", "IMAGE" : fldType = FLDTYPE_IMAGE
-                Case "FLOAT", "REAL", "MONEY" : fldType = FLDTYPE_NUMERIC
+                Case "NVARCHAR", "VARCHAR", "NCHAR", "CHAR"
+                    fldType = If(maxLen = "-1", FLDTYPE_MEMO, FLDTYPE_VARCHAR)
+                Case "NTEXT", "TEXT"
+                    fldType = FLDTYPE_MEMO
+                Case "DATETIME", "DATETIME2", "DATE", "SMALLDATETIME"
+                    fldType = FLDTYPE_DATE
+                Case "VARBINARY", "IMAGE"
+                    fldType = FLDTYPE_IMAGE
+                Case "FLOAT", "REAL", "MONEY"
+                    fldType = FLDTYPE_NUMERIC
             End Select
             fieldNames(i, 0) = tableName
             fieldNames(i, 1) = cols.Rows(i)("COLUMN_NAME").ToString
@@ -94,40 +103,50 @@ Friend NotInheritable Class gDataSQL
                                          Optional ByVal shouldAddTable As Boolean = True, Optional ByVal removeUnusedFields As Boolean = False) As Boolean
         Dim names() As String = fieldNames.Split("|"c), types() As String = fieldTypes.Split("|"c), lengths() As String = fieldLengths.Split("|"c)
         Dim queries As New List(Of String)
-        Dim existing As Object(,) = Nothing
-        If ReadSchema(existing, connStr, tableName, False) Then
-            Dim have As New List(Of String)
-            For i As Integer = 0 To existing.GetUpperBound(0)
-                have.Add(existing(i, 1).ToString.ToUpper)
-            Next
-            For i As Integer = 0 To names.GetUpperBound(0)
-                If names(i).Length > 0 AndAlso Not have.Contains(names(i).ToUpper) Then queries.Add("ALTER TABLE [" & tableName & "] ADD [" & names(i) & "] " & ColumnDefinition(types(i), If(i <= lengths.GetUpperBound(0), lengths(i), "")))
-            Next
-            If removeUnusedFields Then
-                For Each colName As String In have
-                    If Not names.Any(Function(n) n.ToUpper = colName) Then queries.Add("ALTER TABLE [" & tableName & "] DROP COLUMN [" & colName & "]")
+        Try
+            Dim existing As Object(,) = Nothing
+            If ReadSchema(existing, connStr, tableName, False) Then
+                Dim have As New List(Of String)
+                For i As Integer = 0 To existing.GetUpperBound(0)
+                    have.Add(existing(i, 1).ToString.ToUpper)
                 Next
+                For i As Integer = 0 To names.GetUpperBound(0)
+                    If names(i).Length > 0 AndAlso Not have.Contains(names(i).ToUpper) Then queries.Add("ALTER TABLE [" & tableName & "] ADD [" & names(i) & "] " & ColumnDefinition(types(i), If(i <= lengths.GetUpperBound(0), lengths(i), "")))
+                Next
+                If removeUnusedFields Then
+                    For Each colName As String In have
+                        If Not mData.DesignHasFieldName(names, colName) Then queries.Add("ALTER TABLE [" & tableName & "] DROP COLUMN [" & colName & "]")
+                    Next
+                End If
+            ElseIf shouldAddTable Then
+                Dim cols As New List(Of String)
+                For i As Integer = 0 To names.GetUpperBound(0)
+                    If names(i).Length > 0 Then cols.Add("[" & names(i) & "] " & ColumnDefinition(types(i), If(i <= lengths.GetUpperBound(0), lengths(i), "")) & If(names(i) = FLD_KEYID, " NOT NULL PRIMARY KEY", ""))
+                Next
+                queries.Add("CREATE TABLE [" & tableName & "] (" & String.Join(", ", cols) & ")")
+            Else
+                Return False
             End If
-        ElseIf shouldAddTable Then
-            Dim cols As New List(Of String)
-            For i As Integer = 0 To names.GetUpperBound(0)
-                If names(i).Length > 0 Then cols.Add("[" & names(i) & "] " & ColumnDefinition(types(i), If(i <= lengths.GetUpperBound(0), lengths(i), "")) & If(names(i) = FLD_KEYID, " NOT NULL PRIMARY KEY", ""))
+            If queries.Count = 0 Then Return True
+            For Each qry As String In queries
+                If gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, qry, True) < 0 Then Return False
             Next
-            queries.Add("CREATE TABLE [" & tableName & "] (" & String.Join(", ", cols) & ")")
-        Else
-            Return False
-        End If
-        If queries.Count = 0 Then Return True
-        For Each qry As String In queries
-            If gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, qry, True) < 0 Then Return False
-        Next
-        fldsUpdated = True
-        Return True
+            fldsUpdated = True
+            Return True
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+        Return False
     End Function
 
     Friend Shared Function CreateTableIndex(ByVal connStr As String, ByVal tableName As String, ByVal fieldName As String) As Boolean
-        Dim indexName As String = "idx_" & tableName & "_" & fieldName
-        Return gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, "IF NOT EXISTS (SELECT * FROM sys.indexes WHERE name = '" & indexName.Replace("'", "''") & "') CREATE INDEX [" & indexName & "] ON [" & tableName & "] ([" & fieldName & "])", False) >= 0
+        Try
+            Dim indexName As String = "idx_" & tableName & "_" & fieldName
+            Return gDataOLEDB.ExecuteSchemaUpdateQuery(connStr, "IF NOT EXISTS (SELECT * FROM sys.indexes WHERE name = '" & indexName.Replace("'", "''") & "') CREATE INDEX [" & indexName & "] ON [" & tableName & "] ([" & fieldName & "])", False) >= 0
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, False, "")
+        End Try
+        Return False
     End Function
 
     Private Shared Function ProcedureExists(ByVal connStr As String, ByVal procName As String) As Boolean
@@ -172,7 +191,11 @@ Friend NotInheritable Class gDataSQL
     ''' deletion.
     ''' </summary>
     Friend Shared Function ValidateTableStoredProcs(ByVal connStr As String, ByVal navigatorFields As String, ByVal tableName As String, ByVal recreateIfExists As Boolean) As Boolean
-        Dim fields As String = String.Join(", ", navigatorFields.Split("|"c).Where(Function(f) f.Length > 0).Select(Function(f) "[" & f & "]"))
+        Dim fieldList As New List(Of String)
+        For Each f As String In navigatorFields.Split("|"c)
+            If f.Length > 0 Then fieldList.Add("[" & f & "]")
+        Next
+        Dim fields As String = String.Join(", ", fieldList)
         If fields.Length = 0 Then Return True
         Return CreateProcedure(connStr, SP_READNAVIGATOR & "_" & tableName, "AS SELECT [" & FLD_KEYID & "], " & fields & " FROM [" & tableName & "] WHERE IsDeleted = 'No'", recreateIfExists)
     End Function

@@ -15,9 +15,12 @@ Friend NotInheritable Class gDataSQLite
                 Dim len As Integer = 255
                 If IsNumeric(fieldLength) AndAlso CInt(fieldLength) > 0 Then len = CInt(fieldLength)
                 Return "VARCHAR(" & len.ToString & ")"
-            Case FLDTYPE_IMAGE : Return "BLOB"
-            Case "" : Return "VARCHAR(255)"
-            Case Else : Return fieldType.ToUpper
+            Case FLDTYPE_IMAGE
+                Return "BLOB"
+            Case ""
+                Return "VARCHAR(255)"
+            Case Else
+                Return fieldType.ToUpper
         End Select
     End Function
 

@@ -20,8 +20,18 @@ Friend NotInheritable Class gExport
 
             Dim sourceTbl As DataTable = thisTbl
             Dim sysFields As String = "|" & mData.SystemFields & "|"
-            Dim exportNames As IEnumerable(Of String) = If(fieldNames.Length > 0, fieldNames.Split("|"c), sourceTbl.Columns.Cast(Of DataColumn).Select(Function(col) col.ColumnName))
-            exportNames = exportNames.Where(Function(name) sourceTbl.Columns.Contains(name) AndAlso Not (excludeSysFields AndAlso name <> mData.FLD_KEYID AndAlso sysFields.Contains("|" & name & "|")))
+            Dim candidateNames As New List(Of String)
+            If fieldNames.Length > 0 Then
+                candidateNames.AddRange(fieldNames.Split("|"c))
+            Else
+                For Each col As DataColumn In sourceTbl.Columns
+                    candidateNames.Add(col.ColumnName)
+                Next
+            End If
+            Dim exportNames As New List(Of String)
+            For Each name As String In candidateNames
+                If sourceTbl.Columns.Contains(name) AndAlso Not (excludeSysFields AndAlso name <> mData.FLD_KEYID AndAlso sysFields.Contains("|" & name & "|")) Then exportNames.Add(name)
+            Next
             Dim exportTbl As DataTable = sourceTbl.DefaultView.ToTable(If(tableName.Length > 0, tableName, sourceTbl.TableName), False, exportNames.ToArray)
 
             If exportType.Length = 0 Then exportType = IO.Path.GetExtension(exportPath)
@@ -36,9 +46,17 @@ Friend NotInheritable Class gExport
             If exportPath.Length = 0 Then Return 0
 
             If exportType = "csv" Then
-                Dim lines As New List(Of String) From {String.Join(",", exportTbl.Columns.Cast(Of DataColumn).Select(Function(col) CsvField(col.ColumnName)))}
+                Dim headerFields As New List(Of String)
+                For Each col As DataColumn In exportTbl.Columns
+                    headerFields.Add(CsvField(col.ColumnName))
+                Next
+                Dim lines As New List(Of String) From {String.Join(",", headerFields)}
                 For Each dRow As DataRow In exportTbl.Rows
-                    lines.Add(String.Join(",", dRow.ItemArray.Select(Function(value) CsvField(value.ToString))))
+                    Dim rowFields As New List(Of String)
+                    For Each value As Object In dRow.ItemArray
+                        rowFields.Add(CsvField(value.ToString))
+                    Next
+                    lines.Add(String.Join(",", rowFields))
                 Next
                 IO.File.WriteAllLines(exportPath, lines)
                 rowsExported = exportTbl.Rows.Count

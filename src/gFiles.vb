@@ -61,16 +61,26 @@ Module gFiles
     ''' </summary>
     Friend Function FileTypeByFileExtension(ByVal filePath As String) As String
         Select Case IO.Path.GetExtension(filePath).ToLower
-            Case ".doc", ".docx", ".rtf", ".odt" : Return "Document"
-            Case ".xls", ".xlsx", ".csv", ".ods" : Return "Spreadsheet"
-            Case ".pdf" : Return "PDF"
-            Case ".ppt", ".pptx", ".odp" : Return "Presentation"
-            Case ".jpg", ".jpeg", ".png", ".bmp", ".gif", ".tif", ".tiff" : Return "Image"
-            Case ".txt", ".log" : Return "Text"
-            Case ".htm", ".html" : Return "Web Page"
-            Case ".zip" : Return "Archive"
-            Case ".msg", ".eml" : Return "E-mail"
-            Case Else : Return "File"
+            Case ".doc", ".docx", ".rtf", ".odt"
+                Return "Document"
+            Case ".xls", ".xlsx", ".csv", ".ods"
+                Return "Spreadsheet"
+            Case ".pdf"
+                Return "PDF"
+            Case ".ppt", ".pptx", ".odp"
+                Return "Presentation"
+            Case ".jpg", ".jpeg", ".png", ".bmp", ".gif", ".tif", ".tiff"
+                Return "Image"
+            Case ".txt", ".log"
+                Return "Text"
+            Case ".htm", ".html"
+                Return "Web Page"
+            Case ".zip"
+                Return "Archive"
+            Case ".msg", ".eml"
+                Return "E-mail"
+            Case Else
+                Return "File"
         End Select
     End Function
 

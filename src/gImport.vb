@@ -23,8 +23,10 @@ Friend NotInheritable Class gImport
             If sourceConn.Length = 0 Then Return 0
             If Not sourceConn.Contains("=") Then
                 Select Case mData.DatabaseTypeFromConnectionString(sourceConn, False)
-                    Case mData.FileTypeAccess : sourceConn = gDataAccess.CreateConnectionString(sourceConn, accessPassword, False, True, False, False)
-                    Case mData.FileTypeSQLite : sourceConn = mData.CreateSQLiteConnectionString(sourceConn)
+                    Case mData.FileTypeAccess
+                        sourceConn = gDataAccess.CreateConnectionString(sourceConn, accessPassword, False, True, False, False)
+                    Case mData.FileTypeSQLite
+                        sourceConn = mData.CreateSQLiteConnectionString(sourceConn)
                 End Select
             End If
 
@@ -44,7 +46,13 @@ Friend NotInheritable Class gImport
                 Dim targNames() As String = targFldNames.Split("|"c)
                 Dim pairs As New List(Of String)
                 For Each col As DataColumn In sourceTbl.Columns
-                    Dim targName As String = Array.Find(targNames, Function(name) String.Equals(name, col.ColumnName, StringComparison.OrdinalIgnoreCase))
+                    Dim targName As String = Nothing
+                    For Each name As String In targNames
+                        If String.Equals(name, col.ColumnName, StringComparison.OrdinalIgnoreCase) Then
+                            targName = name
+                            Exit For
+                        End If
+                    Next
                     If targName IsNot Nothing AndAlso targName <> keyIDFld AndAlso targName <> parentKeyField Then pairs.Add(col.ColumnName & "=" & targName)
                 Next
                 fieldMatchText = String.Join("|", pairs)
@@ -65,7 +73,14 @@ Friend NotInheritable Class gImport
                 gBase.ApplyFieldCalcs(newRow, objTbl._fldNames, objTbl._fldCalcs, True, True)
                 If objTbl.SaveDataRow(newRow, True, False, False) > 0 Then
                     rowsImported += 1
-                    If targTbl IsNot Nothing Then targTbl.Rows.Add(targTbl.Columns.Cast(Of DataColumn).Select(Function(col) If(newRow.Table.Columns.Contains(col.ColumnName), newRow(col.ColumnName), DBNull.Value)).ToArray)
+                    If targTbl IsNot Nothing Then
+                        Dim savedValues(targTbl.Columns.Count - 1) As Object
+                        For c As Integer = 0 To targTbl.Columns.Count - 1
+                            Dim colName As String = targTbl.Columns(c).ColumnName
+                            savedValues(c) = If(newRow.Table.Columns.Contains(colName), newRow(colName), DBNull.Value)
+                        Next
+                        targTbl.Rows.Add(savedValues)
+                    End If
                 End If
             Next
             recalculateTbl = rowsImported > 0

@@ -28,10 +28,14 @@ Module gText
     ''' </summary>
     Friend Function TranslateFormatForColumn(ByVal fieldFormat As String) As String
         Select Case fieldFormat.ToLower
-            Case "d" : Return "d"
-            Case "dt" : Return "g"
-            Case "nt" : Return "0"
-            Case "c", "c2" : Return "C2"
+            Case "d"
+                Return "d"
+            Case "dt"
+                Return "g"
+            Case "nt"
+                Return "0"
+            Case "c", "c2"
+                Return "C2"
             Case Else
                 If fieldFormat.ToLower.StartsWith("n") AndAlso IsNumeric(fieldFormat.Substring(1)) Then Return "N" & fieldFormat.Substring(1)
                 Return ""
@@ -84,8 +88,10 @@ Module gText
     ''' </summary>
     Friend Function FormatValueForReplacement(ByVal value As String, ByVal fieldType As String) As String
         Select Case fieldType.ToUpper
-            Case mData.FLDTYPE_DATE : If IsDate(value) Then Return CDate(value).ToShortDateString
-            Case mData.FLDTYPE_NUMERIC, mData.FLDTYPE_DECIMAL : If IsNumeric(value) Then Return FormatNumber(CDbl(value), 2)
+            Case mData.FLDTYPE_DATE
+                If IsDate(value) Then Return CDate(value).ToShortDateString
+            Case mData.FLDTYPE_NUMERIC, mData.FLDTYPE_DECIMAL
+                If IsNumeric(value) Then Return FormatNumber(CDbl(value), 2)
         End Select
         Return value
     End Function
@@ -100,7 +106,11 @@ Module gText
         Dim types() As String = fieldTypes.Split("|"c)
         Dim formats() As String = fieldFormats.Split("|"c)
         Dim lineWidth As Integer = If(pgOrientation = 1, 130, 90)
-        Dim labelWidth As Integer = Math.Min(names.Max(Function(n) n.Length) + 2, 32)
+        Dim longestName As Integer = 0
+        For Each n As String In names
+            If n.Length > longestName Then longestName = n.Length
+        Next
+        Dim labelWidth As Integer = Math.Min(longestName + 2, 32)
         Dim sb As New Text.StringBuilder
         If title.Length > 0 Then sb.AppendLine(title).AppendLine(New String("="c, Math.Min(title.Length, lineWidth))).AppendLine()
         For r As Integer = Math.Max(startRow, 0) To dtTbl.Rows.Count - 1
@@ -133,26 +143,29 @@ Module gText
     ''' </summary>
     Friend Function ConvertDataTableToHTML(ByVal dtTbl As DataTable, ByVal reportTitle As String, ByVal reportDetail As String, ByVal sortBy As String,
                                            ByVal reportSize As String, ByVal reportFooter As String, ByVal openInBrowser As Boolean, ByVal createPDF As Boolean) As String
-        Dim enc As Func(Of String, String) = Function(s) Net.WebUtility.HtmlEncode(s)
         Dim fontSize As String = If(reportSize = "Small", "9pt", If(reportSize = "Large", "13pt", "11pt"))
         Dim sb As New Text.StringBuilder
-        sb.AppendLine("<!DOCTYPE html><html><head><meta charset=""utf-8""><title>" & enc(reportTitle) & "</title>")
+        sb.AppendLine("<!DOCTYPE html><html><head><meta charset=""utf-8""><title>" & Net.WebUtility.HtmlEncode(reportTitle) & "</title>")
         sb.AppendLine("<style>body{font-family:Arial,sans-serif;font-size:" & fontSize & "} table{border-collapse:collapse} th,td{border:1px solid #999;padding:3px 6px;vertical-align:top} th{background:#dde4ee}</style>")
         sb.AppendLine("</head><body" & If(createPDF, " onload=""window.print()""", "") & ">")
-        sb.AppendLine("<h2>" & enc(reportTitle) & "</h2>")
-        If reportDetail.Length > 0 Then sb.AppendLine("<p>" & enc(reportDetail) & "</p>")
-        sb.AppendLine("<table><tr>" & String.Concat(dtTbl.Columns.Cast(Of DataColumn).Select(Function(c) "<th>" & enc(c.ColumnName.Replace("_", " ")) & "</th>")) & "</tr>")
+        sb.AppendLine("<h2>" & Net.WebUtility.HtmlEncode(reportTitle) & "</h2>")
+        If reportDetail.Length > 0 Then sb.AppendLine("<p>" & Net.WebUtility.HtmlEncode(reportDetail) & "</p>")
+        Dim headerCells As New Text.StringBuilder
+        For Each c As DataColumn In dtTbl.Columns
+            headerCells.Append("<th>" & Net.WebUtility.HtmlEncode(c.ColumnName.Replace("_", " ")) & "</th>")
+        Next
+        sb.AppendLine("<table><tr>" & headerCells.ToString & "</tr>")
         Dim view As DataView = dtTbl.DefaultView
         If sortBy.Length > 0 AndAlso dtTbl.Columns.Contains(sortBy) Then view.Sort = sortBy
         For Each rowView As DataRowView In view
             sb.Append("<tr>")
             For Each col As DataColumn In dtTbl.Columns
-                sb.Append("<td>" & enc(FormatFieldValue(rowView(col.ColumnName), "", "")).Replace(vbCrLf, "<br>") & "</td>")
+                sb.Append("<td>" & Net.WebUtility.HtmlEncode(FormatFieldValue(rowView(col.ColumnName), "", "")).Replace(vbCrLf, "<br>") & "</td>")
             Next
             sb.AppendLine("</tr>")
         Next
         sb.AppendLine("</table>")
-        sb.AppendLine("<p>" & enc(reportFooter) & If(reportFooter.Length > 0, "<br>", "") & dtTbl.Rows.Count.ToString & " rows, " & Now.ToString("g") & "</p></body></html>")
+        sb.AppendLine("<p>" & Net.WebUtility.HtmlEncode(reportFooter) & If(reportFooter.Length > 0, "<br>", "") & dtTbl.Rows.Count.ToString & " rows, " & Now.ToString("g") & "</p></body></html>")
         Return sb.ToString
     End Function
 

@@ -58,11 +58,16 @@ Friend NotInheritable Class mData
         Dim fileName As String = connStr
         If upperConn.Contains("=") Then fileName = DatabaseNameFromConnStr(connStr)
         Select Case IO.Path.GetExtension(fileName.Trim).ToLower
-            Case ".db", ".sqlite", ".db3", ".sqlite3" : outVal = FileTypeSQLite
-            Case ".xls", ".xlsx", ".xlsm" : outVal = FileTypeExcel
-            Case ".csv", ".txt" : outVal = FileTypeCSV
-            Case FileExtensionBDF : outVal = FileTypeBDF
-            Case ".mdb", ".accdb" : outVal = FileTypeAccess
+            Case ".db", ".sqlite", ".db3", ".sqlite3"
+                outVal = FileTypeSQLite
+            Case ".xls", ".xlsx", ".xlsm"
+                outVal = FileTypeExcel
+            Case ".csv", ".txt"
+                outVal = FileTypeCSV
+            Case FileExtensionBDF
+                outVal = FileTypeBDF
+            Case ".mdb", ".accdb"
+                outVal = FileTypeAccess
             Case Else
                 If upperConn.Contains("VERSION=3") Then
                     outVal = FileTypeSQLite
@@ -85,8 +90,10 @@ Friend NotInheritable Class mData
             Dim pos As Integer = part.IndexOf("="c)
             If pos > 0 Then
                 Select Case part.Substring(0, pos).Trim.ToUpper
-                    Case "INITIAL CATALOG", "DATABASE" : Return part.Substring(pos + 1).Trim
-                    Case "DATA SOURCE", "SERVER" : dataSource = part.Substring(pos + 1).Trim
+                    Case "INITIAL CATALOG", "DATABASE"
+                        Return part.Substring(pos + 1).Trim
+                    Case "DATA SOURCE", "SERVER"
+                        dataSource = part.Substring(pos + 1).Trim
                 End Select
             End If
         Next
@@ -156,14 +163,30 @@ Friend NotInheritable Class mData
         Return parts.ToArray
     End Function
 
+    ''' <summary>
+    ''' True when one of the design's field names, in upper case, is upperName.
+    ''' </summary>
+    Friend Shared Function DesignHasFieldName(ByVal names() As String, ByVal upperName As String) As Boolean
+        For Each n As String In names
+            If n.ToUpper = upperName Then Return True
+        Next
+        Return False
+    End Function
+
     Friend Shared Function SystemTypeForField(ByVal fieldType As String) As Type
         Select Case fieldType.ToUpper
-            Case FLDTYPE_DATE, "DATE" : Return GetType(Date)
-            Case FLDTYPE_INT : Return GetType(Integer)
-            Case FLDTYPE_BIGINT : Return GetType(Long)
-            Case FLDTYPE_NUMERIC, FLDTYPE_DECIMAL : Return GetType(Double)
-            Case FLDTYPE_IMAGE : Return GetType(Byte())
-            Case Else : Return GetType(String)
+            Case FLDTYPE_DATE, "DATE"
+                Return GetType(Date)
+            Case FLDTYPE_INT
+                Return GetType(Integer)
+            Case FLDTYPE_BIGINT
+                Return GetType(Long)
+            Case FLDTYPE_NUMERIC, FLDTYPE_DECIMAL
+                Return GetType(Double)
+            Case FLDTYPE_IMAGE
+                Return GetType(Byte())
+            Case Else
+                Return GetType(String)
         End Select
     End Function
 
@@ -207,13 +230,20 @@ Friend NotInheritable Class mData
     ''' </summary>
     Friend Shared Function TranslateSystemTypeToCustom(ByVal systemType As String, Optional ByVal asFormat As Boolean = False) As String
         Select Case systemType
-            Case "System.DateTime" : Return If(asFormat, "d", FLDTYPE_DATE)
-            Case "System.Int16", "System.Int32", "System.Byte" : Return If(asFormat, "n0", FLDTYPE_INT)
-            Case "System.Int64" : Return If(asFormat, "n0", FLDTYPE_BIGINT)
-            Case "System.Double", "System.Single" : Return If(asFormat, "n2", FLDTYPE_NUMERIC)
-            Case "System.Decimal" : Return If(asFormat, "n2", FLDTYPE_DECIMAL)
-            Case "System.Byte[]" : Return If(asFormat, "", FLDTYPE_IMAGE)
-            Case Else : Return If(asFormat, "", FLDTYPE_VARCHAR)
+            Case "System.DateTime"
+                Return If(asFormat, "d", FLDTYPE_DATE)
+            Case "System.Int16", "System.Int32", "System.Byte"
+                Return If(asFormat, "n0", FLDTYPE_INT)
+            Case "System.Int64"
+                Return If(asFormat, "n0", FLDTYPE_BIGINT)
+            Case "System.Double", "System.Single"
+                Return If(asFormat, "n2", FLDTYPE_NUMERIC)
+            Case "System.Decimal"
+                Return If(asFormat, "n2", FLDTYPE_DECIMAL)
+            Case "System.Byte[]"
+                Return If(asFormat, "", FLDTYPE_IMAGE)
+            Case Else
+                Return If(asFormat, "", FLDTYPE_VARCHAR)
         End Select
     End Function
 
@@ -374,59 +404,113 @@ Friend NotInheritable Class mData
         Return True
     End Function
 
+    ' The query builder's controls and connection, kept while its dialog is open so that its named
+    ' handlers can read them.
+    Private Shared _queryBuilderDialog As Form = Nothing
+    Private Shared _queryBuilderTable As ComboBox = Nothing
+    Private Shared _queryBuilderFields As CheckedListBox = Nothing
+    Private Shared _queryBuilderWhere As TextBox = Nothing
+    Private Shared _queryBuilderSort As ComboBox = Nothing
+    Private Shared _queryBuilderQuery As TextBox = Nothing
+    Private Shared _queryBuilderConnStr As String = ""
+
     ''' <summary>
     ''' Lets the user build a query: a table of the database, its fields, a filter and a sort (or the
     ''' query text edited directly), with calculated fields and grouping; False when cancelled.
     ''' </summary>
     Friend Shared Function ShowQueryBuilder(ByRef selectQry As String, ByRef calcText As String, ByRef groupText As String, databaseType As String, ByRef sqlText As String, connStr As String) As Boolean
-        Using dlg As New Form With {.Text = "Query Builder", .Size = New Size(640, 560), .StartPosition = FormStartPosition.CenterScreen, .Font = New Font("Arial", 9.0!), .ShowInTaskbar = False}
-            Dim cboTable As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(110, 10), .Width = 300}
-            Dim lstFields As New CheckedListBox With {.Location = New Point(110, 40), .Size = New Size(300, 150), .CheckOnClick = True}
-            Dim txtWhere As New TextBox With {.Location = New Point(110, 200), .Width = 500}
-            Dim cboSort As New ComboBox With {.Location = New Point(110, 230), .Width = 300}
-            Dim txtCalc As New TextBox With {.Location = New Point(110, 260), .Width = 500, .Text = calcText}
-            Dim txtGroup As New TextBox With {.Location = New Point(110, 290), .Width = 500, .Text = groupText}
-            Dim txtQuery As New TextBox With {.Location = New Point(110, 320), .Size = New Size(500, 150), .Multiline = True, .ScrollBars = ScrollBars.Vertical, .Text = selectQry}
-            Dim btnOK As New Button With {.Text = "OK", .Location = New Point(440, 485), .DialogResult = DialogResult.OK}
-            Dim btnCancel As New Button With {.Text = "Cancel", .Location = New Point(535, 485), .DialogResult = DialogResult.Cancel}
-            Dim captions() As String = {"Table:", "Fields:", "Filter (WHERE):", "Sort by:", "Calculated:", "Group by:", "Query:"}
-            Dim tops() As Integer = {13, 43, 203, 233, 263, 293, 323}
-            For i As Integer = 0 To captions.GetUpperBound(0)
-                dlg.Controls.Add(New Label With {.Text = captions(i), .Location = New Point(10, tops(i)), .AutoSize = True})
-            Next
-            dlg.Controls.AddRange({cboTable, lstFields, txtWhere, cboSort, txtCalc, txtGroup, txtQuery, btnOK, btnCancel})
-            Dim buildQuery As Action = Sub()
-                                           If cboTable.SelectedItem Is Nothing Then Exit Sub
-                                           Dim fields As String = If(lstFields.CheckedItems.Count = 0, "*", String.Join(", ", lstFields.CheckedItems.Cast(Of Object).Select(Function(f) f.ToString)))
-                                           txtQuery.Text = "SELECT " & fields & " FROM " & cboTable.SelectedItem.ToString & If(txtWhere.Text.Trim.Length > 0, " WHERE " & txtWhere.Text.Trim, "") & If(cboSort.Text.Trim.Length > 0, " ORDER BY " & cboSort.Text.Trim, "")
-                                       End Sub
-            AddHandler cboTable.SelectedIndexChanged, Sub()
-                                                          lstFields.Items.Clear()
-                                                          cboSort.Items.Clear()
-                                                          Dim schema As Object(,) = CType(gData.ReadFieldNames(connStr, cboTable.SelectedItem.ToString, False), Object(,))
-                                                          If schema IsNot Nothing Then
-                                                              For f As Integer = 0 To schema.GetUpperBound(0)
-                                                                  lstFields.Items.Add(schema(f, 1).ToString)
-                                                                  cboSort.Items.Add(schema(f, 1).ToString)
-                                                              Next
-                                                          End If
-                                                          buildQuery()
-                                                      End Sub
-            AddHandler lstFields.ItemCheck, Sub() dlg.BeginInvoke(buildQuery)
-            AddHandler txtWhere.Leave, Sub() buildQuery()
-            AddHandler cboSort.Leave, Sub() buildQuery()
-            Dim tableNames As ArrayList = gData.ReadTableNames(connStr)
-            If tableNames IsNot Nothing Then cboTable.Items.AddRange(tableNames.ToArray)
-            Dim currentTable As String = ReadTableNameFromQuery(selectQry, False)
-            If selectQry.Length = 0 AndAlso cboTable.Items.Contains(currentTable) Then cboTable.SelectedItem = currentTable
-            If dlg.ShowDialog() <> DialogResult.OK OrElse txtQuery.Text.Trim.Length = 0 Then Return False
-            selectQry = txtQuery.Text.Trim
-            sqlText = selectQry
-            calcText = txtCalc.Text.Trim
-            groupText = txtGroup.Text.Trim
-            Return True
-        End Using
+        Try
+            Using dlg As New Form With {.Text = "Query Builder", .Size = New Size(640, 560), .StartPosition = FormStartPosition.CenterScreen, .Font = New Font("Arial", 9.0!), .ShowInTaskbar = False}
+                Dim cboTable As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(110, 10), .Width = 300}
+                Dim lstFields As New CheckedListBox With {.Location = New Point(110, 40), .Size = New Size(300, 150), .CheckOnClick = True}
+                Dim txtWhere As New TextBox With {.Location = New Point(110, 200), .Width = 500}
+                Dim cboSort As New ComboBox With {.Location = New Point(110, 230), .Width = 300}
+                Dim txtCalc As New TextBox With {.Location = New Point(110, 260), .Width = 500, .Text = calcText}
+                Dim txtGroup As New TextBox With {.Location = New Point(110, 290), .Width = 500, .Text = groupText}
+                Dim txtQuery As New TextBox With {.Location = New Point(110, 320), .Size = New Size(500, 150), .Multiline = True, .ScrollBars = ScrollBars.Vertical, .Text = selectQry}
+                Dim btnOK As New Button With {.Text = "OK", .Location = New Point(440, 485), .DialogResult = DialogResult.OK}
+                Dim btnCancel As New Button With {.Text = "Cancel", .Location = New Point(535, 485), .DialogResult = DialogResult.Cancel}
+                Dim captions() As String = {"Table:", "Fields:", "Filter (WHERE):", "Sort by:", "Calculated:", "Group by:", "Query:"}
+                Dim tops() As Integer = {13, 43, 203, 233, 263, 293, 323}
+                For i As Integer = 0 To captions.GetUpperBound(0)
+                    dlg.Controls.Add(New Label With {.Text = captions(i), .Location = New Point(10, tops(i)), .AutoSize = True})
+                Next
+                dlg.Controls.AddRange({cboTable, lstFields, txtWhere, cboSort, txtCalc, txtGroup, txtQuery, btnOK, btnCancel})
+                _queryBuilderDialog = dlg
+                _queryBuilderTable = cboTable
+                _queryBuilderFields = lstFields
+                _queryBuilderWhere = txtWhere
+                _queryBuilderSort = cboSort
+                _queryBuilderQuery = txtQuery
+                _queryBuilderConnStr = connStr
+                AddHandler cboTable.SelectedIndexChanged, AddressOf QueryBuilderTable_SelectedIndexChanged
+                AddHandler lstFields.ItemCheck, AddressOf QueryBuilderFields_ItemCheck
+                AddHandler txtWhere.Leave, AddressOf QueryBuilderFilterOrSort_Leave
+                AddHandler cboSort.Leave, AddressOf QueryBuilderFilterOrSort_Leave
+                Dim tableNames As ArrayList = gData.ReadTableNames(connStr)
+                If tableNames IsNot Nothing Then cboTable.Items.AddRange(tableNames.ToArray)
+                Dim currentTable As String = ReadTableNameFromQuery(selectQry, False)
+                If selectQry.Length = 0 AndAlso cboTable.Items.Contains(currentTable) Then cboTable.SelectedItem = currentTable
+                If dlg.ShowDialog() <> DialogResult.OK OrElse txtQuery.Text.Trim.Length = 0 Then Return False
+                selectQry = txtQuery.Text.Trim
+                sqlText = selectQry
+                calcText = txtCalc.Text.Trim
+                groupText = txtGroup.Text.Trim
+                Return True
+            End Using
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+        Return False
     End Function
+
+    ''' <summary>
+    ''' Writes the query of the chosen table, its checked fields (all when none), the filter and the
+    ''' sort into the query builder's query text.
+    ''' </summary>
+    Private Shared Sub QueryBuilderBuildQuery()
+        If _queryBuilderTable.SelectedItem Is Nothing Then Exit Sub
+        Dim fields As String = "*"
+        If _queryBuilderFields.CheckedItems.Count > 0 Then
+            Dim checkedNames As New List(Of String)
+            For Each checkedField As Object In _queryBuilderFields.CheckedItems
+                checkedNames.Add(checkedField.ToString)
+            Next
+            fields = String.Join(", ", checkedNames)
+        End If
+        _queryBuilderQuery.Text = "SELECT " & fields & " FROM " & _queryBuilderTable.SelectedItem.ToString & If(_queryBuilderWhere.Text.Trim.Length > 0, " WHERE " & _queryBuilderWhere.Text.Trim, "") & If(_queryBuilderSort.Text.Trim.Length > 0, " ORDER BY " & _queryBuilderSort.Text.Trim, "")
+    End Sub
+
+    ''' <summary>
+    ''' A table chosen in the query builder lists its fields to check and to sort by.
+    ''' </summary>
+    Private Shared Sub QueryBuilderTable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            _queryBuilderFields.Items.Clear()
+            _queryBuilderSort.Items.Clear()
+            Dim schema As Object(,) = CType(gData.ReadFieldNames(_queryBuilderConnStr, _queryBuilderTable.SelectedItem.ToString, False), Object(,))
+            If schema IsNot Nothing Then
+                For f As Integer = 0 To schema.GetUpperBound(0)
+                    _queryBuilderFields.Items.Add(schema(f, 1).ToString)
+                    _queryBuilderSort.Items.Add(schema(f, 1).ToString)
+                Next
+            End If
+            QueryBuilderBuildQuery()
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The check state changes only after ItemCheck, so the query is rebuilt once the event is over.
+    ''' </summary>
+    Private Shared Sub QueryBuilderFields_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs)
+        _queryBuilderDialog.BeginInvoke(New MethodInvoker(AddressOf QueryBuilderBuildQuery))
+    End Sub
+
+    Private Shared Sub QueryBuilderFilterOrSort_Leave(ByVal sender As Object, ByVal e As EventArgs)
+        QueryBuilderBuildQuery()
+    End Sub
 #End Region
 
 End Class

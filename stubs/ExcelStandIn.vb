@@ -31,7 +31,8 @@ Friend Class ExcelApplication
 
     Public ReadOnly Property ActiveWorkbook As ExcelWorkbook
         Get
-            Return Workbooks._books.LastOrDefault
+            If Workbooks._books.Count = 0 Then Return Nothing
+            Return Workbooks._books(Workbooks._books.Count - 1)
         End Get
     End Property
 
@@ -97,7 +98,7 @@ Friend Class ExcelWorkbooks
             book = New XLWorkbook(Filename)
         End If
         _books.Add(New ExcelWorkbook(Me, book, Filename))
-        Return _books.Last
+        Return _books(_books.Count - 1)
     End Function
 
     ''' <summary>
@@ -107,7 +108,7 @@ Friend Class ExcelWorkbooks
         Dim book As New XLWorkbook
         book.Worksheets.Add("Sheet1")
         _books.Add(New ExcelWorkbook(Me, book, ""))
-        Return _books.Last
+        Return _books(_books.Count - 1)
     End Function
 
     Public Sub Close()
@@ -272,12 +273,18 @@ Friend Class ExcelRange
 
     Private Shared Function ObjectValue(value As XLCellValue) As Object
         Select Case value.Type
-            Case XLDataType.Blank : Return Nothing
-            Case XLDataType.Boolean : Return value.GetBoolean
-            Case XLDataType.Number : Return value.GetNumber
-            Case XLDataType.DateTime : Return value.GetDateTime
-            Case XLDataType.TimeSpan : Return value.GetTimeSpan
-            Case Else : Return value.ToString
+            Case XLDataType.Blank
+                Return Nothing
+            Case XLDataType.Boolean
+                Return value.GetBoolean
+            Case XLDataType.Number
+                Return value.GetNumber
+            Case XLDataType.DateTime
+                Return value.GetDateTime
+            Case XLDataType.TimeSpan
+                Return value.GetTimeSpan
+            Case Else
+                Return value.ToString
         End Select
     End Function
 
