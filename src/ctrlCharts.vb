@@ -52,19 +52,32 @@ Friend Class ctrlCharts
         Me.BackColor = Color.White
         _mnuPrint.DropDownItems.Add("Save Image...", Nothing, AddressOf SaveImage_Click)
         _mnuPrint.DropDownItems.Add("Print Data...", Nothing, AddressOf PrintData_Click)
-        AddHandler _btnBar.Click, Sub() ChartType = "Bar Chart"
-        AddHandler _btnPie.Click, Sub() ChartType = "Pie Chart"
-        AddHandler _btnClose.Click, Sub() If FindForm() IsNot Nothing Then FindForm().Close()
+        AddHandler _btnBar.Click, AddressOf ChartTypeButton_Click
+        AddHandler _btnPie.Click, AddressOf ChartTypeButton_Click
+        AddHandler _btnClose.Click, AddressOf btnClose_Click
         For Each family As FontFamily In FontFamily.Families
             _cboFont.Items.Add(family.Name)
         Next
-        AddHandler _cboFont.SelectedIndexChanged, Sub()
-                                                      _fontName = _cboFont.Text
-                                                      Invalidate()
-                                                  End Sub
+        AddHandler _cboFont.SelectedIndexChanged, AddressOf cboFont_SelectedIndexChanged
         _toolBar.Items.AddRange({_btnBar, _btnPie, _cboFont, _mnuPrint, _btnClose})
         Me.Controls.Add(_toolBar)
         ChartType = "Bar Chart"
+    End Sub
+
+    ''' <summary>
+    ''' The Bar Chart and Pie Chart buttons: the button's text is the chart type.
+    ''' </summary>
+    Private Sub ChartTypeButton_Click(sender As Object, e As EventArgs)
+        ChartType = CType(sender, ToolStripItem).Text
+    End Sub
+
+    Private Sub btnClose_Click(sender As Object, e As EventArgs)
+        If FindForm() IsNot Nothing Then FindForm().Close()
+    End Sub
+
+    Private Sub cboFont_SelectedIndexChanged(sender As Object, e As EventArgs)
+        _fontName = _cboFont.Text
+        Invalidate()
     End Sub
 
     Friend Property ShowCloseButton As Boolean
@@ -144,36 +157,43 @@ Friend Class ctrlCharts
                     grp.Max = Math.Max(grp.Max, num)
                 End If
             Next
+            Dim fullTotal As Double = 0
             For Each grp As ChartGroup In list
                 Select Case calculationType.ToUpper
-                    Case "SUM" : grp.Value = grp.Total
-                    Case "AVERAGE" : grp.Value = If(grp.Numbers > 0, grp.Total / grp.Numbers, 0)
-                    Case "MIN" : grp.Value = If(grp.Numbers > 0, grp.Min, 0)
-                    Case "MAX" : grp.Value = If(grp.Numbers > 0, grp.Max, 0)
-                    Case Else : grp.Value = grp.Count
+                    Case "SUM"
+                        grp.Value = grp.Total
+                    Case "AVERAGE"
+                        grp.Value = If(grp.Numbers > 0, grp.Total / grp.Numbers, 0)
+                    Case "MIN"
+                        grp.Value = If(grp.Numbers > 0, grp.Min, 0)
+                    Case "MAX"
+                        grp.Value = If(grp.Numbers > 0, grp.Max, 0)
+                    Case Else
+                        grp.Value = grp.Count
                 End Select
+                fullTotal += grp.Value
             Next
-            Dim fullTotal As Double = list.Sum(Function(g) g.Value)
 
             ' sortByValueTotal is "", "ASC", "DESC" or one of them followed by " - TOP n".
-            If sortByValueTotal.StartsWith("ASC") Then list = list.OrderBy(Function(g) g.Value).ToList
-            If sortByValueTotal.StartsWith("DESC") Then list = list.OrderByDescending(Function(g) g.Value).ToList
-            If sortByValueTotal.Contains("TOP") Then list = list.Take(CInt(Val(sortByValueTotal.Substring(sortByValueTotal.IndexOf("TOP") + 3)))).ToList
-            If sortByGroupFld Then
-                list = list.OrderBy(Function(g) g, Comparer(Of ChartGroup).Create(
-                    Function(a, b) If(a.Key IsNot Nothing AndAlso b.Key IsNot Nothing AndAlso a.Key.GetType Is b.Key.GetType AndAlso TypeOf a.Key Is IComparable,
-                                      CType(a.Key, IComparable).CompareTo(b.Key), String.Compare(a.Label, b.Label, True)))).ToList
+            If sortByValueTotal.StartsWith("ASC") Then list = SortGroups(list, "ASC")
+            If sortByValueTotal.StartsWith("DESC") Then list = SortGroups(list, "DESC")
+            If sortByValueTotal.Contains("TOP") Then
+                Dim topCount As Integer = CInt(Val(sortByValueTotal.Substring(sortByValueTotal.IndexOf("TOP") + 3)))
+                list = list.GetRange(0, Math.Max(0, Math.Min(topCount, list.Count)))
             End If
+            If sortByGroupFld Then list = SortGroups(list, "GROUP")
 
             _numDecimals = Math.Max(0, Math.Min(numDecimals, 10))
             _chartData = New DataTable("ChartData")
             _chartData.Columns.Add("Group", GetType(String)).Caption = displayTextField
             _chartData.Columns.Add("Value", GetType(Double)).Caption = calculationType & " " & valueField
             _chartData.Columns.Add("Count", GetType(Integer))
+            Dim shownTotal As Double = 0
             For Each grp As ChartGroup In list
                 _chartData.Rows.Add(grp.Label, Math.Round(grp.Value, _numDecimals), grp.Count)
+                shownTotal += grp.Value
             Next
-            _percentTotal = If(calculateByFullTotal, fullTotal, list.Sum(Function(g) g.Value))
+            _percentTotal = If(calculateByFullTotal, fullTotal, shownTotal)
             _chartTitle = chartTitle
             _filterText = displayFilterText
             _barColor = barColor
@@ -184,6 +204,32 @@ Friend Class ctrlCharts
             RaiseEvent _RequestLogError("Load Chart", ex.Message)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The groups in a new list sorted by "ASC" or "DESC" value, or by "GROUP": the first raw display
+    ''' values when both are of one comparable type, else the labels. Groups that compare equal keep
+    ''' their order.
+    ''' </summary>
+    Private Shared Function SortGroups(groups As List(Of ChartGroup), sortBy As String) As List(Of ChartGroup)
+        Dim sorted As New List(Of ChartGroup)
+        For Each grp As ChartGroup In groups
+            Dim pos As Integer = sorted.Count
+            Do While pos > 0 AndAlso CompareGroups(sorted(pos - 1), grp, sortBy) > 0
+                pos -= 1
+            Loop
+            sorted.Insert(pos, grp)
+        Next
+        Return sorted
+    End Function
+
+    Private Shared Function CompareGroups(a As ChartGroup, b As ChartGroup, sortBy As String) As Integer
+        If sortBy = "ASC" Then Return a.Value.CompareTo(b.Value)
+        If sortBy = "DESC" Then Return b.Value.CompareTo(a.Value)
+        If a.Key IsNot Nothing AndAlso b.Key IsNot Nothing AndAlso a.Key.GetType Is b.Key.GetType AndAlso TypeOf a.Key Is IComparable Then
+            Return CType(a.Key, IComparable).CompareTo(b.Key)
+        End If
+        Return String.Compare(a.Label, b.Label, True)
+    End Function
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         MyBase.OnPaint(e)
@@ -224,7 +270,7 @@ Friend Class ctrlCharts
                 Exit Sub
             End If
             Dim fmt As String = "N" & _numDecimals
-            Dim rows As List(Of DataRow) = _chartData.Rows.Cast(Of DataRow).ToList
+            Dim rows As DataRowCollection = _chartData.Rows
             Dim legend As New List(Of String)
             For Each r As DataRow In rows
                 Dim text As String = r("Group").ToString & ": " & CDbl(r("Value")).ToString(fmt)
@@ -233,7 +279,11 @@ Friend Class ctrlCharts
                 legend.Add(text)
             Next
             If _includePercents Then legend.Add("Total: " & _percentTotal.ToString(fmt))
-            Dim legendWidth As Integer = CInt(Math.Min(area.Width / 3, legend.Max(Function(s) g.MeasureString(s, textFont).Width) + 24))
+            Dim widestLegend As Single = 0
+            For Each legendText As String In legend
+                widestLegend = Math.Max(widestLegend, g.MeasureString(legendText, textFont).Width)
+            Next
+            Dim legendWidth As Integer = CInt(Math.Min(area.Width / 3, widestLegend + 24))
             Dim lineHeight As Integer = textFont.Height + 3
             For i As Integer = 0 To legend.Count - 1
                 Dim ly As Single = y + 12 + i * lineHeight
@@ -250,7 +300,10 @@ Friend Class ctrlCharts
             If _chartType = "Pie Chart" Then
                 Dim size As Single = Math.Min(plot.Width, plot.Height)
                 Dim pie As New RectangleF(plot.Left + (plot.Width - size) / 2, plot.Top, size, size)
-                Dim pieTotal As Double = rows.Sum(Function(r) Math.Max(CDbl(r("Value")), 0))
+                Dim pieTotal As Double = 0
+                For Each r As DataRow In rows
+                    pieTotal += Math.Max(CDbl(r("Value")), 0)
+                Next
                 Dim angle As Single = -90
                 For i As Integer = 0 To rows.Count - 1
                     Dim sweep As Single = If(pieTotal > 0, CSng(Math.Max(CDbl(rows(i)("Value")), 0) / pieTotal * 360), 0)
@@ -261,7 +314,10 @@ Friend Class ctrlCharts
                     angle += sweep
                 Next
             Else
-                Dim maxValue As Double = Math.Max(rows.Max(Function(r) CDbl(r("Value"))), 0)
+                Dim maxValue As Double = 0
+                For Each r As DataRow In rows
+                    maxValue = Math.Max(maxValue, CDbl(r("Value")))
+                Next
                 Dim baseY As Single = plot.Bottom - textFont.Height * 2 - 4
                 Dim slot As Single = plot.Width / rows.Count
                 g.DrawLine(Pens.Gray, plot.Left, baseY, plot.Right, baseY)

@@ -17,32 +17,63 @@ Friend Class fMain
         Me.Controls.AddRange({lblLogin, lblDatabase, chkFloat})
         Dim pos As Integer = 0
         For Each tableName As String In gApp.TABLES_CUSTOM.Split("|"c)
-            Dim pageTable As String = tableName
-            AddButton("btn" & tableName, tableName.Replace("_", " "), pos, Sub() OpenTablePage(pageTable))
+            AddButton("btn" & tableName, tableName.Replace("_", " "), pos, tableName)
             pos += 1
         Next
         pos = ((pos + 2) \ 3) * 3
-        AddButton("btnPlanner", "Planner", pos, Sub() ShowPlanner())
-        AddButton("btnSetup", "Setup Wizard", pos + 1, Sub() OpenCustomSettings())
-        AddButton("btnPrint", "Print...", pos + 2, Sub() ShowPrintDialog())
-        AddButton("btnPreferences", "Preferences", pos + 3, Sub() gPrefs.ShowPreferences(True))
-        AddButton("btnNewDatabase", "New Database", pos + 4, Sub() OpenOrCreateDatabase(True))
-        AddButton("btnOpenDatabase", "Open Database", pos + 5, Sub() OpenOrCreateDatabase(False))
-        AddButton("btnRecentDatabases", "Recent Databases", pos + 6, Sub() OpenDBFromList())
-        AddButton("btnImportPrevious", "Import From Previous Version", pos + 7, Sub() ImportFromPreviousVersion())
+        AddButton("btnPlanner", "Planner", pos, "")
+        AddButton("btnSetup", "Setup Wizard", pos + 1, "")
+        AddButton("btnPrint", "Print...", pos + 2, "")
+        AddButton("btnPreferences", "Preferences", pos + 3, "")
+        AddButton("btnNewDatabase", "New Database", pos + 4, "")
+        AddButton("btnOpenDatabase", "Open Database", pos + 5, "")
+        AddButton("btnRecentDatabases", "Recent Databases", pos + 6, "")
+        AddButton("btnImportPrevious", "Import From Previous Version", pos + 7, "")
         chkFloat.Location = New Point(12, 62 + ((pos + 9) \ 3) * 40)
         Me.ClientSize = New Size(3 * 200 + 24, chkFloat.Bottom + 12)
-        AddHandler chkFloat.CheckedChanged, Sub()
-                                                gPrefs.UserPrefSave(_sectionKey, "FloatList", If(chkFloat.Checked, "1", "0"), False)
-                                                FloatForm(chkFloat.Checked)
-                                            End Sub
+        AddHandler chkFloat.CheckedChanged, AddressOf chkFloat_CheckedChanged
     End Sub
 
-    Private Sub AddButton(buttonName As String, caption As String, pos As Integer, onClick As Action)
+    ''' <summary>
+    ''' A button of the main window; a table page's button keeps its table in its Tag.
+    ''' </summary>
+    Private Sub AddButton(buttonName As String, caption As String, pos As Integer, pageTable As String)
         Dim btn As New Button With {.Name = buttonName, .Text = caption, .Size = New Size(190, 34), .Location = New Point(12 + (pos Mod 3) * 200, 58 + (pos \ 3) * 40),
-            .BackColor = Color.WhiteSmoke, .FlatStyle = FlatStyle.Flat}
-        AddHandler btn.Click, Sub() onClick()
+            .BackColor = Color.WhiteSmoke, .FlatStyle = FlatStyle.Flat, .Tag = pageTable}
+        AddHandler btn.Click, AddressOf MainButton_Click
         Me.Controls.Add(btn)
+    End Sub
+
+    ''' <summary>
+    ''' Runs what the clicked button stands for, by its name; a table button opens its table's page.
+    ''' </summary>
+    Private Sub MainButton_Click(sender As Object, e As EventArgs)
+        Dim btn As Button = CType(sender, Button)
+        Select Case btn.Name
+            Case "btnPlanner"
+                ShowPlanner()
+            Case "btnSetup"
+                OpenCustomSettings()
+            Case "btnPrint"
+                ShowPrintDialog()
+            Case "btnPreferences"
+                gPrefs.ShowPreferences(True)
+            Case "btnNewDatabase"
+                OpenOrCreateDatabase(True)
+            Case "btnOpenDatabase"
+                OpenOrCreateDatabase(False)
+            Case "btnRecentDatabases"
+                OpenDBFromList()
+            Case "btnImportPrevious"
+                ImportFromPreviousVersion()
+            Case Else
+                OpenTablePage(btn.Tag.ToString)
+        End Select
+    End Sub
+
+    Private Sub chkFloat_CheckedChanged(sender As Object, e As EventArgs)
+        gPrefs.UserPrefSave(_sectionKey, "FloatList", If(chkFloat.Checked, "1", "0"), False)
+        FloatForm(chkFloat.Checked)
     End Sub
 
     Friend Overrides Sub OpenPage()

@@ -38,7 +38,9 @@ Partial Module gBase
     ''' auto-login is on, else the login dialog (three tries). False ends the program.
     ''' </summary>
     Friend Function LoginAtStart() As Boolean
-        _userName = "" : _userIsAdmin = False : _userLoggedIn = False
+        _userName = ""
+        _userIsAdmin = False
+        _userLoggedIn = False
         If Not SecurityEnabled() Then Return True
         If SecurityWindowsLoginEnabled() Then
             Dim users As ArrayList = ReadFieldList(_tblSysSecurity, "User_Name", mData.FILTER_ACTIVE, "", False, False)

@@ -36,14 +36,16 @@ Module gDialogs
                     values.Add(itm.ToString)
                 Next
             End If
-            values.RemoveAll(Function(v) v.Length = 0)
+            For i As Integer = values.Count - 1 To 0 Step -1
+                If values(i).Length = 0 Then values.RemoveAt(i)
+            Next
             If sortList Then values.Sort()
             Using dlg As Form = NewDialog(title, 420, 420)
                 Dim lst As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
                 If fixedWidthFont Then lst.Font = New Font(FontFamily.GenericMonospace, 9.0!)
                 lst.Items.AddRange(values.ToArray)
                 If defaultValue.Length > 0 Then lst.SelectedItem = defaultValue
-                AddHandler lst.DoubleClick, Sub() If lst.SelectedIndex >= 0 Then dlg.DialogResult = DialogResult.OK
+                AddHandler lst.DoubleClick, AddressOf ListBox_DoubleClick
                 dlg.Controls.Add(lst)
                 lst.BringToFront()
                 If dlg.ShowDialog() = DialogResult.OK AndAlso lst.SelectedItem IsNot Nothing Then outVal = lst.SelectedItem.ToString
@@ -53,6 +55,14 @@ Module gDialogs
         End Try
         Return outVal
     End Function
+
+    ''' <summary>
+    ''' A double-click on an item of the list accepts the dialog.
+    ''' </summary>
+    Private Sub ListBox_DoubleClick(ByVal sender As Object, ByVal e As EventArgs)
+        Dim lst As ListBox = CType(sender, ListBox)
+        If lst.SelectedIndex >= 0 Then lst.FindForm().DialogResult = DialogResult.OK
+    End Sub
 
     ''' <summary>
     ''' Lets the user pick one row of a table by the values of one column; returns that value, or
@@ -154,26 +164,57 @@ Module gDialogs
     Friend Sub ShowWorksheet(ByVal dtTbl As DataTable, ByVal title As String, ByVal showModal As Boolean, Optional ByVal fieldLabels As String = "", Optional ByVal sortText As String = "")
         Try
             Dim names As New List(Of String), types As New List(Of String), formats As New List(Of String)
+            Dim labels As New List(Of String)
+            Dim visible As New List(Of String)
+            Dim editable As New List(Of String)
             For Each col As DataColumn In dtTbl.Columns
                 names.Add(col.ColumnName)
                 types.Add(mData.TranslateSystemTypeToCustom(col.DataType.ToString))
                 formats.Add(mData.TranslateSystemTypeToCustom(col.DataType.ToString, True))
+                labels.Add(col.ColumnName.Replace("_", " "))
+                visible.Add("x")
+                editable.Add("")
             Next
-            If fieldLabels.Length = 0 Then fieldLabels = String.Join("|", names.Select(Function(n) n.Replace("_", " ")))
+            If fieldLabels.Length = 0 Then fieldLabels = String.Join("|", labels)
             Dim wks As New Form With {.Text = If(title.Length > 0, title, dtTbl.TableName), .Name = "Worksheet", .Size = New Size(900, 560), .StartPosition = FormStartPosition.CenterScreen, .Font = New Font("Arial", 9.0!)}
             Dim grid As New ctrlEditGrid With {.Dock = DockStyle.Fill}
             wks.Controls.Add(grid)
-            AddHandler grid._RequestControlClosed, Sub() wks.Close()
-            AddHandler grid._RequestTextSearch, Sub(tableName As String)
-                                                    Dim findText As String = InputBox("Show the rows holding this text (leave empty for all rows):", "Search", "").Replace("'", "''").Replace("[", "[[]").Replace("%", "[%]").Replace("*", "[*]")
-                                                    dtTbl.DefaultView.RowFilter = If(findText.Length = 0, "", String.Join(" OR ", dtTbl.Columns.Cast(Of DataColumn).Select(Function(c) "CONVERT([" & c.ColumnName & "], System.String) LIKE '%" & findText & "%'")))
-                                                End Sub
+            Dim wksEvents As New WorksheetEvents(wks, dtTbl)
+            AddHandler grid._RequestControlClosed, AddressOf wksEvents.Grid_RequestControlClosed
+            AddHandler grid._RequestTextSearch, AddressOf wksEvents.Grid_RequestTextSearch
             grid.InitializeControl(dtTbl, dtTbl.TableName, String.Join("|", names), fieldLabels, String.Join("|", types), String.Join("|", formats),
-                                   String.Join("|", names.Select(Function(n) "x")), String.Join("|", names.Select(Function(n) "")), sortText)
+                                   String.Join("|", visible), String.Join("|", editable), sortText)
             If showModal Then wks.ShowDialog() Else wks.Show()
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The grid requests of one worksheet window: its Close button closes the window, and its
+    ''' Search button filters the window's table to the rows holding a text.
+    ''' </summary>
+    Private Class WorksheetEvents
+        Private ReadOnly _wks As Form
+        Private ReadOnly _dtTbl As DataTable
+
+        Friend Sub New(ByVal wks As Form, ByVal dtTbl As DataTable)
+            _wks = wks
+            _dtTbl = dtTbl
+        End Sub
+
+        Friend Sub Grid_RequestControlClosed()
+            _wks.Close()
+        End Sub
+
+        Friend Sub Grid_RequestTextSearch(ByVal tableName As String)
+            Dim findText As String = InputBox("Show the rows holding this text (leave empty for all rows):", "Search", "").Replace("'", "''").Replace("[", "[[]").Replace("%", "[%]").Replace("*", "[*]")
+            Dim conditions As New List(Of String)
+            For Each col As DataColumn In _dtTbl.Columns
+                conditions.Add("CONVERT([" & col.ColumnName & "], System.String) LIKE '%" & findText & "%'")
+            Next
+            _dtTbl.DefaultView.RowFilter = If(findText.Length = 0, "", String.Join(" OR ", conditions))
+        End Sub
+    End Class
 
 End Module
