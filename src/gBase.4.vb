@@ -63,28 +63,33 @@ Partial Module gBase
     ''' copies, label type, first label, font, colour, unique, current record only) of the table.
     ''' </summary>
     Friend Function CreatePrintDocument(tblObj As objTbl, keyID As String, selectedOption As Integer, params() As Object) As cPrintPages
-        If selectedOption = PrintDialogOption.Calendar Then
-            Dim settings() As String = params(2).ToString.Split("#"c)
-            Dim calDoc As New cCalendarDoc(PrintRecords(tblObj, keyID, False), settings(4), settings(5)) With {
-                .Title1 = settings(0), .Title2 = settings(1), .MarginsText = params(0).ToString, .Landscape = CInt(params(1)) = 1, .Footers = settings(6).Split("|"c)}
-            calDoc.TitleFont = gText.ConvertTextToFont(settings(2), calDoc.TitleColor, calDoc.TitleFont)
-            calDoc.GridFont = gText.ConvertTextToFont(settings(3), calDoc.GridColor, calDoc.GridFont)
-            Return calDoc
-        End If
-        Dim lblDoc As New cLabelDoc(params(4).ToString) With {.MarginsText = params(0).ToString, .LabelFont = CType(params(6), Font), .LabelColor = Color.FromArgb(CInt(params(7)))}
-        For i As Integer = 2 To CInt(params(5))
-            lblDoc.LabelTexts.Add("")
-        Next
-        Dim seen As New List(Of String)
-        For Each dRow As DataRow In PrintRecords(tblObj, keyID, CBool(params(9))).Rows
-            Dim labelText As String = FillLabelTemplate(params(2).ToString, dRow, tblObj)
-            If CBool(params(8)) AndAlso seen.Contains(labelText) Then Continue For
-            seen.Add(labelText)
-            For c As Integer = 1 To Math.Max(CInt(params(3)), 1)
-                lblDoc.LabelTexts.Add(labelText)
+        Try
+            If selectedOption = PrintDialogOption.Calendar Then
+                Dim settings() As String = params(2).ToString.Split("#"c)
+                Dim calDoc As New cCalendarDoc(PrintRecords(tblObj, keyID, False), settings(4), settings(5)) With {
+                    .Title1 = settings(0), .Title2 = settings(1), .MarginsText = params(0).ToString, .Landscape = CInt(params(1)) = 1, .Footers = settings(6).Split("|"c)}
+                calDoc.TitleFont = gText.ConvertTextToFont(settings(2), calDoc.TitleColor, calDoc.TitleFont)
+                calDoc.GridFont = gText.ConvertTextToFont(settings(3), calDoc.GridColor, calDoc.GridFont)
+                Return calDoc
+            End If
+            Dim lblDoc As New cLabelDoc(params(4).ToString) With {.MarginsText = params(0).ToString, .LabelFont = CType(params(6), Font), .LabelColor = Color.FromArgb(CInt(params(7)))}
+            For i As Integer = 2 To CInt(params(5))
+                lblDoc.LabelTexts.Add("")
             Next
-        Next
-        Return lblDoc
+            Dim seen As New List(Of String)
+            For Each dRow As DataRow In PrintRecords(tblObj, keyID, CBool(params(9))).Rows
+                Dim labelText As String = FillLabelTemplate(params(2).ToString, dRow, tblObj)
+                If CBool(params(8)) AndAlso seen.Contains(labelText) Then Continue For
+                seen.Add(labelText)
+                For c As Integer = 1 To Math.Max(CInt(params(3)), 1)
+                    lblDoc.LabelTexts.Add(labelText)
+                Next
+            Next
+            Return lblDoc
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+        Return Nothing
     End Function
 
     ''' <summary>
@@ -102,7 +107,11 @@ Partial Module gBase
                 labelText = labelText.Replace("[" & names(i) & "]", value)
             End If
         Next
-        Return String.Join(vbCrLf, labelText.Split({vbCrLf}, StringSplitOptions.None).Where(Function(l) l.Trim.Length > 0))
+        Dim textLines As New List(Of String)
+        For Each textLine As String In labelText.Split({vbCrLf}, StringSplitOptions.None)
+            If textLine.Trim.Length > 0 Then textLines.Add(textLine)
+        Next
+        Return String.Join(vbCrLf, textLines)
     End Function
 
     ''' <summary>
@@ -156,7 +165,10 @@ Partial Module gBase
             doc.Lines.AddRange(FillTemplate(reportRow("Report_Layout").ToString, dRow).Split({vbCrLf, vbLf}, StringSplitOptions.None))
             If isSingle Then doc.Lines.Add("")
         Next
-        If Not isSingle Then doc.Lines.Add("") : doc.Lines.Add(records.Rows.Count.ToString & " records")
+        If Not isSingle Then
+            doc.Lines.Add("")
+            doc.Lines.Add(records.Rows.Count.ToString & " records")
+        End If
         Return doc
     End Function
 
@@ -169,8 +181,12 @@ Partial Module gBase
                           outputFolder As String, showMessage As Boolean, openFiles As Boolean, Optional printerSettings As Printing.PrinterSettings = Nothing)
         Try
             Dim allReports As New List(Of String)
-            If singleReports IsNot Nothing Then allReports.AddRange(singleReports.Cast(Of Object).Select(Function(r) r.ToString))
-            If forms IsNot Nothing Then allReports.AddRange(forms.Cast(Of Object).Select(Function(r) r.ToString))
+            For Each reportList As ArrayList In {singleReports, forms}
+                If reportList Is Nothing Then Continue For
+                For Each reportName As Object In reportList
+                    allReports.Add(reportName.ToString)
+                Next
+            Next
             If addToMailbox AndAlso outputFolder.Length = 0 Then outputFolder = MailboxFolder()
             For Each reportTitle As String In allReports
                 Dim doc As cReportDoc = CreateReportDocument(reportTitle, tableName, keyID)
@@ -202,29 +218,42 @@ Partial Module gBase
     ''' of its first fields per record) for each table without a report yet.
     ''' </summary>
     Friend Sub CreateDefaultReports()
-        Dim wasInit As Boolean = False
-        Dim reportObj As objTbl = ReferenceToTableObject(wasInit, _tblSysReports)
-        reportObj._isBatchEditing = True
-        For Each tableName As String In gApp.TABLES_CUSTOM.Split("|"c)
-            Dim existing As ArrayList = ReadFieldList(_tblSysReports, "Report_Title", "Menu_Table = '" & tableName & "'", "", False, False)
-            If existing Is Nothing OrElse existing.Count > 0 Then Continue For
-            Dim tblObj As objTbl = ReferenceToTableObject(wasInit, tableName)
-            If tblObj Is Nothing Then Continue For
-            Dim names() As String = tblObj._fldNames.Split("|"c)
-            Dim visible() As String = tblObj._fldVisible.Split("|"c)
-            Dim shown As List(Of String) = names.Where(Function(n, i) i < visible.Length AndAlso visible(i) = "x" AndAlso Not ("|" & mData.SystemFields & "|").Contains("|" & n & "|")).ToList
-            Dim singleLayout As String = String.Join(vbCrLf, shown.Select(Function(n) FieldLabel(n, tblObj._fldNames, tblObj._fldLabels) & ": [" & n & "]"))
-            Dim listLayout As String = String.Join("  |  ", {tblObj._navigatorFld}.Concat(shown.Where(Function(n) n <> tblObj._navigatorFld).Take(3)).Select(Function(n) "[" & n & "]"))
-            For Each report As String() In {New String() {tblObj._formTitle & " - Record", "Yes", singleLayout}, New String() {tblObj._formTitle & " - List", "No", listLayout}}
-                Dim dRow As DataRow = reportObj.CreateNewRecord(True, False)
-                dRow("Report_Title") = report(0).Replace("&&", "&")
-                dRow("Menu_Table") = tableName
-                dRow("Is_SingleReport") = report(1)
-                dRow("Report_Layout") = report(2)
-                reportObj.SaveDataRow(dRow, True, False, True)
+        Try
+            Dim wasInit As Boolean = False
+            Dim reportObj As objTbl = ReferenceToTableObject(wasInit, _tblSysReports)
+            reportObj._isBatchEditing = True
+            For Each tableName As String In gApp.TABLES_CUSTOM.Split("|"c)
+                Dim existing As ArrayList = ReadFieldList(_tblSysReports, "Report_Title", "Menu_Table = '" & tableName & "'", "", False, False)
+                If existing Is Nothing OrElse existing.Count > 0 Then Continue For
+                Dim tblObj As objTbl = ReferenceToTableObject(wasInit, tableName)
+                If tblObj Is Nothing Then Continue For
+                Dim names() As String = tblObj._fldNames.Split("|"c)
+                Dim visible() As String = tblObj._fldVisible.Split("|"c)
+                ' The record report lists every visible field that is not a system field; the list
+                ' report shows the navigator field and the first three others of them.
+                Dim singleLines As New List(Of String)
+                Dim listFields As New List(Of String) From {"[" & tblObj._navigatorFld & "]"}
+                For i As Integer = 0 To names.GetUpperBound(0)
+                    If i < visible.Length AndAlso visible(i) = "x" AndAlso Not ("|" & mData.SystemFields & "|").Contains("|" & names(i) & "|") Then
+                        singleLines.Add(FieldLabel(names(i), tblObj._fldNames, tblObj._fldLabels) & ": [" & names(i) & "]")
+                        If listFields.Count < 4 AndAlso names(i) <> tblObj._navigatorFld Then listFields.Add("[" & names(i) & "]")
+                    End If
+                Next
+                Dim singleLayout As String = String.Join(vbCrLf, singleLines)
+                Dim listLayout As String = String.Join("  |  ", listFields)
+                For Each report As String() In {New String() {tblObj._formTitle & " - Record", "Yes", singleLayout}, New String() {tblObj._formTitle & " - List", "No", listLayout}}
+                    Dim dRow As DataRow = reportObj.CreateNewRecord(True, False)
+                    dRow("Report_Title") = report(0).Replace("&&", "&")
+                    dRow("Menu_Table") = tableName
+                    dRow("Is_SingleReport") = report(1)
+                    dRow("Report_Layout") = report(2)
+                    reportObj.SaveDataRow(dRow, True, False, True)
+                Next
             Next
-        Next
-        reportObj._isBatchEditing = False
+            reportObj._isBatchEditing = False
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
@@ -234,9 +263,17 @@ Partial Module gBase
         Try
             Dim doc As New cReportDoc(reportTitle)
             doc.HeaderLines.Add(reportName)
-            doc.Lines.Add(String.Join("  |  ", chartTable.Columns.Cast(Of DataColumn).Select(Function(c) c.Caption)))
+            Dim captions As New List(Of String)
+            For Each col As DataColumn In chartTable.Columns
+                captions.Add(col.Caption)
+            Next
+            doc.Lines.Add(String.Join("  |  ", captions))
             For Each dRow As DataRow In chartTable.Rows
-                doc.Lines.Add(String.Join("  |  ", dRow.ItemArray.Select(Function(v) gText.FormatFieldValue(v, "", ""))))
+                Dim values As New List(Of String)
+                For Each value As Object In dRow.ItemArray
+                    values.Add(gText.FormatFieldValue(value, "", ""))
+                Next
+                doc.Lines.Add(String.Join("  |  ", values))
             Next
             doc.PreviewOrPrint(True, Nothing)
         Catch ex As Exception

@@ -58,8 +58,14 @@ Partial Module gBase
     ''' </summary>
     Friend Sub ApplicationClose()
         Try
-            If My.Application.OpenForms.OfType(Of baseMain).Any Then
-                Dim mainForm As baseMain = My.Application.OpenForms.OfType(Of baseMain).First
+            Dim mainForm As baseMain = Nothing
+            For Each openForm As Form In My.Application.OpenForms
+                If TypeOf openForm Is baseMain Then
+                    mainForm = CType(openForm, baseMain)
+                    Exit For
+                End If
+            Next
+            If mainForm IsNot Nothing Then
                 If mainForm._backupToFolder Then BackupDatabase(gPrefs.UserPrefRead("Backup", "BackupFolder", False))
                 If mainForm._backupToCloud Then BackupDatabase(gPrefs.UserPrefRead("Backup", "BackupCloudFolder", False))
             End If
@@ -117,7 +123,7 @@ Partial Module gBase
             Dim recent As New List(Of String)(RecentConnections)
             recent.Remove(connStr)
             recent.Insert(0, connStr)
-            gPrefs.UserPrefSave("DataSettings", "RecentConnections", String.Join("|", recent.Take(10)), False)
+            gPrefs.UserPrefSave("DataSettings", "RecentConnections", String.Join("|", recent.GetRange(0, Math.Min(10, recent.Count))), False)
             gPrefs.UserPrefSave("DataSettings", "LastConnection", connStr, False)
             Return True
         Catch ex As Exception
@@ -235,9 +241,13 @@ Partial Module gBase
 
 #Region "System settings and drop-down lists"
     Friend Function ReadSystemSetting(settingName As String, showMessage As Boolean, useCache As Boolean) As String
-        If mData.CurrentConnectionString.Length = 0 Then Return ""
-        Dim tbl As DataTable = ReadTableData(_tblSysSettings, False, 1, "System_Settings_ID = '" & settingName.Replace("'", "''") & "' AND IsDeleted = 'No'", "", False, False)
-        If tbl IsNot Nothing AndAlso tbl.Rows.Count > 0 Then Return tbl.Rows(0)("Setting_Value").ToString
+        Try
+            If mData.CurrentConnectionString.Length = 0 Then Return ""
+            Dim tbl As DataTable = ReadTableData(_tblSysSettings, False, 1, "System_Settings_ID = '" & settingName.Replace("'", "''") & "' AND IsDeleted = 'No'", "", False, False)
+            If tbl IsNot Nothing AndAlso tbl.Rows.Count > 0 Then Return tbl.Rows(0)("Setting_Value").ToString
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, showMessage, "")
+        End Try
         Return ""
     End Function
 
@@ -245,15 +255,20 @@ Partial Module gBase
     ''' Saves a setting under its name, replacing its value when it exists.
     ''' </summary>
     Friend Function SaveSystemSetting(settingName As String, settingValue As String, showMessage As Boolean, settingCategory As String, refreshCache As Boolean) As Boolean
-        Dim wasInit As Boolean = False
-        Dim sysObj As objTbl = ReferenceToTableObject(wasInit, _tblSysSettings)
-        Dim dRow As DataRow = sysObj.ReadDataRow("", settingName, "", False)
-        Dim isNew As Boolean = dRow Is Nothing
-        If isNew Then dRow = sysObj.CreateNewRecord(True, False)
-        dRow("System_Settings_ID") = settingName
-        dRow("Setting_Value") = settingValue
-        dRow("IsDeleted") = "No"
-        Return sysObj.SaveDataRow(dRow, isNew, showMessage, True) > 0
+        Try
+            Dim wasInit As Boolean = False
+            Dim sysObj As objTbl = ReferenceToTableObject(wasInit, _tblSysSettings)
+            Dim dRow As DataRow = sysObj.ReadDataRow("", settingName, "", False)
+            Dim isNew As Boolean = dRow Is Nothing
+            If isNew Then dRow = sysObj.CreateNewRecord(True, False)
+            dRow("System_Settings_ID") = settingName
+            dRow("Setting_Value") = settingValue
+            dRow("IsDeleted") = "No"
+            Return sysObj.SaveDataRow(dRow, isNew, showMessage, True) > 0
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, showMessage, "")
+        End Try
+        Return False
     End Function
 
     ''' <summary>
@@ -404,8 +419,8 @@ Partial Module gBase
             Dim tblObj As objTbl = ReferenceToTableObject(wasInit, tableName)
             If tblObj Is Nothing Then Exit Sub
             Dim asWorksheet As Boolean = alwaysShowWorksheet
-            For Each mainForm As baseMain In My.Application.OpenForms.OfType(Of baseMain)
-                asWorksheet = asWorksheet OrElse mainForm.OpenTableAsWorksheet(tableName)
+            For Each openForm As Form In My.Application.OpenForms
+                If TypeOf openForm Is baseMain Then asWorksheet = asWorksheet OrElse CType(openForm, baseMain).OpenTableAsWorksheet(tableName)
             Next
             If keyID.Length > 0 AndAlso Not asWorksheet Then
                 tblObj.AddEditRecord(keyID, False, False, False, "", "", True, True)
@@ -413,15 +428,12 @@ Partial Module gBase
             End If
             If tblObj._fPage Is Nothing OrElse tblObj._fPage.IsDisposed Then
                 Dim page As New Form With {.Name = tableName & "-Page", .Text = tblObj._formTitle.Replace("&&", "&"), .StartPosition = FormStartPosition.Manual,
-                    .Size = New Size(1000, 600), .Font = New Font("Arial", 9.0!)}
+                    .Size = New Size(1000, 600), .Font = New Font("Arial", 9.0!), .Tag = tblObj}
                 If My.Application.OpenForms.Count > 0 Then page.Icon = My.Application.OpenForms(0).Icon
                 tblObj._sheet = New ctrlSheet With {.Dock = DockStyle.Fill}
                 tblObj._sheet.InitializeFromTable(tblObj)
                 page.Controls.Add(tblObj._sheet)
-                AddHandler page.FormClosing, Sub()
-                                                 gForms.LocateMeSave(page, "")
-                                                 tblObj._sheet = Nothing
-                                             End Sub
+                AddHandler page.FormClosing, AddressOf TablePage_FormClosing
                 tblObj._fPage = page
                 gForms.LocateMe(page, False, "", False, True)
                 page.Show()
@@ -432,6 +444,16 @@ Partial Module gBase
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A table's page closing: its place is saved, and its table object (the page's Tag) lets go of
+    ''' the worksheet.
+    ''' </summary>
+    Private Sub TablePage_FormClosing(sender As Object, e As FormClosingEventArgs)
+        Dim page As Form = CType(sender, Form)
+        gForms.LocateMeSave(page, "")
+        CType(page.Tag, objTbl)._sheet = Nothing
     End Sub
 
     ''' <summary>
@@ -505,17 +527,23 @@ Partial Module gBase
 
 #Region "Record reads"
     ''' <summary>
-    ''' The rows of a table the filter selects, in the sort order (all columns).
+    ''' The rows of a table the filter selects, in the sort order (all columns). Every read goes
+    ''' to the database: useCache and refreshCache (False at every caller) are not used.
     ''' </summary>
     Friend Function ReadTableData(tableName As String, showMessage As Boolean, numberOfRows As Integer, filterText As String, sortText As String,
-                                  Optional b6 As Boolean = False, Optional b7 As Boolean = False) As DataTable
-        Dim connStr As String = mData.CurrentConnectionString
-        If connStr.Length = 0 OrElse tableName.Length = 0 Then Return Nothing
-        Dim qry As String = "SELECT * FROM " & tableName
-        If filterText.Length > 0 Then qry &= " WHERE " & filterText
-        If sortText.Length > 0 Then qry &= " ORDER BY " & sortText
-        If numberOfRows > 0 AndAlso mData.IsConnStrSQLIte(connStr) Then qry &= " LIMIT " & numberOfRows.ToString
-        Return gData.ReadDataTable(connStr, qry, "", tableName, "", "", "", filterText, sortText, If(mData.IsConnStrSQLIte(connStr), 0, numberOfRows), showMessage)
+                                  Optional useCache As Boolean = False, Optional refreshCache As Boolean = False) As DataTable
+        Try
+            Dim connStr As String = mData.CurrentConnectionString
+            If connStr.Length = 0 OrElse tableName.Length = 0 Then Return Nothing
+            Dim qry As String = "SELECT * FROM " & tableName
+            If filterText.Length > 0 Then qry &= " WHERE " & filterText
+            If sortText.Length > 0 Then qry &= " ORDER BY " & sortText
+            If numberOfRows > 0 AndAlso mData.IsConnStrSQLIte(connStr) Then qry &= " LIMIT " & numberOfRows.ToString
+            Return gData.ReadDataTable(connStr, qry, "", tableName, "", "", "", filterText, sortText, If(mData.IsConnStrSQLIte(connStr), 0, numberOfRows), showMessage)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, showMessage, "")
+        End Try
+        Return Nothing
     End Function
 
     ''' <summary>
@@ -608,16 +636,26 @@ Partial Module gBase
     End Sub
 
     ''' <summary>
-    ''' The template with each [Field] replaced by the row's value (dates as short dates).
+    ''' The template with each [Field] replaced by the row's value (dates as short dates); a field
+    ''' the row does not have, or an empty one, gives "".
     ''' </summary>
     Friend Function FillTemplate(template As String, dRow As DataRow) As String
-        Return Text.RegularExpressions.Regex.Replace(template, "\[([^\[\]]+)\]",
-            Function(m)
-                Dim fld As String = m.Groups(1).Value
-                If Not dRow.Table.Columns.Contains(fld) OrElse IsDBNull(dRow(fld)) Then Return ""
-                If TypeOf dRow(fld) Is Date Then Return CDate(dRow(fld)).ToShortDateString
-                Return dRow(fld).ToString
-            End Function)
+        Dim filled As New Text.StringBuilder
+        Dim lastEnd As Integer = 0
+        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(template, "\[([^\[\]]+)\]")
+            filled.Append(template, lastEnd, m.Index - lastEnd)
+            Dim fld As String = m.Groups(1).Value
+            If dRow.Table.Columns.Contains(fld) AndAlso Not IsDBNull(dRow(fld)) Then
+                If TypeOf dRow(fld) Is Date Then
+                    filled.Append(CDate(dRow(fld)).ToShortDateString)
+                Else
+                    filled.Append(dRow(fld).ToString)
+                End If
+            End If
+            lastEnd = m.Index + m.Length
+        Next
+        filled.Append(template, lastEnd, template.Length - lastEnd)
+        Return filled.ToString
     End Function
 
     ''' <summary>
