@@ -22,7 +22,12 @@ Friend MustInherit Class cPrintPages
     Private Function PageMargins(pageSize As Size) As Rectangle
         Dim m() As String = MarginsText.Split("|"c)
         Dim right As Integer = 50, left As Integer = 50, top As Integer = 50, bottom As Integer = 50
-        If m.Length = 4 AndAlso m.All(Function(v) IsNumeric(v)) Then right = CInt(m(0)) : left = CInt(m(1)) : top = CInt(m(2)) : bottom = CInt(m(3))
+        If m.Length = 4 AndAlso IsNumeric(m(0)) AndAlso IsNumeric(m(1)) AndAlso IsNumeric(m(2)) AndAlso IsNumeric(m(3)) Then
+            right = CInt(m(0))
+            left = CInt(m(1))
+            top = CInt(m(2))
+            bottom = CInt(m(3))
+        End If
         Return New Rectangle(left, top, pageSize.Width - left - right, pageSize.Height - top - bottom)
     End Function
 
@@ -116,12 +121,18 @@ Friend MustInherit Class cPrintPages
     ''' </summary>
     Friend Shared Function FooterText(footerTag As String, pageNo As Integer) As String
         Select Case footerTag
-            Case "pageno" : Return "Page " & pageNo.ToString
-            Case "shortdate" : Return Date.Today.ToShortDateString
-            Case "shortdatetime" : Return Now.ToString("g")
-            Case "longdate" : Return Date.Today.ToLongDateString
-            Case "longdatetime" : Return Now.ToLongDateString & " " & Now.ToShortTimeString
-            Case Else : Return footerTag
+            Case "pageno"
+                Return "Page " & pageNo.ToString
+            Case "shortdate"
+                Return Date.Today.ToShortDateString
+            Case "shortdatetime"
+                Return Now.ToString("g")
+            Case "longdate"
+                Return Date.Today.ToLongDateString
+            Case "longdatetime"
+                Return Now.ToLongDateString & " " & Now.ToShortTimeString
+            Case Else
+                Return footerTag
         End Select
     End Function
 
@@ -227,8 +238,8 @@ Friend Class cLabelDoc
     Friend ReadOnly LabelTexts As New List(Of String)
     Friend LabelFont As Font = New Font("Arial", 10.0!)
     Friend LabelColor As Color = Color.Black
-    Private ReadOnly _columns As Integer, _rows As Integer
-    Private ReadOnly _labelSize As SizeF, _pitch As SizeF, _origin As PointF
+    Private _columns As Integer, _rows As Integer
+    Private _labelSize As SizeF, _pitch As SizeF, _origin As PointF
 
     ''' <summary>
     ''' The sheet of a label type (letter size, hundredths of an inch): columns, rows, label size,
@@ -236,17 +247,31 @@ Friend Class cLabelDoc
     ''' </summary>
     Friend Sub New(labelType As String)
         Select Case labelType.ToLower
-            Case "price tags" : _columns = 5 : _rows = 10 : _labelSize = New SizeF(150, 100) : _pitch = New SizeF(156, 100) : _origin = New PointF(35, 50)
-            Case "return address (80)" : _columns = 4 : _rows = 20 : _labelSize = New SizeF(175, 50) : _pitch = New SizeF(206, 50) : _origin = New PointF(30, 50)
-            Case "return address (60)" : _columns = 4 : _rows = 15 : _labelSize = New SizeF(175, 66) : _pitch = New SizeF(206, 66) : _origin = New PointF(30, 55)
-            Case "shipping (10)" : _columns = 2 : _rows = 5 : _labelSize = New SizeF(400, 200) : _pitch = New SizeF(419, 200) : _origin = New PointF(16, 50)
-            Case "shipping (6)" : _columns = 2 : _rows = 3 : _labelSize = New SizeF(400, 333) : _pitch = New SizeF(419, 333) : _origin = New PointF(16, 50)
-            Case Else : _columns = 3 : _rows = 10 : _labelSize = New SizeF(262, 100) : _pitch = New SizeF(275, 100) : _origin = New PointF(19, 50)
+            Case "price tags"
+                SetSheet(5, 10, New SizeF(150, 100), New SizeF(156, 100), New PointF(35, 50))
+            Case "return address (80)"
+                SetSheet(4, 20, New SizeF(175, 50), New SizeF(206, 50), New PointF(30, 50))
+            Case "return address (60)"
+                SetSheet(4, 15, New SizeF(175, 66), New SizeF(206, 66), New PointF(30, 55))
+            Case "shipping (10)"
+                SetSheet(2, 5, New SizeF(400, 200), New SizeF(419, 200), New PointF(16, 50))
+            Case "shipping (6)"
+                SetSheet(2, 3, New SizeF(400, 333), New SizeF(419, 333), New PointF(16, 50))
+            Case Else
+                SetSheet(3, 10, New SizeF(262, 100), New SizeF(275, 100), New PointF(19, 50))
         End Select
         DocumentName = "Labels"
     End Sub
 
-    Friend ReadOnly Property LabelsPerSheet As Integer
+    Private Sub SetSheet(columns As Integer, rows As Integer, labelSize As SizeF, pitch As SizeF, origin As PointF)
+        _columns = columns
+        _rows = rows
+        _labelSize = labelSize
+        _pitch = pitch
+        _origin = origin
+    End Sub
+
+    Private ReadOnly Property LabelsPerSheet As Integer
         Get
             Return _columns * _rows
         End Get
@@ -305,12 +330,6 @@ Friend Class cCalendarDoc
         _months.Sort()
         If _months.Count = 0 Then _months.Add(New Date(Date.Today.Year, Date.Today.Month, 1))
     End Sub
-
-    Friend ReadOnly Property Months As List(Of Date)
-        Get
-            Return _months
-        End Get
-    End Property
 
     Friend Function EntriesOn(day As Date) As List(Of String)
         If _entries.ContainsKey(day.Date) Then Return _entries(day.Date)

@@ -45,7 +45,6 @@ Public Class PrintTests
         Assert.Equal({"", ""}, labels.LabelTexts.Take(2))
         Assert.Equal({"Payroll 2027" & vbCrLf & "Starts " & #1/10/2027#.ToShortDateString & vbCrLf & "Ends " & #2/10/2027#.ToShortDateString,
                       "Treasury 2027" & vbCrLf & "Starts " & #3/1/2027#.ToShortDateString & vbCrLf & "Ends " & #4/1/2027#.ToShortDateString}, labels.LabelTexts.Skip(2).OrderBy(Function(l) l))
-        Assert.Equal(10, labels.LabelsPerSheet)
         Assert.True(labels.LabelBounds(3).Top > labels.LabelBounds(1).Top)
         ' Printed, each label of the second row (left and right) holds its three lines.
         Dim page As Bitmap = PrintedPages(Sub() labels.PreviewOrPrint(False, Nothing)).Single
@@ -73,7 +72,6 @@ Public Class PrintTests
         Dim calendar As cCalendarDoc = CType(gBase.CreatePrintDocument(audits, "", PrintDialogOption.Calendar, params), cCalendarDoc)
         Assert.Equal({"Payroll 2027"}, calendar.EntriesOn(#1/10/2027#))
         Assert.Equal({"Treasury 2027"}, calendar.EntriesOn(#3/1/2027#))
-        Assert.Equal({#1/1/2027#, #3/1/2027#}, calendar.Months)
         Assert.Equal(2, calendar.RenderPages().Count)
     End Sub
 
