@@ -15,6 +15,7 @@ Friend Class ctrlFlds
     Private ReadOnly _labels As New Dictionary(Of String, Label)
     Private ReadOnly _ctrlTypes As New Dictionary(Of String, String)
     Private ReadOnly _fldFormats As New Dictionary(Of String, String)
+    Private ReadOnly _fldTypes As New Dictionary(Of String, String)
     Private ReadOnly _lastValues As New Dictionary(Of String, String)
     Private ReadOnly _tableLists As New Dictionary(Of String, String())
     Private ReadOnly _listKeys As New Dictionary(Of String, List(Of String))
@@ -35,7 +36,13 @@ Friend Class ctrlFlds
         _viewOnly = viewOnly
         Me.SuspendLayout()
         Me.Controls.Clear()
-        _ctrls.Clear() : _labels.Clear() : _ctrlTypes.Clear() : _fldFormats.Clear() : _tableLists.Clear() : _listKeys.Clear()
+        _ctrls.Clear()
+        _labels.Clear()
+        _ctrlTypes.Clear()
+        _fldFormats.Clear()
+        _fldTypes.Clear()
+        _tableLists.Clear()
+        _listKeys.Clear()
         Dim names() As String = tblObj._fldNames.Split("|"c)
         Dim labels() As String = mData.DesignParts(tblObj._fldLabels, names.Length)
         Dim types() As String = mData.DesignParts(tblObj._fldTypes, names.Length)
@@ -55,7 +62,8 @@ Friend Class ctrlFlds
         Do While i < names.Length
             If names(i) = tblObj._column2Field AndAlso tblObj._column2Field.Length > 0 Then column = 2
             If names(i) = tblObj._restartColumn1Field AndAlso tblObj._restartColumn1Field.Length > 0 AndAlso Not restarted Then
-                column = 1 : restarted = True
+                column = 1
+                restarted = True
                 y1 = Math.Max(y1, y2)
             End If
             Dim groupCount As Integer = 1
@@ -70,7 +78,10 @@ Friend Class ctrlFlds
             If sections(i).Length > 0 AndAlso members.Count > 0 Then
                 For Each caption As String In sections(i).Split("#"c)
                     Dim style As String = ""
-                    If caption.Contains("-@") Then style = caption.Substring(caption.LastIndexOf("-@") + 2) : caption = caption.Substring(0, caption.LastIndexOf("-@"))
+                    If caption.Contains("-@") Then
+                        style = caption.Substring(caption.LastIndexOf("-@") + 2)
+                        caption = caption.Substring(0, caption.LastIndexOf("-@"))
+                    End If
                     Dim lblSection As New Label With {.Text = caption, .Location = New Point(x, y + 4), .AutoSize = False, .Size = New Size(w, 18),
                         .Font = New Font(Me.Font, If(style.StartsWith("b"), FontStyle.Bold, FontStyle.Italic)), .ForeColor = If(style = "byg", Color.DarkOliveGreen, Color.DimGray)}
                     Me.Controls.Add(lblSection)
@@ -109,49 +120,49 @@ Friend Class ctrlFlds
         Dim sideButtons As New List(Of Button)
         Dim isReadOnly As Boolean = _viewOnly OrElse greyed OrElse controlType = "txt-ro"
         _fldFormats(fieldName) = If(fieldType.ToUpper = mData.FLDTYPE_DATE AndAlso fieldFormat.Length = 0, "d", fieldFormat)
+        _fldTypes(fieldName) = fieldType
         If controlType.StartsWith("txt") Then
-            Dim lines As Integer = controlType.Count(Function(c) c = "m"c)
+            Dim lines As Integer = 0
+            For Each c As Char In controlType
+                If c = "m"c Then lines += 1
+            Next
             Dim txt As New TextBox With {.ReadOnly = isReadOnly, .Multiline = lines > 0, .WordWrap = True}
             If lines > 0 Then
                 txt.ScrollBars = ScrollBars.Vertical
                 height = 8 + 16 * Math.Max(lines, 2)
             End If
-            AddHandler txt.Enter, Sub() _lastValues(fieldName) = txt.Text
-            AddHandler txt.Validated, Sub() ValueChangedByUser(fieldName, txt.Text, mCtrlAction.gridSelect)
-            AddHandler txt.DoubleClick, Sub() TextDoubleClick(fieldName, txt, fieldType)
+            AddHandler txt.Enter, AddressOf FieldControl_Enter
+            AddHandler txt.Validated, AddressOf FieldControl_Validated
+            AddHandler txt.DoubleClick, AddressOf TextBox_DoubleClick
             ctrl = txt
         ElseIf controlType = "chktxt" Then
             Dim chk As New CheckBox With {.Enabled = Not isReadOnly, .Text = checkCaption, .BackColor = Color.Transparent}
-            AddHandler chk.CheckedChanged, Sub() If Not _loading Then RaiseAction(fieldName, "", If(chk.Checked, "Yes", "No"), mCtrlAction.gridButton)
+            AddHandler chk.CheckedChanged, AddressOf CheckBox_CheckedChanged
             ctrl = chk
         ElseIf controlType.StartsWith("cbo") Then
             Dim cbo As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDown, .Enabled = Not isReadOnly, .AutoCompleteMode = AutoCompleteMode.SuggestAppend,
                 .AutoCompleteSource = AutoCompleteSource.ListItems, .IntegralHeight = False, .MaxDropDownItems = 20}
-            AddHandler cbo.Enter, Sub() _lastValues(fieldName) = cbo.Text
-            AddHandler cbo.SelectionChangeCommitted, Sub()
-                                                         Dim chosen As String = If(cbo.SelectedItem Is Nothing, cbo.Text, cbo.SelectedItem.ToString)
-                                                         _lastValues(fieldName) = chosen
-                                                         RaiseAction(fieldName, "", chosen, mCtrlAction.gridButton)
-                                                     End Sub
-            AddHandler cbo.Validated, Sub() ValueChangedByUser(fieldName, cbo.Text, mCtrlAction.gridButton)
-            If controlType.StartsWith("cbo-refresh") Then AddHandler cbo.DropDown, Sub() RaiseAction(fieldName, "", cbo.Text, mCtrlAction.comboList)
+            AddHandler cbo.Enter, AddressOf FieldControl_Enter
+            AddHandler cbo.SelectionChangeCommitted, AddressOf ComboBox_SelectionChangeCommitted
+            AddHandler cbo.Validated, AddressOf FieldControl_Validated
+            If controlType.StartsWith("cbo-refresh") Then AddHandler cbo.DropDown, AddressOf ComboBox_DropDown
             If controlType = "cbo-as-btn" AndAlso Not isReadOnly Then
-                Dim btnYellow As New Button With {.Text = "...", .BackColor = Color.Yellow, .Width = 26, .Height = 22, .Name = "btn" & fieldName}
-                AddHandler btnYellow.Click, Sub() RaiseAction(fieldName, "", cbo.Text, mCtrlAction.beforeListOpen)
+                Dim btnYellow As New Button With {.Text = "...", .BackColor = Color.Yellow, .Width = 26, .Height = 22, .Name = "btn" & fieldName, .Tag = fieldName}
+                AddHandler btnYellow.Click, AddressOf ComboButton_Click
                 sideButtons.Add(btnYellow)
             ElseIf controlType = "cbo-refresh" AndAlso Not isReadOnly Then
-                Dim btnLinked As New Button With {.Text = "+", .Width = 26, .Height = 22, .Name = "btnEdit" & fieldName}
-                AddHandler btnLinked.Click, Sub() RaiseAction(fieldName, "", cbo.Text, mCtrlAction.beforeUpdate)
+                Dim btnLinked As New Button With {.Text = "+", .Width = 26, .Height = 22, .Name = "btnEdit" & fieldName, .Tag = fieldName}
+                AddHandler btnLinked.Click, AddressOf ComboButton_Click
                 sideButtons.Add(btnLinked)
             End If
             ctrl = cbo
         ElseIf controlType = "lst-table" Then
             Dim lst As New ListBox With {.IntegralHeight = False}
             height = 90
-            AddHandler lst.DoubleClick, Sub() OpenTableListRecord(fieldName, lst, False)
+            AddHandler lst.DoubleClick, AddressOf TableList_DoubleClick
             If Not isReadOnly Then
-                Dim btnAdd As New Button With {.Text = "Add", .Width = 44, .Height = 22}
-                AddHandler btnAdd.Click, Sub() OpenTableListRecord(fieldName, lst, True)
+                Dim btnAdd As New Button With {.Text = "Add", .Width = 44, .Height = 22, .Tag = fieldName}
+                AddHandler btnAdd.Click, AddressOf TableListAdd_Click
                 sideButtons.Add(btnAdd)
             End If
             ctrl = lst
@@ -165,6 +176,8 @@ Friend Class ctrlFlds
             height = 6 + 16 * 5
         ElseIf controlType = "att" Then
             Dim att As New ctrlAttach With {.ReadOnlyList = isReadOnly}
+            ' Kept as a lambda: _AttachmentsChanged passes no sender, so only the lambda knows
+            ' which field's attachments changed.
             AddHandler att._AttachmentsChanged, Sub() If Not _loading Then RaiseAction(fieldName, "", att.AttachmentCount.ToString, mCtrlAction.addNewAttachment)
             ctrl = att
             height = 96
@@ -176,31 +189,36 @@ Friend Class ctrlFlds
         If buttonText.Length > 0 AndAlso Not _viewOnly Then
             Dim items() As String = buttonText.Split(";"c)
             If items(0) = "Menu" Then
-                Dim btnMenu As New Button With {.Text = "Menu ▼", .Width = 64, .Height = 22}
                 Dim mnu As New ContextMenuStrip
-                For Each itm As String In items.Skip(1)
-                    Dim caption As String = itm
-                    AddHandler mnu.Items.Add(caption).Click, Sub() RaiseAction(fieldName, caption, GetFieldValue(fieldName), mCtrlAction.beforeListOpen)
+                Dim btnMenu As New Button With {.Text = "Menu ▼", .Width = 64, .Height = 22, .Tag = mnu}
+                For m As Integer = 1 To items.GetUpperBound(0)
+                    Dim mnuItem As ToolStripItem = mnu.Items.Add(items(m))
+                    mnuItem.Tag = fieldName
+                    AddHandler mnuItem.Click, AddressOf FieldButton_Click
                 Next
-                AddHandler btnMenu.Click, Sub() mnu.Show(btnMenu, New Point(0, btnMenu.Height))
+                AddHandler btnMenu.Click, AddressOf MenuButton_Click
                 sideButtons.Add(btnMenu)
             Else
                 For Each itm As String In items
-                    Dim caption As String = itm
-                    Dim btnField As New Button With {.Text = caption, .AutoSize = True, .Height = 22}
-                    AddHandler btnField.Click, Sub() RaiseAction(fieldName, caption, GetFieldValue(fieldName), mCtrlAction.beforeListOpen)
+                    Dim btnField As New Button With {.Text = itm, .AutoSize = True, .Height = 22, .Tag = fieldName}
+                    AddHandler btnField.Click, AddressOf FieldButton_Click
                     sideButtons.Add(btnField)
                 Next
             End If
         End If
         If TypeOf ctrl Is TextBox Then
             Dim mnuText As New ContextMenuStrip
-            AddHandler mnuText.Items.Add("Choose Color...").Click, Sub() RaiseAction(fieldName, "", GetFieldValue(fieldName), mCtrlAction.colorList)
+            Dim mnuColor As ToolStripItem = mnuText.Items.Add("Choose Color...")
+            mnuColor.Tag = fieldName
+            AddHandler mnuColor.Click, AddressOf ChooseColor_Click
             ctrl.ContextMenuStrip = mnuText
         End If
         Dim buttonsWidth As Integer = 0
         For Each btn As Button In sideButtons
-            If btn.AutoSize Then btn.Width = TextRenderer.MeasureText(btn.Text, Me.Font).Width + 16 : btn.AutoSize = False
+            If btn.AutoSize Then
+                btn.Width = TextRenderer.MeasureText(btn.Text, Me.Font).Width + 16
+                btn.AutoSize = False
+            End If
             buttonsWidth += btn.Width + 2
         Next
         Dim ctrlWidth As Integer = Math.Max(slotWidth - buttonsWidth, 40)
@@ -213,7 +231,10 @@ Friend Class ctrlFlds
         Me.Controls.Add(ctrl)
         _ctrls(fieldName) = ctrl
         Dim bx As Integer = x + ctrlWidth + 2, by As Integer = y
-        If ctrlWidth = slotWidth Then bx = x : by = y + height + 2
+        If ctrlWidth = slotWidth Then
+            bx = x
+            by = y + height + 2
+        End If
         For Each btn As Button In sideButtons
             btn.Location = New Point(bx, by)
             Me.Controls.Add(btn)
@@ -244,67 +265,174 @@ Friend Class ctrlFlds
     End Sub
 
     ''' <summary>
+    ''' The field's control (named after its field) remembers the value it had on entry.
+    ''' </summary>
+    Private Sub FieldControl_Enter(sender As Object, e As EventArgs)
+        Dim ctrl As Control = CType(sender, Control)
+        _lastValues(ctrl.Name) = ctrl.Text
+    End Sub
+
+    ''' <summary>
+    ''' The field's control passes on a changed value when left: a text box's as gridSelect, a
+    ''' combo's as gridButton.
+    ''' </summary>
+    Private Sub FieldControl_Validated(sender As Object, e As EventArgs)
+        Dim ctrl As Control = CType(sender, Control)
+        Dim ctrlAction As Integer = mCtrlAction.gridButton
+        If TypeOf ctrl Is TextBox Then ctrlAction = mCtrlAction.gridSelect
+        ValueChangedByUser(ctrl.Name, ctrl.Text, ctrlAction)
+    End Sub
+
+    Private Sub TextBox_DoubleClick(sender As Object, e As EventArgs)
+        Dim txt As TextBox = CType(sender, TextBox)
+        TextDoubleClick(txt.Name, txt, _fldTypes(txt.Name))
+    End Sub
+
+    Private Sub CheckBox_CheckedChanged(sender As Object, e As EventArgs)
+        Dim chk As CheckBox = CType(sender, CheckBox)
+        If Not _loading Then RaiseAction(chk.Name, "", If(chk.Checked, "Yes", "No"), mCtrlAction.gridButton)
+    End Sub
+
+    Private Sub ComboBox_SelectionChangeCommitted(sender As Object, e As EventArgs)
+        Dim cbo As ComboBox = CType(sender, ComboBox)
+        Dim chosen As String = If(cbo.SelectedItem Is Nothing, cbo.Text, cbo.SelectedItem.ToString)
+        _lastValues(cbo.Name) = chosen
+        RaiseAction(cbo.Name, "", chosen, mCtrlAction.gridButton)
+    End Sub
+
+    Private Sub ComboBox_DropDown(sender As Object, e As EventArgs)
+        Dim cbo As ComboBox = CType(sender, ComboBox)
+        RaiseAction(cbo.Name, "", cbo.Text, mCtrlAction.comboList)
+    End Sub
+
+    ''' <summary>
+    ''' The button beside a combo (its Tag the field): the yellow "..." opens the field's list,
+    ''' the "+" edits the linked record.
+    ''' </summary>
+    Private Sub ComboButton_Click(sender As Object, e As EventArgs)
+        Dim btn As Button = CType(sender, Button)
+        Dim fieldName As String = btn.Tag.ToString
+        Dim ctrlAction As Integer = mCtrlAction.beforeListOpen
+        If btn.Text = "+" Then ctrlAction = mCtrlAction.beforeUpdate
+        RaiseAction(fieldName, "", FindMyControl(fieldName).Text, ctrlAction)
+    End Sub
+
+    ''' <summary>
+    ''' A field button or an item of a field's menu (its Tag the field, its Text the button text).
+    ''' </summary>
+    Private Sub FieldButton_Click(sender As Object, e As EventArgs)
+        Dim fieldName As String
+        Dim buttonText As String
+        If TypeOf sender Is ToolStripItem Then
+            fieldName = CType(sender, ToolStripItem).Tag.ToString
+            buttonText = CType(sender, ToolStripItem).Text
+        Else
+            fieldName = CType(sender, Button).Tag.ToString
+            buttonText = CType(sender, Button).Text
+        End If
+        RaiseAction(fieldName, buttonText, GetFieldValue(fieldName), mCtrlAction.beforeListOpen)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the field's menu (the button's Tag) below its "Menu" button.
+    ''' </summary>
+    Private Sub MenuButton_Click(sender As Object, e As EventArgs)
+        Dim btnMenu As Button = CType(sender, Button)
+        CType(btnMenu.Tag, ContextMenuStrip).Show(btnMenu, New Point(0, btnMenu.Height))
+    End Sub
+
+    Private Sub ChooseColor_Click(sender As Object, e As EventArgs)
+        Dim fieldName As String = CType(sender, ToolStripItem).Tag.ToString
+        RaiseAction(fieldName, "", GetFieldValue(fieldName), mCtrlAction.colorList)
+    End Sub
+
+    Private Sub TableList_DoubleClick(sender As Object, e As EventArgs)
+        Dim lst As ListBox = CType(sender, ListBox)
+        OpenTableListRecord(lst.Name, lst, False)
+    End Sub
+
+    ''' <summary>
+    ''' The "Add" button of a child-table list (its Tag the field).
+    ''' </summary>
+    Private Sub TableListAdd_Click(sender As Object, e As EventArgs)
+        Dim fieldName As String = CType(sender, Button).Tag.ToString
+        OpenTableListRecord(fieldName, CType(FindMyControl(fieldName), ListBox), True)
+    End Sub
+
+    ''' <summary>
     ''' A date field opens the calendar, a multi-line field a larger edit window; the table
     ''' object then hears of the double click.
     ''' </summary>
     Private Sub TextDoubleClick(fieldName As String, txt As TextBox, fieldType As String)
-        If Not txt.ReadOnly Then
-            If fieldType.ToUpper = mData.FLDTYPE_DATE Then
-                Dim newDate As String = gDialogs.ShowCalendar(txt.Text, "")
-                If newDate.Length > 0 Then
-                    txt.Text = newDate
-                    ValueChangedByUser(fieldName, txt.Text, mCtrlAction.gridSelect)
+        Try
+            If Not txt.ReadOnly Then
+                If fieldType.ToUpper = mData.FLDTYPE_DATE Then
+                    Dim newDate As String = gDialogs.ShowCalendar(txt.Text, "")
+                    If newDate.Length > 0 Then
+                        txt.Text = newDate
+                        ValueChangedByUser(fieldName, txt.Text, mCtrlAction.gridSelect)
+                    End If
+                ElseIf txt.Multiline Then
+                    Using dlg As New Form With {.Text = If(_labels.ContainsKey(fieldName), _labels(fieldName).Text, fieldName), .Size = New Size(640, 480), .StartPosition = FormStartPosition.CenterParent, .ShowInTaskbar = False}
+                        Dim bigText As New TextBox With {.Multiline = True, .ScrollBars = ScrollBars.Vertical, .Dock = DockStyle.Fill, .Text = txt.Text, .AcceptsReturn = True}
+                        Dim btnOK As New Button With {.Text = "OK", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
+                        dlg.Controls.AddRange({bigText, btnOK})
+                        If dlg.ShowDialog(Me) = DialogResult.OK Then txt.Text = bigText.Text
+                    End Using
                 End If
-            ElseIf txt.Multiline Then
-                Using dlg As New Form With {.Text = If(_labels.ContainsKey(fieldName), _labels(fieldName).Text, fieldName), .Size = New Size(640, 480), .StartPosition = FormStartPosition.CenterParent, .ShowInTaskbar = False}
-                    Dim bigText As New TextBox With {.Multiline = True, .ScrollBars = ScrollBars.Vertical, .Dock = DockStyle.Fill, .Text = txt.Text, .AcceptsReturn = True}
-                    Dim btnOK As New Button With {.Text = "OK", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
-                    dlg.Controls.AddRange({bigText, btnOK})
-                    If dlg.ShowDialog(Me) = DialogResult.OK Then txt.Text = bigText.Text
-                End Using
             End If
-        End If
-        RaiseAction(fieldName, "", txt.Text, mCtrlAction.blobButton)
+            RaiseAction(fieldName, "", txt.Text, mCtrlAction.blobButton)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
     ''' Fills a child-table list with the records of the table the owner names for this field.
     ''' </summary>
     Friend Sub LoadTableListControl(fieldName As String)
-        Dim lst As ListBox = TryCast(FindMyControl(fieldName), ListBox)
-        If lst Is Nothing OrElse _tblObj Is Nothing Then Exit Sub
-        Dim childTable As String = "", parentKey As String = "", parentName As String = ""
-        _tblObj.LoadTableList(childTable, parentKey, parentName, fieldName)
-        _tableLists(fieldName) = {childTable, parentKey, parentName}
-        lst.Items.Clear()
-        _listKeys(fieldName) = New List(Of String)
-        If childTable.Length = 0 OrElse parentKey.Length = 0 Then Exit Sub
-        Dim wasInit As Boolean = False
-        Dim childObj As objTbl = gBase.ReferenceToTableObject(wasInit, childTable)
-        If childObj Is Nothing Then Exit Sub
-        Dim rows As DataTable = gBase.ReadTableData(childTable, False, 0, childObj._parentKeyFld & " = '" & parentKey.Replace("'", "''") & "' AND IsDeleted = 'No'", childObj._defSort, False, False)
-        If rows Is Nothing Then Exit Sub
-        For Each dRow As DataRow In rows.Rows
-            lst.Items.Add(dRow(childObj._navigatorFld).ToString)
-            _listKeys(fieldName).Add(dRow(childObj._keyFld).ToString)
-        Next
+        Try
+            Dim lst As ListBox = TryCast(FindMyControl(fieldName), ListBox)
+            If lst Is Nothing OrElse _tblObj Is Nothing Then Exit Sub
+            Dim childTable As String = "", parentKey As String = "", parentName As String = ""
+            _tblObj.LoadTableList(childTable, parentKey, parentName, fieldName)
+            _tableLists(fieldName) = {childTable, parentKey, parentName}
+            lst.Items.Clear()
+            _listKeys(fieldName) = New List(Of String)
+            If childTable.Length = 0 OrElse parentKey.Length = 0 Then Exit Sub
+            Dim wasInit As Boolean = False
+            Dim childObj As objTbl = gBase.ReferenceToTableObject(wasInit, childTable)
+            If childObj Is Nothing Then Exit Sub
+            Dim rows As DataTable = gBase.ReadTableData(childTable, False, 0, childObj._parentKeyFld & " = '" & parentKey.Replace("'", "''") & "' AND IsDeleted = 'No'", childObj._defSort, False, False)
+            If rows Is Nothing Then Exit Sub
+            For Each dRow As DataRow In rows.Rows
+                lst.Items.Add(dRow(childObj._navigatorFld).ToString)
+                _listKeys(fieldName).Add(dRow(childObj._keyFld).ToString)
+            Next
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     Private Sub OpenTableListRecord(fieldName As String, lst As ListBox, isNew As Boolean)
-        If Not _tableLists.ContainsKey(fieldName) Then LoadTableListControl(fieldName)
-        Dim listInfo() As String = _tableLists(fieldName)
-        If listInfo(0).Length = 0 Then Exit Sub
-        If isNew AndAlso listInfo(1).Length = 0 Then
-            MessageBox.Show("Please save this record first.", "Not Saved", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Exit Sub
-        End If
-        Dim keyID As String = ""
-        If Not isNew Then
-            If lst.SelectedIndex < 0 Then Exit Sub
-            keyID = _listKeys(fieldName)(lst.SelectedIndex)
-        End If
-        gBase.AddEditRecord(keyID, isNew, False, False, listInfo(0), listInfo(1), listInfo(2))
-        LoadTableListControl(fieldName)
+        Try
+            If Not _tableLists.ContainsKey(fieldName) Then LoadTableListControl(fieldName)
+            Dim listInfo() As String = _tableLists(fieldName)
+            If listInfo(0).Length = 0 Then Exit Sub
+            If isNew AndAlso listInfo(1).Length = 0 Then
+                MessageBox.Show("Please save this record first.", "Not Saved", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            Dim keyID As String = ""
+            If Not isNew Then
+                If lst.SelectedIndex < 0 Then Exit Sub
+                keyID = _listKeys(fieldName)(lst.SelectedIndex)
+            End If
+            gBase.AddEditRecord(keyID, isNew, False, False, listInfo(0), listInfo(1), listInfo(2))
+            LoadTableListControl(fieldName)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 #End Region
 
@@ -316,7 +444,7 @@ Friend Class ctrlFlds
         _curRow = dRow
         _loading = True
         Try
-            For Each fieldName As String In _ctrls.Keys.ToList
+            For Each fieldName As String In New List(Of String)(_ctrls.Keys)
                 If Not dRow.Table.Columns.Contains(fieldName) Then Continue For
                 Dim ctrlType As String = _ctrlTypes(fieldName)
                 If ctrlType = "lst-table" Then
@@ -365,11 +493,22 @@ Friend Class ctrlFlds
             Return ""
         End If
         If TypeOf ctrl Is CheckBox Then Return If(CType(ctrl, CheckBox).Checked, "Yes", "No")
-        If TypeOf ctrl Is CheckedListBox Then Return String.Join(vbCrLf, CType(ctrl, CheckedListBox).CheckedItems.Cast(Of Object).Select(Function(o) o.ToString))
+        If TypeOf ctrl Is CheckedListBox Then Return String.Join(vbCrLf, ItemTexts(CType(ctrl, CheckedListBox).CheckedItems))
         If TypeOf ctrl Is ctrlAttach Then Return CType(ctrl, ctrlAttach).AttachmentCount.ToString
         If _ctrlTypes(fieldName) = "lst-table" Then Return CType(ctrl, ListBox).Items.Count.ToString
-        If TypeOf ctrl Is ListBox Then Return String.Join("; ", CType(ctrl, ListBox).Items.Cast(Of Object).Select(Function(o) o.ToString))
+        If TypeOf ctrl Is ListBox Then Return String.Join("; ", ItemTexts(CType(ctrl, ListBox).Items))
         Return ctrl.Text
+    End Function
+
+    ''' <summary>
+    ''' The text of each item of a list's items (or checked items).
+    ''' </summary>
+    Private Function ItemTexts(items As IEnumerable) As List(Of String)
+        Dim texts As New List(Of String)
+        For Each itm As Object In items
+            texts.Add(itm.ToString)
+        Next
+        Return texts
     End Function
 
     ''' <summary>

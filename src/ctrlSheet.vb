@@ -150,29 +150,23 @@ Friend Class ctrlSheet
         If newItems.Length > 0 Then
             For Each opt As String In newItems.Split("|"c)
                 Dim caption As String = If(opt.StartsWith("X-"), opt.Substring(2), opt)
-                AddHandler ToolStrip1.Items.Add(caption).Click, Sub() RunOption("", caption, 750)
+                AddHandler ToolStrip1.Items.Add(caption).Click, AddressOf NewItemOption_Click
             Next
         Else
-            AddHandler ToolStrip1.Items.Add("Add").Click, Sub() AddRecord()
+            AddHandler ToolStrip1.Items.Add("Add").Click, AddressOf ToolbarButton_Click
         End If
-        AddHandler ToolStrip1.Items.Add("Edit").Click, Sub() EditSelectedRow()
-        AddHandler ToolStrip1.Items.Add("Copy").Click, Sub() CopySelectedRows()
-        AddHandler ToolStrip1.Items.Add("Delete").Click, Sub() DeleteSelectedRows("Yes")
-        AddHandler ToolStrip1.Items.Add("Undelete").Click, Sub() DeleteSelectedRows("No")
+        AddHandler ToolStrip1.Items.Add("Edit").Click, AddressOf ToolbarButton_Click
+        AddHandler ToolStrip1.Items.Add("Copy").Click, AddressOf ToolbarButton_Click
+        AddHandler ToolStrip1.Items.Add("Delete").Click, AddressOf ToolbarButton_Click
+        AddHandler ToolStrip1.Items.Add("Undelete").Click, AddressOf ToolbarButton_Click
         AddHandler ToolStrip1.Items.Add("Purge").Click, AddressOf PurgeSelectedRows
         ToolStrip1.Items.Add(btnShowDeleted)
-        AddHandler btnShowDeleted.Click, Sub() LoadData(False)
+        AddHandler btnShowDeleted.Click, AddressOf btnShowDeleted_Click
         ToolStrip1.Items.Add(New ToolStripSeparator)
         ToolStrip1.Items.Add(New ToolStripLabel("Filter:"))
         ToolStrip1.Items.Add(cboFilterField)
         ToolStrip1.Items.Add(cboFilterValue)
-        AddHandler ToolStrip1.Items.Add("Clear").Click, Sub()
-                                                            cboFilterValue.Text = ""
-                                                            _userFilter = ""
-                                                            _parentFilter = ""
-                                                            _parentKeyID = ""
-                                                            LoadData(False)
-                                                        End Sub
+        AddHandler ToolStrip1.Items.Add("Clear").Click, AddressOf ToolbarButton_Click
         cboFilterField.Items.Clear()
         For Each fld As String In _tblObj._filterFields.Split("|"c)
             If fld.Length > 0 Then cboFilterField.Items.Add(fld)
@@ -184,23 +178,96 @@ Friend Class ctrlSheet
             If caption.Length = 0 Then Continue For
             Dim btnOption As ToolStripItem = ToolStrip1.Items.Add(caption)
             btnOption.BackColor = Color.LightYellow
-            AddHandler btnOption.Click, Sub() RunOption("", caption, mCtrlAction.beforeListOpen)
+            AddHandler btnOption.Click, AddressOf SheetOption_Click
         Next
         ToolStrip1.Items.Add(New ToolStripSeparator)
         Dim mnuMore As New ToolStripDropDownButton("More")
-        AddHandler mnuMore.DropDownItems.Add("Print...").Click, Sub() PrintCurrentRecord()
-        If _tblObj._fldControls.Split("|"c).Contains("att") Then AddHandler mnuMore.DropDownItems.Add("Print with Attachments (PDF)...").Click, Sub() PrintWithAttachments()
-        If _colorFld.Length > 0 Then AddHandler mnuMore.DropDownItems.Add("Row Colors...").Click, Sub() EditColors(_colorFld, "ColorField", gBase.ReadFieldList(_tableName, _colorFld, "", "", False, False))
-        If _tblObj._condFmtValueField.Length > 0 Then AddHandler mnuMore.DropDownItems.Add(_tblObj._condFmtValueField.Replace("_", " ") & " Colors...").Click, Sub() EditColors(_tblObj._condFmtValueField, "CondFmt", New ArrayList(_tblObj._condFmtFieldValues.Split("|"c)))
-        AddHandler mnuMore.DropDownItems.Add("Copy as Picture").Click, Sub() gPrintGrid.ConvertDataTableToBitmap(VisibleTable(), "", True, "", True)
-        AddHandler mnuMore.DropDownItems.Add("Save as Picture...").Click, Sub()
-                                                                              Dim bitmapPath As String = gDialogs.ShowSaveDialog("Save the Worksheet as a Picture", ".bmp")
-                                                                              If bitmapPath.Length > 0 Then gPrintGrid.ConvertDataTableToBitmap(VisibleTable(), bitmapPath, True, "", True)
-                                                                          End Sub
-        AddHandler mnuMore.DropDownItems.Add("Export to Excel...").Click, Sub() ExportRows("xlsx")
-        AddHandler mnuMore.DropDownItems.Add("Export to CSV...").Click, Sub() ExportRows("csv")
-        AddHandler mnuMore.DropDownItems.Add("Import Records...").Click, Sub() ImportRows()
+        AddHandler mnuMore.DropDownItems.Add("Print...").Click, AddressOf MoreMenuItem_Click
+        If _tblObj._fldControls.Split("|"c).Contains("att") Then AddHandler mnuMore.DropDownItems.Add("Print with Attachments (PDF)...").Click, AddressOf MoreMenuItem_Click
+        If _colorFld.Length > 0 Then AddHandler mnuMore.DropDownItems.Add("Row Colors...").Click, AddressOf MoreMenuItem_Click
+        If _tblObj._condFmtValueField.Length > 0 Then AddHandler mnuMore.DropDownItems.Add(_tblObj._condFmtValueField.Replace("_", " ") & " Colors...").Click, AddressOf CondFmtColors_Click
+        AddHandler mnuMore.DropDownItems.Add("Copy as Picture").Click, AddressOf MoreMenuItem_Click
+        AddHandler mnuMore.DropDownItems.Add("Save as Picture...").Click, AddressOf MoreMenuItem_Click
+        AddHandler mnuMore.DropDownItems.Add("Export to Excel...").Click, AddressOf MoreMenuItem_Click
+        AddHandler mnuMore.DropDownItems.Add("Export to CSV...").Click, AddressOf MoreMenuItem_Click
+        AddHandler mnuMore.DropDownItems.Add("Import Records...").Click, AddressOf MoreMenuItem_Click
         ToolStrip1.Items.Add(mnuMore)
+    End Sub
+
+    ''' <summary>
+    ''' The toolbar's Add, Edit, Copy, Delete, Undelete and Clear (the filter), by their text.
+    ''' </summary>
+    Private Sub ToolbarButton_Click(sender As Object, e As EventArgs)
+        Select Case CType(sender, ToolStripItem).Text
+            Case "Add"
+                AddRecord()
+            Case "Edit"
+                EditSelectedRow()
+            Case "Copy"
+                CopySelectedRows()
+            Case "Delete"
+                DeleteSelectedRows("Yes")
+            Case "Undelete"
+                DeleteSelectedRows("No")
+            Case "Clear"
+                cboFilterValue.Text = ""
+                _userFilter = ""
+                _parentFilter = ""
+                _parentKeyID = ""
+                LoadData(False)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' A new-item option of the design (its text the option without "X-").
+    ''' </summary>
+    Private Sub NewItemOption_Click(sender As Object, e As EventArgs)
+        RunOption("", CType(sender, ToolStripItem).Text, 750)
+    End Sub
+
+    ''' <summary>
+    ''' An option button of the design (its text the part before "//").
+    ''' </summary>
+    Private Sub SheetOption_Click(sender As Object, e As EventArgs)
+        RunOption("", CType(sender, ToolStripItem).Text, mCtrlAction.beforeListOpen)
+    End Sub
+
+    Private Sub btnShowDeleted_Click(sender As Object, e As EventArgs)
+        LoadData(False)
+    End Sub
+
+    ''' <summary>
+    ''' The items of the "More" menu, by their text (the conditional-format colours have their own
+    ''' handler, their text being the field's).
+    ''' </summary>
+    Private Sub MoreMenuItem_Click(sender As Object, e As EventArgs)
+        Try
+            Select Case CType(sender, ToolStripItem).Text
+                Case "Print..."
+                    PrintCurrentRecord()
+                Case "Print with Attachments (PDF)..."
+                    PrintWithAttachments()
+                Case "Row Colors..."
+                    EditColors(_colorFld, "ColorField", gBase.ReadFieldList(_tableName, _colorFld, "", "", False, False))
+                Case "Copy as Picture"
+                    gPrintGrid.ConvertDataTableToBitmap(VisibleTable(), "", True, "", True)
+                Case "Save as Picture..."
+                    Dim bitmapPath As String = gDialogs.ShowSaveDialog("Save the Worksheet as a Picture", ".bmp")
+                    If bitmapPath.Length > 0 Then gPrintGrid.ConvertDataTableToBitmap(VisibleTable(), bitmapPath, True, "", True)
+                Case "Export to Excel..."
+                    ExportRows("xlsx")
+                Case "Export to CSV..."
+                    ExportRows("csv")
+                Case "Import Records..."
+                    ImportRows()
+            End Select
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+    End Sub
+
+    Private Sub CondFmtColors_Click(sender As Object, e As EventArgs)
+        EditColors(_tblObj._condFmtValueField, "CondFmt", New ArrayList(_tblObj._condFmtFieldValues.Split("|"c)))
     End Sub
 #End Region
 
@@ -240,11 +307,15 @@ Friend Class ctrlSheet
     ''' Reads the table's rows again and shows them, keeping (or moving to) the selected row.
     ''' </summary>
     Friend Sub LoadData(showMessage As Boolean, Optional selectKeyID As String = "")
-        If _tblObj Is Nothing Then Exit Sub
-        If selectKeyID.Length = 0 Then selectKeyID = CurrentRecordKeyID
-        Dim thisTbl As DataTable = gBase.ReadTableData(_tableName, showMessage, 0, CurrentFilter(), _sortText, False, False)
-        If thisTbl IsNot Nothing Then LoadDataTable(thisTbl, False)
-        If selectKeyID.Length > 0 Then SelectRowByKey(selectKeyID, False)
+        Try
+            If _tblObj Is Nothing Then Exit Sub
+            If selectKeyID.Length = 0 Then selectKeyID = CurrentRecordKeyID
+            Dim thisTbl As DataTable = gBase.ReadTableData(_tableName, showMessage, 0, CurrentFilter(), _sortText, False, False)
+            If thisTbl IsNot Nothing Then LoadDataTable(thisTbl, False)
+            If selectKeyID.Length > 0 Then SelectRowByKey(selectKeyID, False)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, showMessage, "")
+        End Try
     End Sub
 
     ''' <summary>
@@ -272,9 +343,12 @@ Friend Class ctrlSheet
                 col.HeaderText = GridLabel(idx)
                 If IsNumeric(_fldWidths(idx)) Then col.Width = CInt(110 * CDbl(_fldWidths(idx)))
                 Select Case fmt
-                    Case "d" : col.DefaultCellStyle.Format = "d"
-                    Case "dt" : col.DefaultCellStyle.Format = "g"
-                    Case "n0" : col.DefaultCellStyle.Format = "n0"
+                    Case "d"
+                        col.DefaultCellStyle.Format = "d"
+                    Case "dt"
+                        col.DefaultCellStyle.Format = "g"
+                    Case "n0"
+                        col.DefaultCellStyle.Format = "n0"
                 End Select
             Next
             ApplyColors()
@@ -324,18 +398,25 @@ Friend Class ctrlSheet
     ''' conditional-format colours.
     ''' </summary>
     Private Sub EditColors(fieldName As String, prefPrefix As String, values As ArrayList)
-        Dim labels As String = gPrefs.UserPrefRead(_userPrefsKey, prefPrefix & "Values", False)
-        Dim colors As String = gPrefs.UserPrefRead(_userPrefsKey, prefPrefix & "Colors", False)
-        If prefPrefix = "CondFmt" AndAlso labels.Length = 0 Then labels = _tblObj._condFmtFieldValues : colors = _tblObj._condFmtFieldColors
-        Dim disabled As Boolean = gPrefs.UserPrefRead(_userPrefsKey, prefPrefix & "Disabled", False) = "1"
-        Using dlg As New dlgNavColors
-            If Not dlg.PromptForNavColors(If(values, New ArrayList), labels, colors, disabled, fieldName, "", _tableName, prefPrefix = "CondFmt" AndAlso _tblObj._condFmtLockFieldValues, False) Then Exit Sub
-        End Using
-        gPrefs.UserPrefSave(_userPrefsKey, prefPrefix & "Values", labels, False)
-        gPrefs.UserPrefSave(_userPrefsKey, prefPrefix & "Colors", colors, False)
-        gPrefs.UserPrefSave(_userPrefsKey, prefPrefix & "Disabled", If(disabled, "1", "0"), False)
-        If prefPrefix = "CondFmt" Then _tblObj.ConditionalFormattingUpdated(If(disabled, "1", "0"), labels, colors, fieldName)
-        LoadData(False)
+        Try
+            Dim labels As String = gPrefs.UserPrefRead(_userPrefsKey, prefPrefix & "Values", False)
+            Dim colors As String = gPrefs.UserPrefRead(_userPrefsKey, prefPrefix & "Colors", False)
+            If prefPrefix = "CondFmt" AndAlso labels.Length = 0 Then
+                labels = _tblObj._condFmtFieldValues
+                colors = _tblObj._condFmtFieldColors
+            End If
+            Dim disabled As Boolean = gPrefs.UserPrefRead(_userPrefsKey, prefPrefix & "Disabled", False) = "1"
+            Using dlg As New dlgNavColors
+                If Not dlg.PromptForNavColors(If(values, New ArrayList), labels, colors, disabled, fieldName, "", _tableName, prefPrefix = "CondFmt" AndAlso _tblObj._condFmtLockFieldValues, False) Then Exit Sub
+            End Using
+            gPrefs.UserPrefSave(_userPrefsKey, prefPrefix & "Values", labels, False)
+            gPrefs.UserPrefSave(_userPrefsKey, prefPrefix & "Colors", colors, False)
+            gPrefs.UserPrefSave(_userPrefsKey, prefPrefix & "Disabled", If(disabled, "1", "0"), False)
+            If prefPrefix = "CondFmt" Then _tblObj.ConditionalFormattingUpdated(If(disabled, "1", "0"), labels, colors, fieldName)
+            LoadData(False)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     Private Sub DataGridView1_Sorted(sender As Object, e As EventArgs) Handles DataGridView1.Sorted
@@ -346,10 +427,34 @@ Friend Class ctrlSheet
     ''' The rows as shown (filter and sort) with the grid's visible columns.
     ''' </summary>
     Private Function VisibleTable() As DataTable
-        Dim shownColumns() As String = DataGridView1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.Name).ToArray
-        Dim shownTbl As DataTable = _dataTable.DefaultView.ToTable(False, shownColumns)
+        Dim shownColumns As New List(Of String)
+        For Each col As DataGridViewColumn In ShownColumnsInOrder()
+            shownColumns.Add(col.Name)
+        Next
+        Dim shownTbl As DataTable = _dataTable.DefaultView.ToTable(False, shownColumns.ToArray)
         shownTbl.TableName = _tableName
         Return shownTbl
+    End Function
+
+    ''' <summary>
+    ''' The grid's visible columns in their display order.
+    ''' </summary>
+    Private Function ShownColumnsInOrder() As List(Of DataGridViewColumn)
+        Dim shownColumns As New List(Of DataGridViewColumn)
+        For Each col As DataGridViewColumn In DataGridView1.Columns
+            If Not col.Visible Then Continue For
+            ' Each column goes after those shown at or before its place, so equal places keep
+            ' the grid's order.
+            Dim insertAt As Integer = shownColumns.Count
+            For i As Integer = 0 To shownColumns.Count - 1
+                If shownColumns(i).DisplayIndex > col.DisplayIndex Then
+                    insertAt = i
+                    Exit For
+                End If
+            Next
+            shownColumns.Insert(insertAt, col)
+        Next
+        Return shownColumns
     End Function
 
     ''' <summary>
@@ -358,13 +463,21 @@ Friend Class ctrlSheet
     ''' </summary>
     Friend Function CreateBitmapFromGrid(saveBitmapPath As String, columnWidths As String) As Boolean
         Try
-            Dim shownColumns As List(Of DataGridViewColumn) = DataGridView1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).ToList
+            Dim shownColumns As List(Of DataGridViewColumn) = ShownColumnsInOrder()
             Dim widths() As String = columnWidths.Split("|"c)
             For i As Integer = 0 To Math.Min(widths.Length, shownColumns.Count) - 1
                 If IsNumeric(widths(i)) AndAlso CInt(widths(i)) > 0 Then shownColumns(i).Width = CInt(widths(i))
             Next
-            Dim gridWidth As Integer = shownColumns.Sum(Function(c) c.Width) + If(DataGridView1.RowHeadersVisible, DataGridView1.RowHeadersWidth, 0) + 2
-            Dim gridHeight As Integer = DataGridView1.ColumnHeadersHeight + DataGridView1.Rows.Cast(Of DataGridViewRow).Sum(Function(r) r.Height) + 2
+            Dim columnsWidth As Integer = 0
+            For Each col As DataGridViewColumn In shownColumns
+                columnsWidth += col.Width
+            Next
+            Dim rowsHeight As Integer = 0
+            For Each dgvRow As DataGridViewRow In DataGridView1.Rows
+                rowsHeight += dgvRow.Height
+            Next
+            Dim gridWidth As Integer = columnsWidth + If(DataGridView1.RowHeadersVisible, DataGridView1.RowHeadersWidth, 0) + 2
+            Dim gridHeight As Integer = DataGridView1.ColumnHeadersHeight + rowsHeight + 2
             DataGridView1.Dock = DockStyle.None
             DataGridView1.ScrollBars = ScrollBars.None
             DataGridView1.Size = New Size(gridWidth, gridHeight)
@@ -430,86 +543,118 @@ Friend Class ctrlSheet
     End Sub
 
     Private Sub AddRecord()
-        If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
-        Dim parentName As String = ""
-        If _parentKeyID.Length > 0 Then parentName = gBase.ReadFieldValueByKey(_tblObj._parentTable, _tblObj._parentNavFld, _parentKeyID, False)
-        _tblObj.AddEditRecord("", True, False, False, _parentKeyID, parentName, True, True)
-        LoadData(False)
+        Try
+            If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
+            Dim parentName As String = ""
+            If _parentKeyID.Length > 0 Then parentName = gBase.ReadFieldValueByKey(_tblObj._parentTable, _tblObj._parentNavFld, _parentKeyID, False)
+            _tblObj.AddEditRecord("", True, False, False, _parentKeyID, parentName, True, True)
+            LoadData(False)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     Friend Sub EditSelectedRow()
-        If _tblObj Is Nothing OrElse _isViewOnly OrElse CurrentRecordKeyID.Length = 0 Then Exit Sub
-        Dim keyID As String = CurrentRecordKeyID
-        _tblObj.AddEditRecord(keyID, False, False, False, _parentKeyID, "", True, True)
-        LoadData(False, keyID)
+        Try
+            If _tblObj Is Nothing OrElse _isViewOnly OrElse CurrentRecordKeyID.Length = 0 Then Exit Sub
+            Dim keyID As String = CurrentRecordKeyID
+            _tblObj.AddEditRecord(keyID, False, False, False, _parentKeyID, "", True, True)
+            LoadData(False, keyID)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     Private Sub CopySelectedRows()
-        If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
-        Dim keys As ArrayList = SelectedRowIDs
-        Dim copyNo As Integer = 0
-        Dim lastKey As String = ""
-        For Each keyID As String In keys
-            copyNo += 1
-            Dim newRow As DataRow = _tblObj.CopyRecord(keyID, copyNo.ToString)
-            If newRow IsNot Nothing Then lastKey = newRow(_keyFld).ToString
-        Next
-        LoadData(False, lastKey)
+        Try
+            If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
+            Dim keys As ArrayList = SelectedRowIDs
+            Dim copyNo As Integer = 0
+            Dim lastKey As String = ""
+            For Each keyID As String In keys
+                copyNo += 1
+                Dim newRow As DataRow = _tblObj.CopyRecord(keyID, copyNo.ToString)
+                If newRow IsNot Nothing Then lastKey = newRow(_keyFld).ToString
+            Next
+            LoadData(False, lastKey)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
     ''' Marks the selected rows deleted ("Yes") or restores them ("No") after asking.
     ''' </summary>
     Private Sub DeleteSelectedRows(isDeletedValue As String)
-        If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
-        Dim keys As ArrayList = SelectedRowIDs
-        If keys.Count = 0 Then Exit Sub
-        If MessageBox.Show(If(isDeletedValue = "Yes", "Mark ", "Restore ") & keys.Count.ToString & " record(s)" & If(isDeletedValue = "Yes", " for deletion?", "?"),
-                           _tblObj._formTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
-        For Each keyID As String In keys
-            _tblObj.DeleteRecord(keyID, isDeletedValue, False)
-        Next
-        LoadData(False)
+        Try
+            If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
+            Dim keys As ArrayList = SelectedRowIDs
+            If keys.Count = 0 Then Exit Sub
+            If MessageBox.Show(If(isDeletedValue = "Yes", "Mark ", "Restore ") & keys.Count.ToString & " record(s)" & If(isDeletedValue = "Yes", " for deletion?", "?"),
+                               _tblObj._formTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
+            For Each keyID As String In keys
+                _tblObj.DeleteRecord(keyID, isDeletedValue, False)
+            Next
+            LoadData(False)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
     ''' Removes the selected rows marked deleted for good, after asking.
     ''' </summary>
     Private Sub PurgeSelectedRows(sender As Object, e As EventArgs)
-        If _tblObj Is Nothing OrElse _isViewOnly OrElse Not DataGridView1.Columns.Contains("IsDeleted") Then Exit Sub
-        Dim keys As New ArrayList
-        For Each keyID As String In SelectedRowIDs
-            If ReadDataRowByKey(keyID).Cells("IsDeleted").Value.ToString = "Yes" Then keys.Add(keyID)
-        Next
-        If keys.Count = 0 Then Exit Sub
-        If MessageBox.Show("Purge " & keys.Count.ToString & " deleted record(s)? They cannot be restored.", "Purge Deleted Records", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then Exit Sub
-        For Each keyID As String In keys
-            _tblObj.DeleteRecord(keyID, "Yes", True)
-        Next
-        LoadData(False)
+        Try
+            If _tblObj Is Nothing OrElse _isViewOnly OrElse Not DataGridView1.Columns.Contains("IsDeleted") Then Exit Sub
+            Dim keys As New ArrayList
+            For Each keyID As String In SelectedRowIDs
+                If ReadDataRowByKey(keyID).Cells("IsDeleted").Value.ToString = "Yes" Then keys.Add(keyID)
+            Next
+            If keys.Count = 0 Then Exit Sub
+            If MessageBox.Show("Purge " & keys.Count.ToString & " deleted record(s)? They cannot be restored.", "Purge Deleted Records", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then Exit Sub
+            For Each keyID As String In keys
+                _tblObj.DeleteRecord(keyID, "Yes", True)
+            Next
+            LoadData(False)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     Private Sub PrintCurrentRecord()
-        If _tblObj Is Nothing Then Exit Sub
-        gBase.ShowPrintOptions(_tblObj, _tblObj.ReadDataRow(CurrentRecordKeyID, "", "", False))
+        Try
+            If _tblObj Is Nothing Then Exit Sub
+            gBase.ShowPrintOptions(_tblObj, _tblObj.ReadDataRow(CurrentRecordKeyID, "", "", False))
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
     ''' The record's report and its attachments merged into one PDF, opened when made.
     ''' </summary>
     Private Sub PrintWithAttachments()
-        Dim keyID As String = CurrentRecordKeyID
-        If keyID.Length = 0 Then Exit Sub
-        Dim pdfPath As String = gPrintAttachments.PrintReportWithAttachments(_tableName, _tableName, _keyFld & " = '" & keyID.Replace("'", "''") & "'", "", keyID, _userPrefsKey)
-        If pdfPath.Length > 0 Then gFiles.LaunchFile(pdfPath, 0, False)
+        Try
+            Dim keyID As String = CurrentRecordKeyID
+            If keyID.Length = 0 Then Exit Sub
+            Dim pdfPath As String = gPrintAttachments.PrintReportWithAttachments(_tableName, _tableName, _keyFld & " = '" & keyID.Replace("'", "''") & "'", "", keyID, _userPrefsKey)
+            If pdfPath.Length > 0 Then gFiles.LaunchFile(pdfPath, 0, False)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
     ''' Exports the rows the sheet shows to a file the user names.
     ''' </summary>
     Private Sub ExportRows(exportType As String)
-        If _tblObj Is Nothing Then Exit Sub
-        gData.DataExportFromTable(_dataTable, CurrentFilter(), _tblObj._tableName, _tblObj._fldNames, _tblObj._fldTypes, _tblObj._fldLengths, exportType, "", False, True)
+        Try
+            If _tblObj Is Nothing Then Exit Sub
+            gData.DataExportFromTable(_dataTable, CurrentFilter(), _tblObj._tableName, _tblObj._fldNames, _tblObj._fldTypes, _tblObj._fldLengths, exportType, "", False, True)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
@@ -517,12 +662,16 @@ Friend Class ctrlSheet
     ''' and reloads the sheet.
     ''' </summary>
     Private Sub ImportRows()
-        If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
-        Dim sourceConn As String = "", fieldMatchText As String = "", recalculate As Boolean = False
-        Dim parentKeyFld As String = If(_parentKeyID.Length > 0, _tblObj._parentKeyFld, "")
-        Dim imported As Integer = gData.ImportRecords(sourceConn, Nothing, fieldMatchText, recalculate, _tblObj._tableName, _tblObj._fldNames, _tblObj._keyFld, "", parentKeyFld, _parentKeyID)
-        If imported >= 0 AndAlso sourceConn.Length > 0 Then MessageBox.Show(imported.ToString & " records were imported.", "Import Records", MessageBoxButtons.OK, MessageBoxIcon.Information)
-        If imported > 0 Then LoadData(False)
+        Try
+            If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
+            Dim sourceConn As String = "", fieldMatchText As String = "", recalculate As Boolean = False
+            Dim parentKeyFld As String = If(_parentKeyID.Length > 0, _tblObj._parentKeyFld, "")
+            Dim imported As Integer = gData.ImportRecords(sourceConn, Nothing, fieldMatchText, recalculate, _tblObj._tableName, _tblObj._fldNames, _tblObj._keyFld, "", parentKeyFld, _parentKeyID)
+            If imported >= 0 AndAlso sourceConn.Length > 0 Then MessageBox.Show(imported.ToString & " records were imported.", "Import Records", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If imported > 0 Then LoadData(False)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
@@ -530,12 +679,16 @@ Friend Class ctrlSheet
     End Sub
 
     Private Sub cboFilterField_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboFilterField.SelectedIndexChanged
-        If _tblObj Is Nothing OrElse cboFilterField.SelectedItem Is Nothing Then Exit Sub
-        gPrefs.UserPrefSave(_userPrefsKey, "FilterField", cboFilterField.SelectedItem.ToString, False)
-        cboFilterValue.Items.Clear()
-        Dim fld As String = cboFilterField.SelectedItem.ToString
-        Dim values As ArrayList = If(fld = _tblObj._parentNavFld, gBase.ReadFieldList(_tblObj._parentTable, fld, mData.FILTER_ACTIVE, "", False, False), gBase.ReadFieldList(_tableName, fld, _parentFilter, "", False, False))
-        If values IsNot Nothing Then cboFilterValue.Items.AddRange(values.ToArray)
+        Try
+            If _tblObj Is Nothing OrElse cboFilterField.SelectedItem Is Nothing Then Exit Sub
+            gPrefs.UserPrefSave(_userPrefsKey, "FilterField", cboFilterField.SelectedItem.ToString, False)
+            cboFilterValue.Items.Clear()
+            Dim fld As String = cboFilterField.SelectedItem.ToString
+            Dim values As ArrayList = If(fld = _tblObj._parentNavFld, gBase.ReadFieldList(_tblObj._parentTable, fld, mData.FILTER_ACTIVE, "", False, False), gBase.ReadFieldList(_tableName, fld, _parentFilter, "", False, False))
+            If values IsNot Nothing Then cboFilterValue.Items.AddRange(values.ToArray)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
@@ -543,16 +696,20 @@ Friend Class ctrlSheet
     ''' becomes the sheet's parent.
     ''' </summary>
     Private Sub cboFilterValue_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboFilterValue.SelectedIndexChanged
-        If cboFilterField.SelectedItem Is Nothing OrElse cboFilterValue.SelectedItem Is Nothing Then Exit Sub
-        Dim fld As String = cboFilterField.SelectedItem.ToString
-        Dim value As String = cboFilterValue.SelectedItem.ToString
-        _userFilter = fld & " = '" & value.Replace("'", "''") & "'"
-        If _tblObj IsNot Nothing AndAlso fld = _tblObj._parentNavFld AndAlso _tblObj._parentNavFld.Length > 0 Then
-            _parentKeyID = gBase.ReadKeyByNavigatorValue(_tblObj._parentTable, fld, value, False)
-            _parentFilter = _tblObj._parentKeyFld & " = '" & _parentKeyID.Replace("'", "''") & "'"
-            _userFilter = ""
-        End If
-        LoadData(False)
+        Try
+            If cboFilterField.SelectedItem Is Nothing OrElse cboFilterValue.SelectedItem Is Nothing Then Exit Sub
+            Dim fld As String = cboFilterField.SelectedItem.ToString
+            Dim value As String = cboFilterValue.SelectedItem.ToString
+            _userFilter = fld & " = '" & value.Replace("'", "''") & "'"
+            If _tblObj IsNot Nothing AndAlso fld = _tblObj._parentNavFld AndAlso _tblObj._parentNavFld.Length > 0 Then
+                _parentKeyID = gBase.ReadKeyByNavigatorValue(_tblObj._parentTable, fld, value, False)
+                _parentFilter = _tblObj._parentKeyFld & " = '" & _parentKeyID.Replace("'", "''") & "'"
+                _userFilter = ""
+            End If
+            LoadData(False)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 #End Region
 
