@@ -40,7 +40,7 @@ Friend Class dlgLibrary
         chosen.Controls.Add(New Label With {.Dock = DockStyle.Top, .Height = 18, .Text = "Controls (double-click to remove):"})
         chosen.Controls.Add(lblRisk)
         chosen.Controls.Add(lblProcess)
-        AddHandler lstControls.DoubleClick, Sub() RemoveControl()
+        AddHandler lstControls.DoubleClick, AddressOf RemoveControl
         For Each tv As ctrlTreeview In {tvProcess, tvRisk, tvControl}
             tv.Dock = DockStyle.Fill
         Next
@@ -51,8 +51,8 @@ Friend Class dlgLibrary
         Dim bar As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.RightToLeft}
         Dim btnClose As New Button With {.Text = "Close", .AutoSize = True, .Name = "btnClose"}
         Dim btnAdd As New Button With {.Text = "Add To Audit", .AutoSize = True, .Name = "btnAdd"}
-        AddHandler btnClose.Click, Sub() Me.Close()
-        AddHandler btnAdd.Click, Sub() AddToAudit()
+        AddHandler btnClose.Click, AddressOf btnClose_Click
+        AddHandler btnAdd.Click, AddressOf AddToAudit
         bar.Controls.AddRange({btnClose, btnAdd, New Label With {.Text = "Double-click a library item to choose it.", .AutoSize = True, .Padding = New Padding(0, 8, 20, 0)}})
         grid.Controls.Add(bar, 0, 2)
         grid.SetColumnSpan(bar, 2)
@@ -74,16 +74,20 @@ Friend Class dlgLibrary
     End Sub
 
     Private Sub LoadLibrary(tv As ctrlTreeview, title As String, tableName As String, categoryField As String, documentField As String, descriptionField As String)
-        tv.lblName.Text = title
-        tv.BaseNodeField = tableName
-        tv.Level1Field = categoryField
-        tv.Level2Field = documentField
-        tv.Level3Field = descriptionField
-        tv.InitializeTreeview()
-        Dim tbl As DataTable = gBase.ReadTableData(tableName, False, 0, mData.FILTER_ACTIVE, "", False, False)
-        If tbl Is Nothing Then tbl = New DataTable
-        _tables(tv) = tbl
-        tv.LoadTreeview(tbl, New List(Of String), "", "")
+        Try
+            tv.lblName.Text = title
+            tv.BaseNodeField = tableName
+            tv.Level1Field = categoryField
+            tv.Level2Field = documentField
+            tv.Level3Field = descriptionField
+            tv.InitializeTreeview()
+            Dim tbl As DataTable = gBase.ReadTableData(tableName, False, 0, mData.FILTER_ACTIVE, "", False, False)
+            If tbl Is Nothing Then tbl = New DataTable
+            _tables(tv) = tbl
+            tv.LoadTreeview(tbl, New List(Of String), "", "")
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     Private Sub tvProcess__DataLoadTreeview(selectedBaseName As String, loadBaseList As Boolean) Handles tvProcess._DataLoadTreeview
@@ -113,7 +117,7 @@ Friend Class dlgLibrary
         ShowChoices()
     End Sub
 
-    Private Sub RemoveControl()
+    Private Sub RemoveControl(sender As Object, e As EventArgs)
         If lstControls.SelectedIndex < 0 Then Exit Sub
         _controlKeys.RemoveAt(lstControls.SelectedIndex)
         ShowChoices()
@@ -121,7 +125,13 @@ Friend Class dlgLibrary
 
     Private Function RowsByKey(tv As ctrlTreeview, keys As IEnumerable(Of String)) As DataRow()
         If Not _tables.ContainsKey(tv) Then Return New DataRow() {}
-        Return keys.Where(Function(k) k.Length > 0).Select(Function(k) _tables(tv).Select(mData.FLD_KEYID & " = '" & k.Replace("'", "''") & "'").FirstOrDefault).Where(Function(r) r IsNot Nothing).ToArray
+        Dim rows As New List(Of DataRow)
+        For Each k As String In keys
+            If k.Length = 0 Then Continue For
+            Dim found() As DataRow = _tables(tv).Select(mData.FLD_KEYID & " = '" & k.Replace("'", "''") & "'")
+            If found.Length > 0 Then rows.Add(found(0))
+        Next
+        Return rows.ToArray
     End Function
 
     Private Sub ShowChoices()
@@ -135,20 +145,30 @@ Friend Class dlgLibrary
         Next
     End Sub
 
-    Private Sub AddToAudit()
-        Dim saveSuccessful As Boolean = False
-        Dim processRows() As DataRow = RowsByKey(tvProcess, {_processKey})
-        Dim riskRows() As DataRow = RowsByKey(tvRisk, {_riskKey})
-        Dim controlRows() As DataRow = RowsByKey(tvControl, _controlKeys)
-        If processRows.Length = 0 Then
-            MessageBox.Show("Please choose a process (double-click it in the Process Library).", "No Process", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Exit Sub
-        End If
-        RaiseEvent _RequestAddLibraryItems(saveSuccessful, processRows, riskRows, controlRows, _auditKeyID, _auditName)
-        If saveSuccessful Then
-            _processKey = "" : _riskKey = "" : _controlKeys.Clear()
-            ShowChoices()
-        End If
+    Private Sub AddToAudit(sender As Object, e As EventArgs)
+        Try
+            Dim saveSuccessful As Boolean = False
+            Dim processRows() As DataRow = RowsByKey(tvProcess, {_processKey})
+            Dim riskRows() As DataRow = RowsByKey(tvRisk, {_riskKey})
+            Dim controlRows() As DataRow = RowsByKey(tvControl, _controlKeys)
+            If processRows.Length = 0 Then
+                MessageBox.Show("Please choose a process (double-click it in the Process Library).", "No Process", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            RaiseEvent _RequestAddLibraryItems(saveSuccessful, processRows, riskRows, controlRows, _auditKeyID, _auditName)
+            If saveSuccessful Then
+                _processKey = ""
+                _riskKey = ""
+                _controlKeys.Clear()
+                ShowChoices()
+            End If
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+    End Sub
+
+    Private Sub btnClose_Click(sender As Object, e As EventArgs)
+        Me.Close()
     End Sub
 
     Private Sub dlgLibrary_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

@@ -113,24 +113,33 @@ Friend Class objSystemTable
     ''' "Open File".
     ''' </summary>
     Friend Overrides Function RunToolsOption(fieldName As String, buttonText As String, fieldValue As String, ctrlAction As Integer, currentKeyID As String) As Boolean
-        Select Case buttonText
-            Case "Set Password"
-                Dim loginName As String = _cFlds.GetFieldValue("User_Name"), password As String = ""
-                If gBase.ShowLoginDialog(loginName, password, False) Then
-                    Dim salt As String = gBase.NewPasswordSalt()
-                    _cFlds.SetFieldValue(salt, "Password_Salt", "")
-                    _cFlds.SetFieldValue(gBase.HashPassword(password, salt), "User_Password", "")
-                End If
-                Return True
-            Case "Open File"
-                gBase.DetachAttachmentFromDataRow(gBase.ReadDataRow(_tableName, currentKeyID, "", ""), True, True, True, "", True)
-                Return True
-        End Select
-        Return MyBase.RunToolsOption(fieldName, buttonText, fieldValue, ctrlAction, currentKeyID)
+        Try
+            Select Case buttonText
+                Case "Set Password"
+                    Dim loginName As String = _cFlds.GetFieldValue("User_Name"), password As String = ""
+                    If gBase.ShowLoginDialog(loginName, password, False) Then
+                        Dim salt As String = gBase.NewPasswordSalt()
+                        _cFlds.SetFieldValue(salt, "Password_Salt", "")
+                        _cFlds.SetFieldValue(gBase.HashPassword(password, salt), "User_Password", "")
+                    End If
+                    Return True
+                Case "Open File"
+                    gBase.DetachAttachmentFromDataRow(gBase.ReadDataRow(_tableName, currentKeyID, "", ""), True, True, True, "", True)
+                    Return True
+            End Select
+            Return MyBase.RunToolsOption(fieldName, buttonText, fieldValue, ctrlAction, currentKeyID)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+        Return False
     End Function
 
     Private Function DesignList(column As Integer) As String
-        Return String.Join("|", _designRows.Select(Function(d) d(column)))
+        Dim values As New List(Of String)
+        For Each design As String() In _designRows
+            values.Add(design(column))
+        Next
+        Return String.Join("|", values)
     End Function
 
 End Class

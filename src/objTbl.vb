@@ -265,18 +265,23 @@ Friend Class objTbl
     ''' subclass hears of it through RowDeletedOrUndeleted.
     ''' </summary>
     Friend Function DeleteRecord(keyID As String, isDeletedValue As String, purgeRecord As Boolean) As Boolean
-        Dim dRow As DataRow = ReadDataRow(keyID, "", "", False)
-        If dRow Is Nothing Then Return False
-        Dim keyFilter As String = _keyFld & " = '" & keyID.Replace("'", "''") & "'"
-        Dim rows As Integer
-        If purgeRecord Then
-            rows = gData.DeleteByQueryOrKey(_connString, _tableName, keyFilter, keyID, False, True)
-        Else
-            dRow("IsDeleted") = isDeletedValue
-            rows = gData.SaveDataRow(dRow, _connString, _tableName, _fldNames, _fldTypes, False, True)
-        End If
-        If rows > 0 Then RowDeletedOrUndeleted(dRow, isDeletedValue, purgeRecord)
-        Return rows > 0
+        Try
+            Dim dRow As DataRow = ReadDataRow(keyID, "", "", False)
+            If dRow Is Nothing Then Return False
+            Dim keyFilter As String = _keyFld & " = '" & keyID.Replace("'", "''") & "'"
+            Dim rows As Integer
+            If purgeRecord Then
+                rows = gData.DeleteByQueryOrKey(_connString, _tableName, keyFilter, keyID, False, True)
+            Else
+                dRow("IsDeleted") = isDeletedValue
+                rows = gData.SaveDataRow(dRow, _connString, _tableName, _fldNames, _fldTypes, False, True)
+            End If
+            If rows > 0 Then RowDeletedOrUndeleted(dRow, isDeletedValue, purgeRecord)
+            Return rows > 0
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+        Return False
     End Function
 
     ''' <summary>
@@ -284,17 +289,21 @@ Friend Class objTbl
     ''' field); returns the copy, or Nothing.
     ''' </summary>
     Friend Function CopyRecord(keyID As String, copyNoOfCount As String) As DataRow
-        Dim origRow As DataRow = ReadDataRow(keyID, "", "", False)
-        If origRow Is Nothing Then Return Nothing
-        Dim newRow As DataRow = CreateNewRecord(True, False)
-        For Each col As DataColumn In newRow.Table.Columns
-            If col.ColumnName <> _keyFld AndAlso origRow.Table.Columns.Contains(col.ColumnName) Then newRow(col.ColumnName) = origRow(col.ColumnName)
-        Next
-        gBase.ApplyFieldCalcs(newRow, _fldNames, _fldCalcs, True, False)
-        If _copyField.Length > 0 Then newRow(_copyField) = newRow(_copyField).ToString & " (Copy" & If(copyNoOfCount = "1", "", " " & copyNoOfCount) & ")"
-        If _autoNumField.Length > 0 AndAlso _autoNumIncrementOnCopy Then newRow(_autoNumField) = DBNull.Value
-        BeforeSavingCopiedRecord(newRow, origRow, keyID, copyNoOfCount)
-        If SaveDataRow(newRow, True, True, True) > 0 Then Return newRow
+        Try
+            Dim origRow As DataRow = ReadDataRow(keyID, "", "", False)
+            If origRow Is Nothing Then Return Nothing
+            Dim newRow As DataRow = CreateNewRecord(True, False)
+            For Each col As DataColumn In newRow.Table.Columns
+                If col.ColumnName <> _keyFld AndAlso origRow.Table.Columns.Contains(col.ColumnName) Then newRow(col.ColumnName) = origRow(col.ColumnName)
+            Next
+            gBase.ApplyFieldCalcs(newRow, _fldNames, _fldCalcs, True, False)
+            If _copyField.Length > 0 Then newRow(_copyField) = newRow(_copyField).ToString & " (Copy" & If(copyNoOfCount = "1", "", " " & copyNoOfCount) & ")"
+            If _autoNumField.Length > 0 AndAlso _autoNumIncrementOnCopy Then newRow(_autoNumField) = DBNull.Value
+            BeforeSavingCopiedRecord(newRow, origRow, keyID, copyNoOfCount)
+            If SaveDataRow(newRow, True, True, True) > 0 Then Return newRow
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
         Return Nothing
     End Function
 #End Region
@@ -305,44 +314,60 @@ Friend Class objTbl
     ''' of this table.
     ''' </summary>
     Friend Sub FillListBoxes(ByRef cFlds As ctrlFlds, handledFields As ArrayList)
-        Dim names() As String = _fldNames.Split("|"c)
-        Dim controls() As String = _fldControls.Split("|"c)
-        For i As Integer = 0 To Math.Min(names.GetUpperBound(0), controls.GetUpperBound(0))
-            If handledFields IsNot Nothing AndAlso handledFields.Contains(names(i)) Then Continue For
-            If controls(i).StartsWith("cbo-as") OrElse controls(i) = "cbo" OrElse controls(i).StartsWith("chklst") Then
-                Dim values As ArrayList = gBase.SysLookupsCustomSetting(gBase.LKUP_FILLIST, _tableName, names(i))
-                If values IsNot Nothing AndAlso values.Count > 0 Then cFlds.FillComboListBox(values, names(i), True, True)
-            End If
-        Next
+        Try
+            Dim names() As String = _fldNames.Split("|"c)
+            Dim controls() As String = _fldControls.Split("|"c)
+            For i As Integer = 0 To Math.Min(names.GetUpperBound(0), controls.GetUpperBound(0))
+                If handledFields IsNot Nothing AndAlso handledFields.Contains(names(i)) Then Continue For
+                If controls(i).StartsWith("cbo-as") OrElse controls(i) = "cbo" OrElse controls(i).StartsWith("chklst") Then
+                    Dim values As ArrayList = gBase.SysLookupsCustomSetting(gBase.LKUP_FILLIST, _tableName, names(i))
+                    If values IsNot Nothing AndAlso values.Count > 0 Then cFlds.FillComboListBox(values, names(i), True, True)
+                End If
+            Next
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
     ''' Offers the values already entered in a type-ahead field as its text box's suggestions.
     ''' </summary>
     Friend Sub TypeAheadFillList(fieldName As String)
-        If _cFlds Is Nothing OrElse Not ("|" & _typeAheadFields & "|").Contains("|" & fieldName & "|") Then Exit Sub
-        Dim txt As TextBox = TryCast(_cFlds.FindMyControl(fieldName), TextBox)
-        Dim values As ArrayList = gBase.ReadFieldList(_tableName, fieldName, mData.FILTER_ACTIVE, "", False, False)
-        If txt Is Nothing OrElse values Is Nothing Then Exit Sub
-        Dim source As New AutoCompleteStringCollection
-        source.AddRange(values.Cast(Of Object).Select(Function(v) v.ToString).ToArray)
-        txt.AutoCompleteCustomSource = source
-        txt.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txt.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        Try
+            If _cFlds Is Nothing OrElse Not ("|" & _typeAheadFields & "|").Contains("|" & fieldName & "|") Then Exit Sub
+            Dim txt As TextBox = TryCast(_cFlds.FindMyControl(fieldName), TextBox)
+            Dim values As ArrayList = gBase.ReadFieldList(_tableName, fieldName, mData.FILTER_ACTIVE, "", False, False)
+            If txt Is Nothing OrElse values Is Nothing Then Exit Sub
+            Dim source As New AutoCompleteStringCollection
+            Dim texts As New List(Of String)
+            For Each v As Object In values
+                texts.Add(v.ToString)
+            Next
+            source.AddRange(texts.ToArray)
+            txt.AutoCompleteCustomSource = source
+            txt.AutoCompleteSource = AutoCompleteSource.CustomSource
+            txt.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     ''' <summary>
     ''' Opens the file storage folder of a record's storage field, or the file it names.
     ''' </summary>
     Friend Sub StorageFolderInitiate(ByRef cFlds As ctrlFlds, parentKey As String, buttonTextOrAction As String, showMessage As Boolean)
-        If _storageField.Length = 0 Then Exit Sub
-        Dim storedPath As String = cFlds.GetFieldValue(_storageField)
-        If buttonTextOrAction = "OpenFile" AndAlso storedPath.Length > 0 Then
-            gFiles.LaunchFile(storedPath, 0, False)
-        Else
-            Dim folder As String = gDialogs.ShowOpenDialog("Choose the File to Link", "*.*", storedPath, False)
-            If folder.Length > 0 Then cFlds.SetFieldValue(folder, _storageField, "")
-        End If
+        Try
+            If _storageField.Length = 0 Then Exit Sub
+            Dim storedPath As String = cFlds.GetFieldValue(_storageField)
+            If buttonTextOrAction = "OpenFile" AndAlso storedPath.Length > 0 Then
+                gFiles.LaunchFile(storedPath, 0, False)
+            Else
+                Dim folder As String = gDialogs.ShowOpenDialog("Choose the File to Link", "*.*", storedPath, False)
+                If folder.Length > 0 Then cFlds.SetFieldValue(folder, _storageField, "")
+            End If
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, showMessage, "")
+        End Try
     End Sub
 #End Region
 
@@ -443,20 +468,17 @@ Friend Class objTbl
         If Not viewOnly Then
             Dim btnSaveNew As New Button With {.Name = "btnSaveNew", .Text = "Save && New", .AutoSize = True}
             Dim btnSave As New Button With {.Name = "btnSave", .Text = "Save && Close", .AutoSize = True}
-            AddHandler btnSave.Click, Sub() EditorSave(False)
-            AddHandler btnSaveNew.Click, Sub() EditorSave(True)
+            AddHandler btnSave.Click, AddressOf EditorSave_Click
+            AddHandler btnSaveNew.Click, AddressOf EditorSave_Click
             bar.Controls.AddRange({btnSave, btnSaveNew})
             Dim btnPrint As New Button With {.Name = "btnPrint", .Text = "Print", .AutoSize = True}
-            AddHandler btnPrint.Click, Sub()
-                                           _cFlds.WriteValuesToRow(_editorRow)
-                                           gBase.ShowPrintOptions(Me, _editorRow)
-                                       End Sub
+            AddHandler btnPrint.Click, AddressOf EditorPrint_Click
             bar.Controls.Add(btnPrint)
             For Each optBtn As String In _optionBtns.Split("|"c)
                 Dim caption As String = optBtn.Split({"//"}, StringSplitOptions.None)(0)
                 If caption.Length = 0 Then Continue For
                 Dim btnOption As New Button With {.Text = caption, .AutoSize = True, .BackColor = Color.LightYellow}
-                AddHandler btnOption.Click, Sub() RunToolsOption("", caption, "", mCtrlAction.beforeListOpen, _cFlds.GetFieldValue(_keyFld))
+                AddHandler btnOption.Click, AddressOf EditorOption_Click
                 bar.Controls.Add(btnOption)
             Next
         End If
@@ -478,7 +500,10 @@ Friend Class objTbl
     ''' </summary>
     Private Sub LoadEditorRow(dRow As DataRow, isNewRecord As Boolean, viewOnly As Boolean)
         ChangeUIFormat(dRow, isNewRecord)
-        If _cFlds IsNot Nothing Then _fEdit.Controls.Remove(_cFlds) : _cFlds.Dispose()
+        If _cFlds IsNot Nothing Then
+            _fEdit.Controls.Remove(_cFlds)
+            _cFlds.Dispose()
+        End If
         _cFlds = New ctrlFlds With {.Dock = DockStyle.Fill}
         _fEdit.Controls.Add(_cFlds)
         _cFlds.BringToFront()
@@ -489,6 +514,36 @@ Friend Class objTbl
         BeforeFormShow(_cFlds, isNewRecord)
         _editorRow = dRow
         _editorIsNew = isNewRecord
+    End Sub
+
+    ''' <summary>
+    ''' The editor's "Save & Close" and "Save & New" (btnSaveNew) buttons.
+    ''' </summary>
+    Private Sub EditorSave_Click(sender As Object, e As EventArgs)
+        EditorSave(CType(sender, Button).Name = "btnSaveNew")
+    End Sub
+
+    ''' <summary>
+    ''' The editor's Print button prints the row with the values shown.
+    ''' </summary>
+    Private Sub EditorPrint_Click(sender As Object, e As EventArgs)
+        Try
+            _cFlds.WriteValuesToRow(_editorRow)
+            gBase.ShowPrintOptions(Me, _editorRow)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An option button of the editor (its text the part of the option before "//").
+    ''' </summary>
+    Private Sub EditorOption_Click(sender As Object, e As EventArgs)
+        Try
+            RunToolsOption("", CType(sender, Button).Text, "", mCtrlAction.beforeListOpen, _cFlds.GetFieldValue(_keyFld))
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     Private Sub EditorSave(addNew As Boolean)
