@@ -33,7 +33,7 @@ Friend Class ctrlCustomOpts
         Me.Controls.Add(_pnlRows)
         Me.Controls.Add(_pnlTop)
         AddHandler _btnSave.Click, AddressOf SaveOptions
-        AddHandler _btnCancel.Click, Sub() CancelChanges()
+        AddHandler _btnCancel.Click, AddressOf CancelChanges
     End Sub
 
     ''' <summary>
@@ -111,7 +111,7 @@ Friend Class ctrlCustomOpts
     ''' <summary>
     ''' Puts the loaded labels and visible flags back into the rows.
     ''' </summary>
-    Private Sub CancelChanges()
+    Private Sub CancelChanges(sender As Object, e As EventArgs)
         _isLoading = True
         For Each i As Integer In _txtLabels.Keys
             _txtLabels(i).Text = _labels(i)

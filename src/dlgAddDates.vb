@@ -52,13 +52,20 @@ Friend Class dlgAddDates
         For i As Integer = 0 To count - 1
             Dim nextDate As Date
             Select Case period
-                Case "Daily" : nextDate = startDate.AddDays(i)
-                Case "Weekly" : nextDate = startDate.AddDays(7 * i)
-                Case "Bi-Weekly" : nextDate = startDate.AddDays(14 * i)
-                Case "Monthly" : nextDate = startDate.AddMonths(i)
-                Case "Quarterly" : nextDate = startDate.AddMonths(3 * i)
-                Case "Semi-Annually" : nextDate = startDate.AddMonths(6 * i)
-                Case Else : nextDate = startDate.AddYears(i)
+                Case "Daily"
+                    nextDate = startDate.AddDays(i)
+                Case "Weekly"
+                    nextDate = startDate.AddDays(7 * i)
+                Case "Bi-Weekly"
+                    nextDate = startDate.AddDays(14 * i)
+                Case "Monthly"
+                    nextDate = startDate.AddMonths(i)
+                Case "Quarterly"
+                    nextDate = startDate.AddMonths(3 * i)
+                Case "Semi-Annually"
+                    nextDate = startDate.AddMonths(6 * i)
+                Case Else
+                    nextDate = startDate.AddYears(i)
             End Select
             dates.Add(nextDate.ToShortDateString)
         Next
@@ -70,13 +77,18 @@ Friend Class dlgAddDates
     ''' frequency) and fills the list; False when cancelled.
     ''' </summary>
     Friend Function GenerateDateList(ByRef dates As ArrayList, frequency As String, startDate As String) As Boolean
-        If IsDate(startDate) Then dtpStart.Value = CDate(startDate)
-        Dim period As String = PeriodOfFrequency(frequency)
-        cboPeriod.SelectedItem = If(period.Length > 0, period, "Monthly")
-        Me.Text = "Add Test Dates - " & frequency
-        If Me.ShowDialog() <> DialogResult.OK Then Return False
-        dates = DatesForPeriod(cboPeriod.SelectedItem.ToString, dtpStart.Value.Date, CInt(numCount.Value))
-        Return True
+        Try
+            If IsDate(startDate) Then dtpStart.Value = CDate(startDate)
+            Dim period As String = PeriodOfFrequency(frequency)
+            cboPeriod.SelectedItem = If(period.Length > 0, period, "Monthly")
+            Me.Text = "Add Test Dates - " & frequency
+            If Me.ShowDialog() <> DialogResult.OK Then Return False
+            dates = DatesForPeriod(cboPeriod.SelectedItem.ToString, dtpStart.Value.Date, CInt(numCount.Value))
+            Return True
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+        Return False
     End Function
 
 End Class

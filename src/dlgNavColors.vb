@@ -30,8 +30,8 @@ Friend Class dlgNavColors
         Me.Controls.AddRange({lvwColors, pnl})
         Me.AcceptButton = btnOK
         Me.CancelButton = btnCancel
-        AddHandler btnColor.Click, Sub() PickColor()
-        AddHandler lvwColors.DoubleClick, Sub() PickColor()
+        AddHandler btnColor.Click, AddressOf PickColor
+        AddHandler lvwColors.DoubleClick, AddressOf PickColor
     End Sub
 
     ''' <summary>
@@ -97,7 +97,7 @@ Friend Class dlgNavColors
     ''' <summary>
     ''' Picks a new colour for the selected status.
     ''' </summary>
-    Private Sub PickColor()
+    Private Sub PickColor(sender As Object, e As EventArgs)
         Try
             If Not btnColor.Visible OrElse lvwColors.SelectedItems.Count = 0 Then Exit Sub
             Dim itm As ListViewItem = lvwColors.SelectedItems(0)

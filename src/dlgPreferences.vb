@@ -25,16 +25,16 @@ Friend Class dlgPreferences
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.ClientSize = New Size(494, 388)
-        Dim btnBrowseFolder As New Button With {.Text = "Browse...", .Location = New Point(402, 243), .Size = New Size(74, 24), .BackColor = Color.WhiteSmoke}
-        Dim btnBrowseCloud As New Button With {.Text = "Browse...", .Location = New Point(402, 303), .Size = New Size(74, 24), .BackColor = Color.WhiteSmoke}
+        Dim btnBrowseFolder As New Button With {.Text = "Browse...", .Location = New Point(402, 243), .Size = New Size(74, 24), .BackColor = Color.WhiteSmoke, .Tag = _txtBackupFolder}
+        Dim btnBrowseCloud As New Button With {.Text = "Browse...", .Location = New Point(402, 303), .Size = New Size(74, 24), .BackColor = Color.WhiteSmoke, .Tag = _txtBackupCloud}
         Dim lblWorksheets As New Label With {.Text = "Tables opened as worksheets:", .Location = New Point(16, 52), .AutoSize = True, .BackColor = Color.Transparent}
         Me.Controls.AddRange({_btnColor, _pnlColor, _chkPrintSelections, lblWorksheets, _lstWorksheets, _chkBackupFolder, _txtBackupFolder, btnBrowseFolder,
                               _chkBackupCloud, _txtBackupCloud, btnBrowseCloud, _btnOK, _btnCancel})
         Me.AcceptButton = _btnOK
         Me.CancelButton = _btnCancel
         AddHandler _btnColor.Click, AddressOf PickColor
-        AddHandler btnBrowseFolder.Click, Sub() BrowseFolder(_txtBackupFolder)
-        AddHandler btnBrowseCloud.Click, Sub() BrowseFolder(_txtBackupCloud)
+        AddHandler btnBrowseFolder.Click, AddressOf BrowseFolder
+        AddHandler btnBrowseCloud.Click, AddressOf BrowseFolder
     End Sub
 
     ''' <summary>
@@ -57,12 +57,20 @@ Friend Class dlgPreferences
             gForms.LocateMeSave(Me, "")
             gPrefs.UserPrefSave("General", "FormBackColor", _pnlColor.BackColor.ToArgb.ToString, False)
             gPrefs.PrefPrintSelections = _chkPrintSelections.Checked
-            gPrefs.UserPrefSave("General", "OpenAsWorksheets", String.Join("|", _lstWorksheets.CheckedItems.Cast(Of String)), False)
+            Dim checkedTables As New List(Of String)
+            For Each tableName As String In _lstWorksheets.CheckedItems
+                checkedTables.Add(tableName)
+            Next
+            gPrefs.UserPrefSave("General", "OpenAsWorksheets", String.Join("|", checkedTables), False)
             gPrefs.UserPrefSave("Backup", "BackupFolderOnClose", If(_chkBackupFolder.Checked AndAlso _txtBackupFolder.Text.Trim.Length > 0, "1", "0"), False)
             gPrefs.UserPrefSave("Backup", "BackupFolder", _txtBackupFolder.Text.Trim, False)
             gPrefs.UserPrefSave("Backup", "BackupCloudOnClose", If(_chkBackupCloud.Checked AndAlso _txtBackupCloud.Text.Trim.Length > 0, "1", "0"), False)
             gPrefs.UserPrefSave("Backup", "BackupCloudFolder", _txtBackupCloud.Text.Trim, False)
-            For Each mainForm As baseMain In My.Application.OpenForms.OfType(Of baseMain).ToList
+            Dim mainForms As New List(Of baseMain)
+            For Each openForm As Form In My.Application.OpenForms
+                If TypeOf openForm Is baseMain Then mainForms.Add(CType(openForm, baseMain))
+            Next
+            For Each mainForm As baseMain In mainForms
                 mainForm.PreferencesUpdated()
             Next
             Return True
@@ -73,15 +81,27 @@ Friend Class dlgPreferences
     End Function
 
     Private Sub PickColor(sender As Object, e As EventArgs)
-        Using dlg As New ColorDialog With {.Color = _pnlColor.BackColor, .FullOpen = True}
-            If dlg.ShowDialog(Me) = DialogResult.OK Then _pnlColor.BackColor = dlg.Color
-        End Using
+        Try
+            Using dlg As New ColorDialog With {.Color = _pnlColor.BackColor, .FullOpen = True}
+                If dlg.ShowDialog(Me) = DialogResult.OK Then _pnlColor.BackColor = dlg.Color
+            End Using
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
-    Private Sub BrowseFolder(txt As TextBox)
-        Using dlg As New FolderBrowserDialog With {.SelectedPath = txt.Text, .ShowNewFolderButton = True}
-            If dlg.ShowDialog(Me) = DialogResult.OK Then txt.Text = dlg.SelectedPath
-        End Using
+    ''' <summary>
+    ''' A "Browse..." button picks the folder of the text box in its Tag.
+    ''' </summary>
+    Private Sub BrowseFolder(sender As Object, e As EventArgs)
+        Try
+            Dim txt As TextBox = CType(CType(sender, Button).Tag, TextBox)
+            Using dlg As New FolderBrowserDialog With {.SelectedPath = txt.Text, .ShowNewFolderButton = True}
+                If dlg.ShowDialog(Me) = DialogResult.OK Then txt.Text = dlg.SelectedPath
+            End Using
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
 End Class

@@ -21,7 +21,7 @@ Friend Class dlgPrintPreview
         pnl.Controls.AddRange({btnPrint, btnClose, New Label With {.Text = "Page:", .AutoSize = True, .Margin = New Padding(12, 8, 0, 0)}, numPage})
         Me.Controls.AddRange({ppcPreview, pnl})
         Me.CancelButton = btnClose
-        AddHandler numPage.ValueChanged, Sub() ppcPreview.StartPage = CInt(numPage.Value) - 1
+        AddHandler numPage.ValueChanged, AddressOf numPage_ValueChanged
         AddHandler btnPrint.Click, AddressOf btnPrint_Click
     End Sub
 
@@ -46,6 +46,10 @@ Friend Class dlgPrintPreview
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")
         End Try
+    End Sub
+
+    Private Sub numPage_ValueChanged(sender As Object, e As EventArgs)
+        ppcPreview.StartPage = CInt(numPage.Value) - 1
     End Sub
 
     ''' <summary>

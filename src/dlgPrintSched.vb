@@ -56,8 +56,8 @@ Friend Class dlgPrintSched
         Me.Controls.AddRange({tblPnlFull, pnlTop, pnlButtons})
         Me.AcceptButton = btnOK
         Me.CancelButton = btnCancel
-        AddHandler btnTitleFont.Click, Sub() TitleFont = PickFont(_titleFont)
-        AddHandler btnGridFont.Click, Sub() GridFont = PickFont(_gridFont)
+        AddHandler btnTitleFont.Click, AddressOf btnTitleFont_Click
+        AddHandler btnGridFont.Click, AddressOf btnGridFont_Click
         AddHandler btnPageSetup.Click, AddressOf btnPageSetup_Click
         AddHandler btnPrinter.Click, AddressOf btnPrinter_Click
         TitleFont = _titleFont
@@ -205,6 +205,14 @@ Friend Class dlgPrintSched
         End Try
         Return curFont
     End Function
+
+    Private Sub btnTitleFont_Click(sender As Object, e As EventArgs)
+        TitleFont = PickFont(_titleFont)
+    End Sub
+
+    Private Sub btnGridFont_Click(sender As Object, e As EventArgs)
+        GridFont = PickFont(_gridFont)
+    End Sub
 
     Private Sub btnPageSetup_Click(sender As Object, e As EventArgs)
         Try

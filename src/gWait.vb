@@ -9,7 +9,10 @@ Module gWait
     Friend Sub ShowProgressBar(ByVal message As String)
         Try
             If message.Length = 0 Then
-                If _waitForm IsNot Nothing Then _waitForm.Close() : _waitForm.Dispose()
+                If _waitForm IsNot Nothing Then
+                    _waitForm.Close()
+                    _waitForm.Dispose()
+                End If
                 _waitForm = Nothing
                 Exit Sub
             End If
