@@ -159,7 +159,7 @@ Friend Class ctrlSheet
         AddHandler ToolStrip1.Items.Add("Copy").Click, AddressOf ToolbarButton_Click
         AddHandler ToolStrip1.Items.Add("Delete").Click, AddressOf ToolbarButton_Click
         AddHandler ToolStrip1.Items.Add("Undelete").Click, AddressOf ToolbarButton_Click
-        AddHandler ToolStrip1.Items.Add("Purge").Click, AddressOf PurgeSelectedRows
+        AddHandler ToolStrip1.Items.Add("Purge").Click, AddressOf ToolbarButton_Click
         ToolStrip1.Items.Add(btnShowDeleted)
         AddHandler btnShowDeleted.Click, AddressOf btnShowDeleted_Click
         ToolStrip1.Items.Add(New ToolStripSeparator)
@@ -195,7 +195,7 @@ Friend Class ctrlSheet
     End Sub
 
     ''' <summary>
-    ''' The toolbar's Add, Edit, Copy, Delete, Undelete and Clear (the filter), by their text.
+    ''' The toolbar's Add, Edit, Copy, Delete, Undelete, Purge and Clear (the filter), by their text.
     ''' </summary>
     Private Sub ToolbarButton_Click(sender As Object, e As EventArgs)
         Select Case CType(sender, ToolStripItem).Text
@@ -206,9 +206,11 @@ Friend Class ctrlSheet
             Case "Copy"
                 CopySelectedRows()
             Case "Delete"
-                DeleteSelectedRows("Yes")
+                DeleteSelectedRows("Yes", False)
             Case "Undelete"
-                DeleteSelectedRows("No")
+                DeleteSelectedRows("No", False)
+            Case "Purge"
+                DeleteSelectedRows("Yes", True)
             Case "Clear"
                 cboFilterValue.Text = ""
                 _userFilter = ""
@@ -583,38 +585,26 @@ Friend Class ctrlSheet
     End Sub
 
     ''' <summary>
-    ''' Marks the selected rows deleted ("Yes") or restores them ("No") after asking.
+    ''' Marks the selected rows deleted ("Yes") or restores them ("No") after asking; with
+    ''' purgeRecords, removes for good those of them marked deleted.
     ''' </summary>
-    Private Sub DeleteSelectedRows(isDeletedValue As String)
+    Private Sub DeleteSelectedRows(isDeletedValue As String, purgeRecords As Boolean)
         Try
             If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
-            Dim keys As ArrayList = SelectedRowIDs
-            If keys.Count = 0 Then Exit Sub
-            If MessageBox.Show(If(isDeletedValue = "Yes", "Mark ", "Restore ") & keys.Count.ToString & " record(s)" & If(isDeletedValue = "Yes", " for deletion?", "?"),
-                               _tblObj._formTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
-            For Each keyID As String In keys
-                _tblObj.DeleteRecord(keyID, isDeletedValue, False)
-            Next
-            LoadData(False)
-        Catch ex As Exception
-            gLogs.WriteToLog(ex, True, "")
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' Removes the selected rows marked deleted for good, after asking.
-    ''' </summary>
-    Private Sub PurgeSelectedRows(sender As Object, e As EventArgs)
-        Try
-            If _tblObj Is Nothing OrElse _isViewOnly OrElse Not DataGridView1.Columns.Contains("IsDeleted") Then Exit Sub
             Dim keys As New ArrayList
             For Each keyID As String In SelectedRowIDs
-                If ReadDataRowByKey(keyID).Cells("IsDeleted").Value.ToString = "Yes" Then keys.Add(keyID)
+                If Not purgeRecords OrElse ReadDataRowByKey(keyID).Cells("IsDeleted").Value.ToString = "Yes" Then keys.Add(keyID)
             Next
             If keys.Count = 0 Then Exit Sub
-            If MessageBox.Show("Purge " & keys.Count.ToString & " deleted record(s)? They cannot be restored.", "Purge Deleted Records", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then Exit Sub
+            Dim question As String = If(isDeletedValue = "Yes", "Mark ", "Restore ") & keys.Count.ToString & " record(s)" & If(isDeletedValue = "Yes", " for deletion?", "?")
+            Dim title As String = _tblObj._formTitle
+            If purgeRecords Then
+                question = "Purge " & keys.Count.ToString & " deleted record(s)? They cannot be restored."
+                title = "Purge Deleted Records"
+            End If
+            If MessageBox.Show(question, title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
             For Each keyID As String In keys
-                _tblObj.DeleteRecord(keyID, "Yes", True)
+                _tblObj.DeleteRecord(keyID, isDeletedValue, purgeRecords)
             Next
             LoadData(False)
         Catch ex As Exception

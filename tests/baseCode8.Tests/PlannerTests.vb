@@ -13,6 +13,17 @@ Public Class PlannerTests
         GetType(DataGridView).GetMethod(handlerName, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid, {args})
     End Sub
 
+    ''' <summary>
+    ''' Opens the planner from the main window's button; returns its control.
+    ''' </summary>
+    Private Shared Function OpenPlanner(main As fMain) As ctrlSched
+        main.Show()
+        CType(main.Controls("btnPlanner"), Button).PerformClick()
+        Application.DoEvents()
+        Dim schedule As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = "Project Schedule")
+        Return schedule.Controls.OfType(Of ctrlSched).Single
+    End Function
+
     <Fact>
     Public Sub PlannerShowsTheTasksAndSavesADraggedTask()
         NewDatabase()
@@ -21,11 +32,7 @@ Public Class PlannerTests
         Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
 
         Using main As New fMain
-            main.Show()
-            CType(main.Controls("btnPlanner"), Button).PerformClick()
-            Application.DoEvents()
-            Dim schedule As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = "Project Schedule")
-            Dim planner As ctrlSched = schedule.Controls.OfType(Of ctrlSched).Single
+            Dim planner As ctrlSched = OpenPlanner(main)
             Dim grid As DataGridView = planner.DataGridView1
             Assert.Equal(2, grid.Rows.Count)
             Dim taskRow As DataGridViewRow = grid.Rows(1)
@@ -39,7 +46,7 @@ Public Class PlannerTests
             Next
             GridMouse(grid, "OnCellMouseUp", 1, fromCol + 3)
             planner.btnSave.PerformClick()
-            schedule.Close()
+            planner.ParentForm.Close()
             main.Close()
         End Using
         Dim saved As DataRow = fieldwork.ReadDataRow(task("KeyID").ToString, "", "", False)
@@ -54,11 +61,7 @@ Public Class PlannerTests
         Dim audit As DataRow = SaveAudit("Payroll 2027", #12/1/2026#, #4/30/2027#)
         SaveWorkpaper(audit, "Walkthrough", #2/10/2027#, #2/12/2027#)
         Using main As New fMain
-            main.Show()
-            CType(main.Controls("btnPlanner"), Button).PerformClick()
-            Application.DoEvents()
-            Dim schedule As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = "Project Schedule")
-            Dim planner As ctrlSched = schedule.Controls.OfType(Of ctrlSched).Single
+            Dim planner As ctrlSched = OpenPlanner(main)
             planner.btnMonth.PerformClick()
             Dim grid As DataGridView = planner.DataGridView1
             Dim headers As List(Of String) = grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText).ToList
@@ -67,7 +70,7 @@ Public Class PlannerTests
             Dim barColumns As List(Of String) = headers.Where(Function(h, c) taskRow.Cells(c).Style.BackColor <> Color.White AndAlso taskRow.Cells(c).Style.BackColor <> Color.Empty).ToList
             Assert.Equal({"2027 - FEB"}, barColumns)
             planner.btnDay.PerformClick()
-            schedule.Close()
+            planner.ParentForm.Close()
             main.Close()
         End Using
     End Sub
