@@ -46,6 +46,7 @@ Friend Class ctrlSheet
             .AlternatingRowsDefaultCellStyle.BackColor = Color.FromArgb(245, 248, 252)
         End With
         ToolStrip1.GripStyle = ToolStripGripStyle.Hidden
+        ToolStrip1.LayoutStyle = ToolStripLayoutStyle.Flow
         Me.Controls.Add(DataGridView1)
         Me.Controls.Add(ToolStrip1)
     End Sub

@@ -109,8 +109,9 @@ Friend Class fMain
 
     Friend Overrides Sub OpenCustomSettings()
         Dim wizard As New dlgSetup
-        If wizard.ShowSetupWizard() Then
-            gApp.IsOrgStructureHierarchy()
+        Dim savedWithOK As Boolean = wizard.ShowSetupWizard()
+        gApp.IsOrgStructureHierarchy()
+        If savedWithOK Then
             PreferencesUpdated()
             OpenPage()
         End If

@@ -134,7 +134,8 @@ Partial Module gBase
 
     ''' <summary>
     ''' Makes the database the current one: the table objects of the one before are closed, every
-    ''' table is created or brought up to date, and the default reports and the users are read.
+    ''' table is created or brought up to date, and the default reports, the users and, when next
+    ''' asked, the category captions are read.
     ''' </summary>
     Private Function UseDatabase(connStr As String) As Boolean
         For Each tableName As String In gApp.AppAllTables(False).Split("|"c)
@@ -145,6 +146,7 @@ Partial Module gBase
         Next
         _systemObjects.Clear()
         mData.CurrentConnectionString = connStr
+        gApp.OrgPrimaryCategory = ""
         If Not ValidateAppTables() Then Return False
         CreateDefaultReports()
         gApp.RefreshUserTable()
@@ -466,23 +468,37 @@ Partial Module gBase
     End Sub
 
     ''' <summary>
-    ''' The parent record the user is working in: the one its child worksheets are filtered by, or
-    ''' else the row selected on the parent table's page, or else the key handed in.
+    ''' The parent record the user is working in: a key handed in stays and only its name is found.
+    ''' With none, the one its child worksheets are filtered by, or else the row selected on the
+    ''' parent table's page, or else the parent of the row selected on an open child page.
     ''' </summary>
     Friend Sub ParentKeyAndName(ByRef parentKeyID As String, ByRef parentName As String, parentTable As String)
         Dim foundKeyID As String = ""
-        For Each tableName As String In gApp.AppAllTables(False).Split("|"c)
-            Dim childObj As objTbl = gApp.ReferenceToTableObject(tableName)
-            If childObj IsNot Nothing AndAlso childObj._parentTable = parentTable AndAlso childObj._sheet IsNot Nothing AndAlso childObj._sheet.CurrentParentKeyID.Length > 0 Then
-                foundKeyID = childObj._sheet.CurrentParentKeyID
-                Exit For
+        Dim childTables() As String = gApp.AppAllTables(False).Split("|"c)
+        If parentKeyID.Length = 0 Then
+            For Each tableName As String In childTables
+                Dim childObj As objTbl = gApp.ReferenceToTableObject(tableName)
+                If childObj IsNot Nothing AndAlso childObj._parentTable = parentTable AndAlso childObj._sheet IsNot Nothing AndAlso childObj._sheet.CurrentParentKeyID.Length > 0 Then
+                    foundKeyID = childObj._sheet.CurrentParentKeyID
+                    Exit For
+                End If
+            Next
+            Dim parentPage As objTbl = gApp.ReferenceToTableObject(parentTable)
+            If foundKeyID.Length = 0 AndAlso parentPage IsNot Nothing AndAlso parentPage._sheet IsNot Nothing Then foundKeyID = parentPage._sheet.CurrentRecordKeyID
+            If foundKeyID.Length = 0 Then
+                For Each tableName As String In childTables
+                    Dim childObj As objTbl = gApp.ReferenceToTableObject(tableName)
+                    If childObj IsNot Nothing AndAlso childObj._parentTable = parentTable AndAlso childObj._sheet IsNot Nothing AndAlso childObj._sheet.CurrentRecordKeyID.Length > 0 Then
+                        Dim childRow As DataRow = childObj.ReadDataRow(childObj._sheet.CurrentRecordKeyID, "", "", False)
+                        If childRow IsNot Nothing Then foundKeyID = childRow(childObj._parentKeyFld).ToString
+                        If foundKeyID.Length > 0 Then Exit For
+                    End If
+                Next
             End If
-        Next
-        Dim parentObj As objTbl = gApp.ReferenceToTableObject(parentTable)
-        If foundKeyID.Length = 0 AndAlso parentObj IsNot Nothing AndAlso parentObj._sheet IsNot Nothing Then foundKeyID = parentObj._sheet.CurrentRecordKeyID
-        If foundKeyID.Length > 0 Then parentKeyID = foundKeyID
+            parentKeyID = foundKeyID
+        End If
         Dim wasInit As Boolean = False
-        parentObj = ReferenceToTableObject(wasInit, parentTable)
+        Dim parentObj As objTbl = ReferenceToTableObject(wasInit, parentTable)
         parentName = If(parentKeyID.Length > 0 AndAlso parentObj IsNot Nothing, ReadFieldValueByKey(parentTable, parentObj._navigatorFld, parentKeyID, False), "")
     End Sub
 

@@ -606,7 +606,7 @@ Class objFieldwork : Inherits objTbl
                         ' not risk 2 of the same process.
                         filter &= " AND R_No = " & rNo.ToString
                     Case "Control"
-                        filter &= " AND C_No = " & cNo.ToString
+                        filter &= " AND R_No = " & rNo.ToString & " AND C_No = " & cNo.ToString
                         'Other field work types only have process numbers
 
                 End Select

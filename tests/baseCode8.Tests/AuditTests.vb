@@ -29,19 +29,24 @@ Public Class AuditTests
     End Sub
 
     <Fact>
-    Public Sub DeletedProcessPurgedFromThePageTakesItsRiskAndControl()
+    Public Sub DeletedControlSparesItsNumberUnderAnotherRiskAndAPurgedProcessTakesAll()
         NewDatabase()
         Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
         Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
         Dim process As DataRow = SaveWorkpaper(audit, "Payroll")
-        For Each doc As String() In {New String() {"Process", "1", "0", "0"}, New String() {"Risk", "1", "1", "0"}, New String() {"Control", "1", "1", "1"}}
+        Dim docs As New List(Of DataRow)
+        For Each doc As String() In {New String() {"Process", "1", "0", "0"}, New String() {"Risk", "1", "1", "0"}, New String() {"Control", "1", "1", "1"}, New String() {"Risk", "1", "2", "0"}, New String() {"Control", "1", "2", "1"}}
             Dim wp As DataRow = If(doc(0) = "Process", process, SaveWorkpaper(audit, doc(0) & " of payroll"))
             wp("Workpaper_Type") = doc(0)
+            wp(doc(0) & "_Subject") = doc(0) & " " & doc(2) & "." & doc(3)
             wp("P_No") = CInt(doc(1))
             wp("R_No") = CInt(doc(2))
             wp("C_No") = CInt(doc(3))
             Assert.Equal(1, fieldwork.SaveDataRow(wp, False, False, True))
+            docs.Add(wp)
         Next
+        Assert.True(fieldwork.DeleteRecord(docs(2)("KeyID").ToString, "Yes", False))
+        Assert.Equal("No", fieldwork.ReadDataRow(docs(4)("KeyID").ToString, "", "", False)("IsDeleted").ToString)
         Assert.True(fieldwork.DeleteRecord(process("KeyID").ToString, "Yes", False))
         gBase.OpenNextPage(gApp._tblAuditFieldwork, "", True, "")
         Try
@@ -57,13 +62,22 @@ Public Class AuditTests
     End Sub
 
     <Fact>
-    Public Sub AddDocumentFromTheFieldworkPageAloneAddsItUnderTheSelectedRowsAudit()
+    Public Sub AddDocumentFromTheFieldworkPageAddsItUnderTheSelectedRowsAudit()
         NewDatabase()
         Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
         Dim wp As DataRow = SaveWorkpaper(audit, "Payroll controls")
+        Dim otherAudit As DataRow = SaveAudit("Cash 2027", #3/1/2027#, #3/31/2027#)
+        Dim audits As objTbl = TableObject(gApp._tblAuditActivity)
         Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        gBase.OpenNextPage(gApp._tblAuditActivity, "", True, "")
         gBase.OpenNextPage(gApp._tblAuditFieldwork, "", True, "")
         Try
+            ' The audit page shows the other audit; a key handed in stays and gets its own name.
+            audits._sheet.SelectRowByKey(otherAudit("KeyID").ToString, False)
+            Dim auditKey As String = audit("KeyID").ToString
+            Dim auditName As String = ""
+            gBase.ParentKeyAndName(auditKey, auditName, gApp._tblAuditActivity)
+            Assert.Equal("Payroll 2027", auditName)
             fieldwork._sheet.SelectRowByKey(wp("KeyID").ToString, False)
             WhenShown(Of Form)(Sub(list)
                                    list.Controls.OfType(Of ListBox).Single.SelectedItem = "NEW Audit Program"
@@ -79,8 +93,14 @@ Public Class AuditTests
             Assert.NotNull(program)
             Assert.Equal(audit("KeyID"), program("Audit_Activity_KeyID"))
             Assert.Equal(program("KeyID").ToString, editedKey)
+            ' With the audit page closed and no key handed in, the selected row's audit is found.
+            audits.CloseObject()
+            auditKey = ""
+            gBase.ParentKeyAndName(auditKey, auditName, gApp._tblAuditActivity)
+            Assert.Equal(audit("KeyID").ToString, auditKey)
         Finally
             fieldwork.CloseObject()
+            audits.CloseObject()
         End Try
     End Sub
 
