@@ -1,18 +1,21 @@
 Imports System.Data.Common
 
 ''' <summary>
-''' Saves, queries and table lists for the server and Access engines: SQL Server connection
-''' strings run through SqlClient, every other connection string through OLE DB.
+''' Saves, queries and table lists for the server and Access engines, and the saves and queries
+''' of SQLite: SQL Server connection strings run through SqlClient, SQLite ones through
+''' System.Data.SQLite, every other connection string through OLE DB.
 ''' </summary>
 Friend NotInheritable Class gDataOLEDB
 
     Friend Shared Function NewConnection(ByVal connStr As String) As DbConnection
         If mData.IsConnStrSQL(connStr) Then Return New SqlClient.SqlConnection(connStr)
+        If mData.IsConnStrSQLIte(connStr) Then Return New SQLite.SQLiteConnection(connStr)
         Return New OleDb.OleDbConnection(connStr)
     End Function
 
     Private Shared Function NewAdapter(ByVal cmd As DbCommand) As DbDataAdapter
         If TypeOf cmd Is SqlClient.SqlCommand Then Return New SqlClient.SqlDataAdapter(CType(cmd, SqlClient.SqlCommand))
+        If TypeOf cmd Is SQLite.SQLiteCommand Then Return New SQLite.SQLiteDataAdapter(CType(cmd, SQLite.SQLiteCommand))
         Return New OleDb.OleDbDataAdapter(CType(cmd, OleDb.OleDbCommand))
     End Function
 

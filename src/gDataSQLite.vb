@@ -25,17 +25,9 @@ Friend NotInheritable Class gDataSQLite
     End Function
 
     Friend Shared Function ReadDataTable(ByVal connStr As String, ByVal tableName As String, ByVal selectQry As String, Optional ByVal showMessage As Boolean = True) As DataTable
-        Dim thisTbl As DataTable = Nothing
-        Try
-            If selectQry.Length = 0 Then selectQry = "SELECT * FROM [" & tableName & "]"
-            Using conn As New SQLiteConnection(connStr), adapter As New SQLiteDataAdapter(selectQry, conn)
-                thisTbl = New DataTable(tableName)
-                adapter.Fill(thisTbl)
-            End Using
-        Catch ex As Exception
-            thisTbl = Nothing
-            gLogs.WriteToLog(ex, showMessage, selectQry)
-        End Try
+        If selectQry.Length = 0 Then selectQry = "SELECT * FROM [" & tableName & "]"
+        Dim thisTbl As DataTable = gDataOLEDB.ExecuteReadDataQuery(connStr, selectQry, showMessage)
+        If thisTbl IsNot Nothing Then thisTbl.TableName = tableName
         Return thisTbl
     End Function
 
@@ -47,29 +39,9 @@ Friend NotInheritable Class gDataSQLite
         Return gDataOLEDB.CreateUpdateQuery(whereClause, tableName, fldNames, isNewRecord)
     End Function
 
-    Private Shared Sub BindRow(ByVal cmd As SQLiteCommand, ByVal dRow As DataRow, ByVal names() As String, ByVal types() As String)
-        cmd.Parameters.Clear()
-        For i As Integer = 0 To names.GetUpperBound(0)
-            Dim value As Object = DBNull.Value
-            If dRow.Table.Columns.Contains(names(i)) Then value = mData.FieldValueForSave(dRow(names(i)), If(i <= types.GetUpperBound(0), types(i), ""))
-            cmd.Parameters.AddWithValue("@p" & i.ToString, value)
-        Next
-    End Sub
-
     Friend Shared Function SaveDataRow(ByRef dRow As DataRow, ByVal connStr As String, ByVal updateQry As String, ByVal fldNames As String, ByVal fldTypes As String,
                                        ByVal isNewRecord As Boolean, Optional ByVal showMessage As Boolean = True) As Integer
-        Dim rowAdds As Integer = -1
-        Try
-            Using conn As New SQLiteConnection(connStr), cmd As New SQLiteCommand(updateQry, conn)
-                conn.Open()
-                BindRow(cmd, dRow, fldNames.Split("|"c), fldTypes.Split("|"c))
-                rowAdds = cmd.ExecuteNonQuery()
-            End Using
-        Catch ex As Exception
-            rowAdds = -1
-            gLogs.WriteToLog(ex, showMessage, updateQry)
-        End Try
-        Return rowAdds
+        Return gDataOLEDB.SaveDataRow(dRow, connStr, updateQry, fldNames, fldTypes, False, isNewRecord, showMessage)
     End Function
 
     ''' <summary>
@@ -78,28 +50,7 @@ Friend NotInheritable Class gDataSQLite
     ''' </summary>
     Friend Shared Function SaveDataTable(ByRef thisTbl As DataTable, ByVal connStr As String, ByVal updateQry As String, ByVal tableName As String, ByVal fldNames As String, ByVal fldTypes As String,
                                          ByVal isNewRecord As Boolean, Optional ByVal showMessage As Boolean = True, Optional ByVal keyFldName As String = "", Optional ByVal navFldName As String = "") As Integer
-        Dim rowAdds As Integer = 0
-        Try
-            If keyFldName.Length = 0 Then keyFldName = FLD_KEYID
-            If Not isNewRecord AndAlso Not updateQry.ToUpper.Contains(" WHERE ") Then updateQry &= " WHERE [" & keyFldName & "] = @key"
-            Dim names() As String = fldNames.Split("|"c), types() As String = fldTypes.Split("|"c)
-            Using conn As New SQLiteConnection(connStr)
-                conn.Open()
-                Using trans As SQLiteTransaction = conn.BeginTransaction(), cmd As New SQLiteCommand(updateQry, conn, trans)
-                    For Each dRow As DataRow In thisTbl.Rows
-                        If dRow.RowState = DataRowState.Deleted Then Continue For
-                        BindRow(cmd, dRow, names, types)
-                        If Not isNewRecord Then cmd.Parameters.AddWithValue("@key", dRow(keyFldName).ToString)
-                        rowAdds += cmd.ExecuteNonQuery()
-                    Next
-                    trans.Commit()
-                End Using
-            End Using
-        Catch ex As Exception
-            rowAdds = -1
-            gLogs.WriteToLog(ex, showMessage, updateQry)
-        End Try
-        Return rowAdds
+        Return gDataOLEDB.SaveDataTable(thisTbl, connStr, updateQry, tableName, fldNames, fldTypes, False, isNewRecord, showMessage, keyFldName, navFldName)
     End Function
 
     ''' <summary>
@@ -107,27 +58,7 @@ Friend NotInheritable Class gDataSQLite
     ''' changes back. A failing query returns 0 and changes nothing.
     ''' </summary>
     Friend Shared Function ExecuteUpdateQueryArray(ByVal connStr As String, ByRef queryAry() As String, Optional ByVal testQueryOnly As Boolean = False, Optional ByVal showMessage As Boolean = True) As Integer
-        Dim rowAdds As Integer = 0
-        Dim lastQry As String = ""
-        Try
-            Using conn As New SQLiteConnection(connStr)
-                conn.Open()
-                Using trans As SQLiteTransaction = conn.BeginTransaction()
-                    For Each qry As String In queryAry
-                        lastQry = qry
-                        If qry Is Nothing OrElse qry.Trim.Length = 0 Then Continue For
-                        Using cmd As New SQLiteCommand(qry, conn, trans)
-                            rowAdds += Math.Max(cmd.ExecuteNonQuery(), 0)
-                        End Using
-                    Next
-                    If testQueryOnly Then trans.Rollback() Else trans.Commit()
-                End Using
-            End Using
-        Catch ex As Exception
-            rowAdds = 0
-            gLogs.WriteToLog(ex, showMessage, lastQry)
-        End Try
-        Return rowAdds
+        Return gDataOLEDB.ExecuteUpdateQueryArray(connStr, queryAry, False, testQueryOnly, showMessage)
     End Function
 
     Friend Shared Function ExecuteUpdateQuery(ByVal connStr As String, ByVal updateQry As String, Optional ByVal testQueryOnly As Boolean = False, Optional ByVal showMessage As Boolean = True) As Integer
