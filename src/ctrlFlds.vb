@@ -178,7 +178,7 @@ Friend Class ctrlFlds
             Dim att As New ctrlAttach With {.ReadOnlyList = isReadOnly}
             ' Kept as a lambda: _AttachmentsChanged passes no sender, so only the lambda knows
             ' which field's attachments changed.
-            AddHandler att._AttachmentsChanged, Sub() If Not _loading Then RaiseAction(fieldName, "", att.AttachmentCount.ToString, mCtrlAction.addNewAttachment)
+            AddHandler att._AttachmentsChanged, Sub() RaiseAction(fieldName, "", att.AttachmentCount.ToString, mCtrlAction.addNewAttachment)
             ctrl = att
             height = 96
         Else
@@ -290,7 +290,7 @@ Friend Class ctrlFlds
 
     Private Sub CheckBox_CheckedChanged(sender As Object, e As EventArgs)
         Dim chk As CheckBox = CType(sender, CheckBox)
-        If Not _loading Then RaiseAction(chk.Name, "", If(chk.Checked, "Yes", "No"), mCtrlAction.gridButton)
+        RaiseAction(chk.Name, "", If(chk.Checked, "Yes", "No"), mCtrlAction.gridButton)
     End Sub
 
     Private Sub ComboBox_SelectionChangeCommitted(sender As Object, e As EventArgs)
@@ -403,7 +403,7 @@ Friend Class ctrlFlds
             Dim wasInit As Boolean = False
             Dim childObj As objTbl = gBase.ReferenceToTableObject(wasInit, childTable)
             If childObj Is Nothing Then Exit Sub
-            Dim rows As DataTable = gBase.ReadTableData(childTable, False, 0, childObj._parentKeyFld & " = '" & parentKey.Replace("'", "''") & "' AND IsDeleted = 'No'", childObj._defSort, False, False)
+            Dim rows As DataTable = childObj.ReadTableData(False, 0, childObj._parentKeyFld & " = '" & parentKey.Replace("'", "''") & "' AND IsDeleted = 'No'", "")
             If rows Is Nothing Then Exit Sub
             For Each dRow As DataRow In rows.Rows
                 lst.Items.Add(dRow(childObj._navigatorFld).ToString)
@@ -462,14 +462,10 @@ Friend Class ctrlFlds
     End Sub
 
     Private Function RowValueText(dRow As DataRow, fieldName As String) As String
-        Dim value As Object = dRow(fieldName)
-        If IsDBNull(value) OrElse value Is Nothing Then Return ""
-        If TypeOf value Is Date Then
-            Dim fmt As String = ""
-            _fldFormats.TryGetValue(fieldName, fmt)
-            Return If(fmt = "dt", CDate(value).ToString("g"), CDate(value).ToShortDateString)
-        End If
-        Return value.ToString
+        Dim fmt As String = ""
+        _fldFormats.TryGetValue(fieldName, fmt)
+        ' Only the date format applies here; numbers show as stored.
+        Return gText.FormatFieldValue(dRow(fieldName), "", If(fmt = "dt", "dt", ""))
     End Function
 
     ''' <summary>

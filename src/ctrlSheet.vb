@@ -115,7 +115,6 @@ Friend Class ctrlSheet
         InitializeControl(tblObj._parentTable, tblObj._parentKeyFld, tblObj._tableName, tblObj._keyFld, tblObj._navigatorFld, tblObj._fldNames, tblObj._fldLabels,
                           tblObj._fldTypes, tblObj._fldFormats, tblObj._fldVisible, tblObj._fldControls, tblObj._colorFld, tblObj._defSort, 0, True)
         _fldWidths = mData.DesignParts(tblObj._fldWidths, _fldNames.Length)
-        _userPrefsKey = tblObj._tableName & "-Worksheet"
         BuildToolbar()
     End Sub
 
@@ -377,8 +376,10 @@ Friend Class ctrlSheet
     Private Sub ApplyColors()
         If _tblObj Is Nothing Then Exit Sub
         Dim condFld As String = If(gPrefs.UserPrefRead(_userPrefsKey, "CondFmtDisabled", False) = "1", "", _tblObj._condFmtValueField)
-        Dim condValues() As String = If(gPrefs.UserPrefRead(_userPrefsKey, "CondFmtValues", False).Length > 0, gPrefs.UserPrefRead(_userPrefsKey, "CondFmtValues", False), _tblObj._condFmtFieldValues).Split("|"c)
-        Dim condColors() As String = If(gPrefs.UserPrefRead(_userPrefsKey, "CondFmtColors", False).Length > 0, gPrefs.UserPrefRead(_userPrefsKey, "CondFmtColors", False), _tblObj._condFmtFieldColors).Split("|"c)
+        Dim condValuesPref As String = gPrefs.UserPrefRead(_userPrefsKey, "CondFmtValues", False)
+        Dim condColorsPref As String = gPrefs.UserPrefRead(_userPrefsKey, "CondFmtColors", False)
+        Dim condValues() As String = If(condValuesPref.Length > 0, condValuesPref, _tblObj._condFmtFieldValues).Split("|"c)
+        Dim condColors() As String = If(condColorsPref.Length > 0, condColorsPref, _tblObj._condFmtFieldColors).Split("|"c)
         Dim rowValues() As String = gPrefs.UserPrefRead(_userPrefsKey, "ColorFieldValues", False).Split("|"c)
         Dim rowColors() As String = gPrefs.UserPrefRead(_userPrefsKey, "ColorFieldColors", False).Split("|"c)
         Dim rowColorsOff As Boolean = gPrefs.UserPrefRead(_userPrefsKey, "ColorFieldDisabled", False) = "1"
@@ -512,7 +513,10 @@ Friend Class ctrlSheet
 
     Friend Sub SelectRowByKey(keyID As String, showMessage As Boolean)
         Dim dgvRow As DataGridViewRow = ReadDataRowByKey(keyID)
-        If dgvRow Is Nothing Then Exit Sub
+        If dgvRow IsNot Nothing Then SelectRow(dgvRow)
+    End Sub
+
+    Private Sub SelectRow(dgvRow As DataGridViewRow)
         DataGridView1.ClearSelection()
         ' The current cell goes to the row's first visible cell (Mono's GetFirstColumn finds none).
         For Each col As DataGridViewColumn In DataGridView1.Columns
@@ -530,9 +534,9 @@ Friend Class ctrlSheet
     Friend Function SelectNextRow(keyID As String, showMessage As Boolean) As String
         Dim dgvRow As DataGridViewRow = ReadDataRowByKey(keyID)
         If dgvRow Is Nothing OrElse dgvRow.Index >= DataGridView1.Rows.Count - 1 Then Return ""
-        Dim nextKey As String = DataGridView1.Rows(dgvRow.Index + 1).Cells(_keyFld).Value.ToString
-        SelectRowByKey(nextKey, showMessage)
-        Return nextKey
+        Dim nextRow As DataGridViewRow = DataGridView1.Rows(dgvRow.Index + 1)
+        SelectRow(nextRow)
+        Return nextRow.Cells(_keyFld).Value.ToString
     End Function
 #End Region
 
@@ -548,9 +552,7 @@ Friend Class ctrlSheet
     Private Sub AddRecord()
         Try
             If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
-            Dim parentName As String = ""
-            If _parentKeyID.Length > 0 Then parentName = gBase.ReadFieldValueByKey(_tblObj._parentTable, _tblObj._parentNavFld, _parentKeyID, False)
-            _tblObj.AddEditRecord("", True, False, False, _parentKeyID, parentName, True, True)
+            _tblObj.AddEditRecord("", True, False, False, _parentKeyID, "", True, True)
             LoadData(False)
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")
@@ -573,13 +575,11 @@ Friend Class ctrlSheet
             If _tblObj Is Nothing OrElse _isViewOnly Then Exit Sub
             Dim keys As ArrayList = SelectedRowIDs
             Dim copyNo As Integer = 0
-            Dim lastKey As String = ""
+            ' Each saved copy reloads the sheet and selects itself.
             For Each keyID As String In keys
                 copyNo += 1
-                Dim newRow As DataRow = _tblObj.CopyRecord(keyID, copyNo.ToString)
-                If newRow IsNot Nothing Then lastKey = newRow(_keyFld).ToString
+                _tblObj.CopyRecord(keyID, copyNo.ToString)
             Next
-            LoadData(False, lastKey)
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")
         End Try
@@ -672,9 +672,10 @@ Friend Class ctrlSheet
     Private Sub cboFilterField_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboFilterField.SelectedIndexChanged
         Try
             If _tblObj Is Nothing OrElse cboFilterField.SelectedItem Is Nothing Then Exit Sub
-            gPrefs.UserPrefSave(_userPrefsKey, "FilterField", cboFilterField.SelectedItem.ToString, False)
-            cboFilterValue.Items.Clear()
             Dim fld As String = cboFilterField.SelectedItem.ToString
+            ' The field restored when the toolbar is built is already the saved one.
+            If fld <> gPrefs.UserPrefRead(_userPrefsKey, "FilterField", False) Then gPrefs.UserPrefSave(_userPrefsKey, "FilterField", fld, False)
+            cboFilterValue.Items.Clear()
             Dim values As ArrayList = If(fld = _tblObj._parentNavFld, gBase.ReadFieldList(_tblObj._parentTable, fld, mData.FILTER_ACTIVE, "", False, False), gBase.ReadFieldList(_tableName, fld, _parentFilter, "", False, False))
             If values IsNot Nothing Then cboFilterValue.Items.AddRange(values.ToArray)
         Catch ex As Exception

@@ -67,9 +67,9 @@ Friend Class dlgLibrary
         _auditName = auditName
         _auditKeyID = auditKeyID
         Me.Text = "Add From the Libraries - " & auditName
-        LoadLibrary(tvProcess, "Process Library", gApp._tblLibProcess, "Process_Subject", "Library_Process_ID", "Process_Description")
-        LoadLibrary(tvRisk, "Risk Library", gApp._tblLibRisk, "Risk_Group", "Library_Risk_ID", "Risk_Description")
-        LoadLibrary(tvControl, "Control Library", gApp._tblLibControl, "Control_Group", "Library_Control_ID", "Control_Description")
+        tvProcess__DataLoadTreeview("", False)
+        tvRisk__DataLoadTreeview("", False)
+        tvControl__DataLoadTreeview("", False)
         gForms.LocateMe(Me, True, "", False, True)
     End Sub
 
