@@ -38,10 +38,12 @@ Partial Module gBase
     ''' auto-login is on, else the login dialog (three tries). False ends the program.
     ''' </summary>
     Friend Function LoginAtStart() As Boolean
-        _userName = ""
-        _userIsAdmin = False
-        _userLoggedIn = False
-        If Not SecurityEnabled() Then Return True
+        If Not SecurityEnabled() Then
+            _userName = ""
+            _userIsAdmin = False
+            _userLoggedIn = False
+            Return True
+        End If
         If SecurityWindowsLoginEnabled() Then
             Dim users As ArrayList = ReadFieldList(_tblSysSecurity, "User_Name", mData.FILTER_ACTIVE, "", False, False)
             If users IsNot Nothing Then

@@ -222,9 +222,10 @@ Partial Module gBase
             Dim wasInit As Boolean = False
             Dim reportObj As objTbl = ReferenceToTableObject(wasInit, _tblSysReports)
             reportObj._isBatchEditing = True
+            ' The tables that have a titled report, read once; when the read fails none is added.
+            Dim tablesWithReports As ArrayList = ReadFieldList(_tblSysReports, "Menu_Table", "Report_Title IS NOT NULL AND Report_Title <> ''", "", False, False)
             For Each tableName As String In gApp.TABLES_CUSTOM.Split("|"c)
-                Dim existing As ArrayList = ReadFieldList(_tblSysReports, "Report_Title", "Menu_Table = '" & tableName & "'", "", False, False)
-                If existing Is Nothing OrElse existing.Count > 0 Then Continue For
+                If tablesWithReports Is Nothing OrElse tablesWithReports.Contains(tableName) Then Continue For
                 Dim tblObj As objTbl = ReferenceToTableObject(wasInit, tableName)
                 If tblObj Is Nothing Then Continue For
                 Dim names() As String = tblObj._fldNames.Split("|"c)
@@ -292,10 +293,10 @@ Partial Module gBase
         For Each dRow As DataRow In attachments.Rows
             Dim filePath As String = DetachAttachmentFromDataRow(dRow, False, True, False, folder, False)
             If filePath.Length = 0 Then Continue For
-            Select Case IO.Path.GetExtension(filePath).ToLower
-                Case ".pdf"
+            Select Case gFiles.FileTypeByFileExtension(filePath)
+                Case "PDF"
                     pdfFiles.Add(filePath)
-                Case ".jpg", ".jpeg", ".png", ".bmp", ".gif", ".tif", ".tiff"
+                Case "Image"
                     Dim pdfPath As String = IO.Path.ChangeExtension(filePath, ".pdf")
                     Using img As New Bitmap(filePath)
                         If gPDFUtils.SaveImagesAsPDF(New List(Of Bitmap) From {img}, pdfPath) Then pdfFiles.Add(pdfPath)

@@ -37,7 +37,7 @@ Partial Module gBase
         If Not opened Then
             Dim newPath As String = IO.Path.Combine(gPrefs.PrefsFolder, My.Application.Info.AssemblyName & ".db")
             If Not IO.File.Exists(newPath) Then gDataSQLite.CreateDatabase(newPath)
-            opened = OpenDatabase(mData.CreateSQLiteConnectionString(newPath))
+            OpenDatabase(mData.CreateSQLiteConnectionString(newPath))
         End If
         If Not LoginAtStart() Then Return False
         gApp.IsOrgStructureHierarchy()
@@ -106,16 +106,11 @@ Partial Module gBase
                 Return False
             End If
             Dim previousConn As String = mData.CurrentConnectionString
-            Dim previousUserName As String = _userName
-            Dim previousUserIsAdmin As Boolean = _userIsAdmin
-            Dim previousUserLoggedIn As Boolean = _userLoggedIn
             If Not UseDatabase(connStr) Then Return False
             If previousConn.Length > 0 Then
+                ' A refused login leaves the user of the other database logged in.
                 If Not LoginAtStart() Then
                     UseDatabase(previousConn)
-                    _userName = previousUserName
-                    _userIsAdmin = previousUserIsAdmin
-                    _userLoggedIn = previousUserLoggedIn
                     Return False
                 End If
                 gApp.IsOrgStructureHierarchy()
@@ -473,29 +468,25 @@ Partial Module gBase
     ''' parent table's page, or else the parent of the row selected on an open child page.
     ''' </summary>
     Friend Sub ParentKeyAndName(ByRef parentKeyID As String, ByRef parentName As String, parentTable As String)
-        Dim foundKeyID As String = ""
-        Dim childTables() As String = gApp.AppAllTables(False).Split("|"c)
         If parentKeyID.Length = 0 Then
-            For Each tableName As String In childTables
+            Dim openChildren As New List(Of objTbl)
+            For Each tableName As String In gApp.AppAllTables(False).Split("|"c)
                 Dim childObj As objTbl = gApp.ReferenceToTableObject(tableName)
-                If childObj IsNot Nothing AndAlso childObj._parentTable = parentTable AndAlso childObj._sheet IsNot Nothing AndAlso childObj._sheet.CurrentParentKeyID.Length > 0 Then
-                    foundKeyID = childObj._sheet.CurrentParentKeyID
-                    Exit For
-                End If
+                If childObj IsNot Nothing AndAlso childObj._parentTable = parentTable AndAlso childObj._sheet IsNot Nothing Then openChildren.Add(childObj)
+            Next
+            For Each childObj As objTbl In openChildren
+                parentKeyID = childObj._sheet.CurrentParentKeyID
+                If parentKeyID.Length > 0 Then Exit For
             Next
             Dim parentPage As objTbl = gApp.ReferenceToTableObject(parentTable)
-            If foundKeyID.Length = 0 AndAlso parentPage IsNot Nothing AndAlso parentPage._sheet IsNot Nothing Then foundKeyID = parentPage._sheet.CurrentRecordKeyID
-            If foundKeyID.Length = 0 Then
-                For Each tableName As String In childTables
-                    Dim childObj As objTbl = gApp.ReferenceToTableObject(tableName)
-                    If childObj IsNot Nothing AndAlso childObj._parentTable = parentTable AndAlso childObj._sheet IsNot Nothing AndAlso childObj._sheet.CurrentRecordKeyID.Length > 0 Then
-                        Dim childRow As DataRow = childObj.ReadDataRow(childObj._sheet.CurrentRecordKeyID, "", "", False)
-                        If childRow IsNot Nothing Then foundKeyID = childRow(childObj._parentKeyFld).ToString
-                        If foundKeyID.Length > 0 Then Exit For
-                    End If
+            If parentKeyID.Length = 0 AndAlso parentPage IsNot Nothing AndAlso parentPage._sheet IsNot Nothing Then parentKeyID = parentPage._sheet.CurrentRecordKeyID
+            If parentKeyID.Length = 0 Then
+                For Each childObj As objTbl In openChildren
+                    Dim childRow As DataRow = childObj.ReadDataRow(childObj._sheet.CurrentRecordKeyID, "", "", False)
+                    If childRow IsNot Nothing Then parentKeyID = childRow(childObj._parentKeyFld).ToString
+                    If parentKeyID.Length > 0 Then Exit For
                 Next
             End If
-            parentKeyID = foundKeyID
         End If
         Dim wasInit As Boolean = False
         Dim parentObj As objTbl = ReferenceToTableObject(wasInit, parentTable)
@@ -554,8 +545,9 @@ Partial Module gBase
             Dim qry As String = "SELECT * FROM " & tableName
             If filterText.Length > 0 Then qry &= " WHERE " & filterText
             If sortText.Length > 0 Then qry &= " ORDER BY " & sortText
-            If numberOfRows > 0 AndAlso mData.IsConnStrSQLIte(connStr) Then qry &= " LIMIT " & numberOfRows.ToString
-            Return gData.ReadDataTable(connStr, qry, "", tableName, "", "", "", filterText, sortText, If(mData.IsConnStrSQLIte(connStr), 0, numberOfRows), showMessage)
+            Dim isSQLite As Boolean = mData.IsConnStrSQLIte(connStr)
+            If numberOfRows > 0 AndAlso isSQLite Then qry &= " LIMIT " & numberOfRows.ToString
+            Return gData.ReadDataTable(connStr, qry, "", tableName, "", "", "", filterText, sortText, If(isSQLite, 0, numberOfRows), showMessage)
         Catch ex As Exception
             gLogs.WriteToLog(ex, showMessage, "")
         End Try
@@ -686,7 +678,7 @@ Partial Module gBase
             Dim calc As String = calcs(i)
             Dim fld As String = names(i)
             If calc.Length = 0 OrElse Not dRow.Table.Columns.Contains(fld) Then Continue For
-            Dim isEmpty As Boolean = IsDBNull(dRow(fld)) OrElse dRow(fld).ToString.Length = 0
+            Dim isEmpty As Boolean = Not mData.FieldHasValue(dRow, fld)
             If calc.StartsWith("@DEFAULT(") Then
                 If isEmpty Then SetRowValue(dRow, fld, calc.Substring(9).TrimEnd(")"c))
             ElseIf calc = "@EDITOR" Then
@@ -722,26 +714,26 @@ Partial Module gBase
         If dRow Is Nothing Then Return False
         ApplyFieldCalcs(dRow, fldNames, fldCalcs, isNewRecord, True)
         Dim names() As String = fldNames.Split("|"c)
-        Dim types() As String = fldTypes.Split("|"c)
-        Dim lengths() As String = fldLengths.Split("|"c)
-        Dim required() As String = fldRequired.Split("|"c)
+        Dim types() As String = mData.DesignParts(fldTypes, names.Length)
+        Dim lengths() As String = mData.DesignParts(fldLengths, names.Length)
+        Dim required() As String = mData.DesignParts(fldRequired, names.Length)
         Dim msg As String = ""
         For i As Integer = 0 To names.GetUpperBound(0)
             If Not dRow.Table.Columns.Contains(names(i)) Then Continue For
             Dim value As String = If(IsDBNull(dRow(names(i))), "", dRow(names(i)).ToString)
-            Dim label As String = FieldLabel(names(i), fldNames, fldLabels)
-            Dim fldType As String = If(i <= types.GetUpperBound(0), types(i).ToUpper, "")
-            If i <= required.GetUpperBound(0) AndAlso required(i) = "x" AndAlso value.Trim.Length = 0 Then
-                msg = "Please enter the " & label & "."
+            Dim fldType As String = types(i).ToUpper
+            ' {0} stands for the field's label, looked up only for a message.
+            If required(i) = "x" AndAlso value.Trim.Length = 0 Then
+                msg = "Please enter the {0}."
             ElseIf value.Length > 0 AndAlso fldType = mData.FLDTYPE_DATE AndAlso Not IsDate(value) Then
-                msg = "The " & label & " must be a date."
+                msg = "The {0} must be a date."
             ElseIf value.Length > 0 AndAlso (fldType = mData.FLDTYPE_INT OrElse fldType = mData.FLDTYPE_BIGINT OrElse fldType = mData.FLDTYPE_NUMERIC OrElse fldType = mData.FLDTYPE_DECIMAL) AndAlso Not IsNumeric(value) Then
-                msg = "The " & label & " must be a number."
-            ElseIf fldType = mData.FLDTYPE_VARCHAR AndAlso i <= lengths.GetUpperBound(0) AndAlso IsNumeric(lengths(i)) AndAlso CInt(lengths(i)) > 0 AndAlso value.Length > CInt(lengths(i)) Then
-                msg = "The " & label & " can hold at most " & lengths(i) & " characters."
+                msg = "The {0} must be a number."
+            ElseIf fldType = mData.FLDTYPE_VARCHAR AndAlso IsNumeric(lengths(i)) AndAlso CInt(lengths(i)) > 0 AndAlso value.Length > CInt(lengths(i)) Then
+                msg = "The {0} can hold at most " & lengths(i) & " characters."
             End If
             If msg.Length > 0 Then
-                If promptUser Then MessageBox.Show(msg, "Please Check This Record", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                If promptUser Then MessageBox.Show(msg.Replace("{0}", FieldLabel(names(i), fldNames, fldLabels)), "Please Check This Record", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return False
             End If
         Next
