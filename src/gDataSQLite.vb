@@ -124,8 +124,7 @@ Friend NotInheritable Class gDataSQLite
         Dim queries As New List(Of String)
         Try
             Dim existing As Object(,) = Nothing
-            If TableExists(connStr, tableName) Then
-                ReadSchema(existing, connStr, tableName, False, True)
+            If ReadSchema(existing, connStr, tableName, False, True) Then
                 Dim have As New List(Of String)
                 For i As Integer = 0 To existing.GetUpperBound(0)
                     have.Add(existing(i, 1).ToString.ToUpper)
@@ -147,7 +146,8 @@ Friend NotInheritable Class gDataSQLite
             End If
             If queries.Count = 0 Then Return True
             Dim qryAry() As String = queries.ToArray
-            fldsUpdated = ExecuteUpdateQueryArray(connStr, qryAry, False, True) >= 0 AndAlso TableExists(connStr, tableName)
+            ExecuteUpdateQueryArray(connStr, qryAry, False, True)
+            fldsUpdated = TableExists(connStr, tableName)
             Return fldsUpdated
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")

@@ -237,68 +237,6 @@ Friend Class objImages
     End Sub
 
     ''' <summary>
-    ''' Fills the list controls of visible fields only; the names handled here are passed on to
-    ''' FillListBoxes, which fills the remaining cbo-as and chklst fields from the system lookups.
-    ''' </summary>
-    Friend Overrides Sub FillLists(ByRef cFlds As ctrlFlds)
-        Dim theList As New System.Collections.ArrayList
-        Dim fillParent As New System.Collections.ArrayList
-        Dim sArrNames As String() = _fldNames.Split(CChar("|"))
-        Dim sArrControls As String() = _fldControls.Split(CChar("|"))
-        Dim sArrVisible As String() = _fldVisible.Split(CChar("|"))
-
-        Try
-            Dim cFld As String = ""
-            Dim incBlank As Boolean = True
-            Dim addItem As Boolean = True
-
-            Dim iPos As Integer = 0
-            For iPos = 0 To sArrControls.GetUpperBound(0)
-                If sArrVisible(iPos) = "x" Then
-                    cFld = sArrNames(iPos)
-                    incBlank = True
-                    addItem = True
-                    '--it's visible so fill it
-                    If sArrControls(iPos) = "cbo-refresh" Or sArrControls(iPos) = "cbo-refresh-" Then
-                        RunToolsOption(cFld, "", "", 300, "")
-                    ElseIf sArrControls(iPos) = "txt" Or sArrControls(iPos).StartsWith("txt") Then
-                        TypeAheadFillList(cFld)
-                    Else
-                        cFld = ""
-                    End If
-
-                    If cFld.Length > 0 Then
-                        fillParent.Add(cFld)
-                        If Not theList Is Nothing Then
-                            If theList.Count > 0 Then
-                                cFlds.FillComboListBox(theList, cFld, incBlank, addItem)
-                                theList.Clear()
-                            End If
-                        End If
-                    End If
-                End If
-            Next
-
-            FillListBoxes(cFlds, fillParent)
-
-        Catch ex As System.Exception
-            gLogs.WriteToLog(ex, True, "")
-        Finally
-            If Not theList Is Nothing Then
-                theList.Clear()
-                theList = Nothing
-            End If
-            If Not fillParent Is Nothing Then
-                fillParent.Clear()
-                fillParent = Nothing
-            End If
-            sArrNames = Nothing
-            sArrControls = Nothing
-            sArrVisible = Nothing
-        End Try
-    End Sub
-
-    ''' <summary>
     ''' Colors the Workpaper_Type cells with the fieldwork colors that objFieldwork saves under this
     ''' table's user prefs; the fieldwork defaults apply until colors are saved, and none when the
     ''' user turned them off.

@@ -121,10 +121,25 @@ Friend Class objTbl
     End Sub
 
     ''' <summary>
-    ''' Fills the editor's lists; by default every list from the system lookups.
+    ''' Fills the editor's lists: each visible cbo-refresh field through the table's comboList
+    ''' action, and the remaining cbo-as and chklst fields from the system lookups.
     ''' </summary>
     Friend Overridable Sub FillLists(ByRef cFlds As ctrlFlds)
-        FillListBoxes(cFlds, New ArrayList)
+        Try
+            Dim names() As String = _fldNames.Split("|"c)
+            Dim controls() As String = mData.DesignParts(_fldControls, names.Length)
+            Dim visible() As String = mData.DesignParts(_fldVisible, names.Length)
+            Dim handledFields As New ArrayList
+            For i As Integer = 0 To names.GetUpperBound(0)
+                If visible(i) = "x" AndAlso (controls(i) = "cbo-refresh" OrElse controls(i) = "cbo-refresh-") Then
+                    RunToolsOption(names(i), "", "", mCtrlAction.comboList, "")
+                    handledFields.Add(names(i))
+                End If
+            Next
+            FillListBoxes(cFlds, handledFields)
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
     End Sub
 
     Friend Overridable Sub BeforeFormShow(ByRef cFlds As ctrlFlds, isNewRecord As Boolean)
@@ -265,9 +280,13 @@ Friend Class objTbl
     ''' subclass hears of it through RowDeletedOrUndeleted.
     ''' </summary>
     Friend Function DeleteRecord(keyID As String, isDeletedValue As String, purgeRecord As Boolean) As Boolean
+        Return DeleteRow(ReadDataRow(keyID, "", "", False), isDeletedValue, purgeRecord)
+    End Function
+
+    Private Function DeleteRow(dRow As DataRow, isDeletedValue As String, purgeRecord As Boolean) As Boolean
         Try
-            Dim dRow As DataRow = ReadDataRow(keyID, "", "", False)
             If dRow Is Nothing Then Return False
+            Dim keyID As String = dRow(_keyFld).ToString
             Dim keyFilter As String = _keyFld & " = '" & keyID.Replace("'", "''") & "'"
             Dim rows As Integer
             If purgeRecord Then
@@ -406,7 +425,7 @@ Friend Class objTbl
                 Dim newValue As String = If(dRow("IsDeleted").ToString = "Yes", "No", "Yes")
                 If MessageBox.Show(If(newValue = "Yes", "Mark this record for deletion?", "Restore this deleted record?") & vbCrLf & dRow(_navigatorFld).ToString,
                                    _formTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Return ""
-                If Not DeleteRecord(keyValue, newValue, False) Then Return ""
+                If Not DeleteRow(dRow, newValue, False) Then Return ""
                 If _sheet IsNot Nothing Then _sheet.LoadData(False)
                 Return dRow(_navigatorFld).ToString
             End If
@@ -456,8 +475,6 @@ Friend Class objTbl
     ''' </summary>
     Private Function ShowEditor(dRow As DataRow, isNewRecord As Boolean, viewOnly As Boolean) As String
         _editorResult = ""
-        _editorRow = dRow
-        _editorIsNew = isNewRecord
         _fEdit = New Form With {.Text = If(_formTitle.Length > 0, _formTitle, _tableName.Replace("_", " ")), .StartPosition = FormStartPosition.Manual,
             .Name = _tableName & "-Editor", .ShowInTaskbar = False, .Size = New Size(_defaultColumnWidth + _defaultColumnWidth2 + 80, 640),
             .Font = New Font("Arial", 9.0!), .BackColor = gPrefs.PrefFormBackColor, .KeyPreview = True}
