@@ -136,22 +136,27 @@ Friend MustInherit Class cPrintPages
         End Select
     End Function
 
+    Private _wrapped As List(Of String) = Nothing
+
     ''' <summary>
     ''' Draws the lines of page pageIndex, each wrapped to the area's width, as many as the
-    ''' area holds; True when lines are left for another page.
+    ''' area holds; True when lines are left for another page. Pages are drawn in order from page
+    ''' 0, so the lines are wrapped once, for page 0.
     ''' </summary>
-    Protected Shared Function DrawLines(g As Graphics, textLines As List(Of String), textFont As Font, area As RectangleF, pageIndex As Integer) As Boolean
-        Dim wrapped As New List(Of String)
-        For Each textLine As String In textLines
-            wrapped.AddRange(WrapLine(g, textLine, textFont, area.Width))
-        Next
+    Protected Function DrawLines(g As Graphics, textLines As List(Of String), textFont As Font, area As RectangleF, pageIndex As Integer) As Boolean
+        If pageIndex = 0 OrElse _wrapped Is Nothing Then
+            _wrapped = New List(Of String)
+            For Each textLine As String In textLines
+                _wrapped.AddRange(WrapLine(g, textLine, textFont, area.Width))
+            Next
+        End If
         Dim lineHeight As Single = textFont.GetHeight(g)
         Dim perPage As Integer = Math.Max(CInt(Math.Floor(area.Height / lineHeight)), 1)
         Dim first As Integer = pageIndex * perPage
-        For i As Integer = first To Math.Min(first + perPage, wrapped.Count) - 1
-            g.DrawString(wrapped(i), textFont, Brushes.Black, area.Left, area.Top + (i - first) * lineHeight)
+        For i As Integer = first To Math.Min(first + perPage, _wrapped.Count) - 1
+            g.DrawString(_wrapped(i), textFont, Brushes.Black, area.Left, area.Top + (i - first) * lineHeight)
         Next
-        Return first + perPage < wrapped.Count
+        Return first + perPage < _wrapped.Count
     End Function
 
     Private Shared Function WrapLine(g As Graphics, text As String, textFont As Font, width As Single) As List(Of String)
@@ -367,7 +372,8 @@ Friend Class cCalendarDoc
             Dim footerY As Single = marginBounds.Bottom - footerHeight + 4
             For f As Integer = 0 To Math.Min(Footers.Length, 3) - 1
                 Dim footerTextValue As String = FooterText(Footers(f), pageIndex + 1)
-                Dim x As Single = Choose(f + 1, marginBounds.Left, marginBounds.Left + (marginBounds.Width - g.MeasureString(footerTextValue, GridFont).Width) / 2, marginBounds.Right - g.MeasureString(footerTextValue, GridFont).Width)
+                Dim textWidth As Single = g.MeasureString(footerTextValue, GridFont).Width
+                Dim x As Single = Choose(f + 1, marginBounds.Left, marginBounds.Left + (marginBounds.Width - textWidth) / 2, marginBounds.Right - textWidth)
                 g.DrawString(footerTextValue, GridFont, gridBrush, x, footerY)
             Next
         End Using

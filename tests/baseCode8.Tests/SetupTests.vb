@@ -48,17 +48,24 @@ Public Class SetupTests
         Assert.Equal("", findings._fldVisible.Split("|"c)(Array.IndexOf(names, "Finding_Type")))
     End Sub
 
-    <Fact>
-    Public Sub WithSecurityOnAWrongPasswordIsRefusedAndTheRightOneLogsIn()
-        NewDatabase()
+    ''' <summary>
+    ''' Saves the user "auditor" (password "s3cret") and turns security on.
+    ''' </summary>
+    Private Shared Sub SaveUserAndTurnOnSecurity(isAdmin As Boolean)
         Dim security As objTbl = TableObject(gBase._tblSysSecurity)
         Dim user As DataRow = security.CreateNewRecord(True, False)
         user("User_Name") = "auditor"
         user("Password_Salt") = gBase.NewPasswordSalt()
         user("User_Password") = gBase.HashPassword("s3cret", user("Password_Salt").ToString)
-        user("User_Is_Admin") = "Yes"
+        If isAdmin Then user("User_Is_Admin") = "Yes"
         Assert.Equal(1, security.SaveDataRow(user, True, False, True))
         Assert.True(gBase.SaveSystemSetting("NetBIOS", "1", False, "", False))
+    End Sub
+
+    <Fact>
+    Public Sub WithSecurityOnAWrongPasswordIsRefusedAndTheRightOneLogsIn()
+        NewDatabase()
+        SaveUserAndTurnOnSecurity(True)
 
         Dim attempts As New Queue(Of String)({"wrong", "s3cret"})
         Dim answerLogin As Action(Of Form) = Nothing
@@ -116,13 +123,7 @@ Public Class SetupTests
     <Fact>
     Public Sub OpeningADatabaseWithSecurityOnAsksItsLoginAndARefusalKeepsTheOneOpen()
         Dim secured As String = NewDatabase()
-        Dim security As objTbl = TableObject(gBase._tblSysSecurity)
-        Dim user As DataRow = security.CreateNewRecord(True, False)
-        user("User_Name") = "auditor"
-        user("Password_Salt") = gBase.NewPasswordSalt()
-        user("User_Password") = gBase.HashPassword("s3cret", user("Password_Salt").ToString)
-        Assert.Equal(1, security.SaveDataRow(user, True, False, True))
-        Assert.True(gBase.SaveSystemSetting("NetBIOS", "1", False, "", False))
+        SaveUserAndTurnOnSecurity(False)
         Dim first As String = NewDatabase()
         Dim securedConn As String = mData.CreateSQLiteConnectionString(secured)
         WhenShown(Of Form)(Sub(dlg) CType(dlg.Controls("btnCancel"), Button).PerformClick(), "baseCode8 Login")
