@@ -68,6 +68,7 @@ Friend Class baseDlg
         ' form's full outer width, so its bands shift whenever the width changes.
         Dim br As Drawing2D.LinearGradientBrush = New LinearGradientBrush(New Point(0, 0), New Point(Me.Width, 0), _backcolorDark, _backcolorLight)
         gr.FillRectangle(br, Me.ClientRectangle)
+        br.Dispose()
     End Sub
 
     Private Sub Me_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
