@@ -59,10 +59,10 @@ Partial Class dlgPrint
     ''' first choice an empty entry, and the user-defined tag is always last.
     ''' </summary>
     Private _footerChoices As String = "|Page Number|Short Date (" & DateTime.Today.ToShortDateString() & ")|Short Date/Time (" &
-                                        DateTime.Today.ToShortDateString() & " " & DateTime.Today.ToShortTimeString() & ")|Long Date (" &
+                                        DateTime.Today.ToShortDateString() & " " & DateTime.Now.ToShortTimeString() & ")|Long Date (" &
                                         DateTime.Today.ToLongDateString() & ")|Long Date/Time (" &
                                         DateTime.Today.ToLongDateString() & " " &
-                                        DateTime.Today.ToShortTimeString() & ")|" & _userDefinedTag
+                                        DateTime.Now.ToShortTimeString() & ")|" & _userDefinedTag
 
     'View settings
     Private _viewSettingsKey As String = ""

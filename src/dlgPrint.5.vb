@@ -584,13 +584,13 @@ Private Function ConvertFooterStringForDisplay(ByVal footerText As String, ByRef
                 toText = "Short Date (" & Today.ToShortDateString & ")"
 
             Case "shortdatetime"
-                toText = "Short Date/Time (" & Today.ToShortDateString & " " & Today.ToShortTimeString & ")"
+                toText = "Short Date/Time (" & Today.ToShortDateString & " " & Now.ToShortTimeString & ")"
 
             Case "longdate"
                 toText = "Long Date (" & Today.ToLongDateString & ")"
 
             Case "longdatetime"
-                toText = "Long Date/Time (" & Today.ToLongDateString & " " & Today.ToShortTimeString & ")"
+                toText = "Long Date/Time (" & Today.ToLongDateString & " " & Now.ToShortTimeString & ")"
 
             Case ""
                 '-- nothing
