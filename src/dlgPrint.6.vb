@@ -34,6 +34,8 @@ Partial Friend Class dlgPrint
                         cboViewList.Items.Add(viewName)
                         cboViewList.Text = viewName
                     End If
+                Else
+                    delOld = False
                 End If
                 ' The old view is removed only after the new name has been saved.
                 If delOld Then
