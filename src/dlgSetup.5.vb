@@ -518,16 +518,18 @@ Partial Friend Class dlgSetup
         Dim i As Integer = 0
 
         Try
-            ' General is always saved first and its result is not checked. The table templates
+            ' General is always saved first and its result is kept. The table templates
             ' follow in _listTables order.
-            SaveSettings("General")
+            bChangesMade = SaveSettings("General")
 
             ' Loop through table template array list elements
             ' Stop at the first one that failed
             For i = 0 To _listTables.Count - 1
-                If Not SaveSettings(_listTables(i)) Then Exit For
+                If Not SaveSettings(_listTables(i)) Then
+                    bChangesMade = False
+                    Exit For
+                End If
             Next
-            bChangesMade = True
 
         Catch ex As Exception
             bChangesMade = False
