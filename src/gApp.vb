@@ -662,6 +662,7 @@ Module gApp
             OrgStructureHierarchyEnabled = checkVal = "1"
             ReloadCategoryLists()
         End If
+        Return OrgStructureHierarchyEnabled
     End Function
     'reload the primary, secondary and additional category lists
     Private Sub ReloadCategoryLists()
@@ -687,7 +688,7 @@ Module gApp
                     If _primCatList.Count > 0 Then
                         If _secCatList IsNot Nothing Then
                             If secondaryValue.Length > 0 Then
-                                For inCount = 0 To _addCatList.Count - 1
+                                For inCount = 0 To If(_addCatList IsNot Nothing, _addCatList.Count, 0) - 1
                                     Dim listitem As String = _addCatList.Item(inCount).ToString
                                     If listitem.Contains(":") Then
                                         Dim values() As String = listitem.Split(":"c)
@@ -728,6 +729,7 @@ Module gApp
                 End If
             End If
         Catch ex As Exception
+            WriteToLog(ex, False, "")
             outList = Nothing
         End Try
         Return outList
