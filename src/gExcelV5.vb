@@ -406,7 +406,7 @@ Friend NotInheritable Class gExcelV5
     For Each t As String In tblList
       oSheet = oWb.Worksheets(t)
       If oSheet IsNot Nothing Then
-        oSheet.UsedRange.Cells.UnMerg()
+        oSheet.UsedRange.Cells.UnMerge()
         ' 
         dataAry = oSheet.UsedRange.Value(10)
         ' 
@@ -598,7 +598,7 @@ Friend NotInheritable Class gExcelV5
           ' The header row is the first row in which every used column has a non-empty value; rows
           ' above it are skipped.
           For rightCol = 1 To oSheet.UsedRange.Columns.Count
-            cellVal = oSheet.UsedRange.Cells(topRow, rightCol).Value.ToString.Trim
+            cellVal = CStr("" & oSheet.UsedRange.Cells(topRow, rightCol).Value).Trim
             If cellVal.Length > 0 Then
               foundFields = foundFields + 1
               If startFieldList.Contains(cellVal) = False Then
@@ -613,13 +613,16 @@ Friend NotInheritable Class gExcelV5
             topRow = topRow + 1
             foundFields = 0
           End If
-        Loop
+        Loop Until topRow > oSheet.UsedRange.Rows.Count
+        If topRow > oSheet.UsedRange.Rows.Count Then
+          Exit For
+        End If
 
         ReDim defAry(oSheet.UsedRange.Columns.Count - 1, 5)
         ' Read each of the field names, one by one.
         For rightCol = 1 To oSheet.UsedRange.Columns.Count
           defAry(rightCol - 1, 0) = testName
-          cellVal = oSheet.UsedRange.Cells(topRow, rightCol).Value.ToString.Trim
+          cellVal = CStr("" & oSheet.UsedRange.Cells(topRow, rightCol).Value).Trim
           defAry(rightCol - 1, 1) = cellVal
           Dim rType As String = mData.FLDTYPE_VARCHAR
           Dim colFormat As String = ""
@@ -1019,7 +1022,7 @@ Friend NotInheritable Class gExcelV5
     If replaceSpreadsheetData = False Then
       If oSheets.Count > 1 Then
         For numCols = oSheets.Count To 2 Step -1
-          oWb.Worksheets(numCols).Remove()
+          oWb.Worksheets(numCols).Delete()
         Next
       End If
     End If
@@ -1244,6 +1247,7 @@ Friend NotInheritable Class gExcelV5
 
     End If
     dTbl = Nothing
+    Err.Clear()
 
     ' The first listed tab is made active before saving so the workbook opens on it.
     oSheet = oSheets(worksheetList(0).ToString)
@@ -1251,6 +1255,7 @@ Friend NotInheritable Class gExcelV5
     ' 51 is xlOpenXMLWorkbook, the .xlsx format.
     oWb.SaveAs(spreadsheetToUpdate, 51)
     oWb.Close()
+    returnResult = (Err.Number = 0)
     ' 
     oSheet = Nothing
     oSheets = Nothing
@@ -1265,7 +1270,6 @@ Friend NotInheritable Class gExcelV5
     fldsList.Clear()
     destList.Clear()
     gWait.ShowProgressBar("")
-    returnResult = True
     ' 
     Return returnResult
   End Function
@@ -1375,8 +1379,8 @@ Friend NotInheritable Class gExcelV5
       End If
       ' * If the file needs to be converted to a TAB file, do that now. 
       If nonStdDelimiter.Length > 0 Then
-        ' fileToConvert is rewritten in place below, so a source CSV is changed on disk. For .xlsx
-        ' input it is the temporary text copy.
+        ' The converted lines are written to a temporary file below, so the source file is not
+        ' changed on disk. For .xlsx input the source read here is the temporary text copy.
         Dim linesList() As String = System.IO.File.ReadAllLines(fileToConvert)
         If linesList IsNot Nothing Then
           Dim newList() As String = Nothing
@@ -1430,7 +1434,9 @@ Friend NotInheritable Class gExcelV5
             newList(0) = String.Join(vbTab, newColHdrs)
             newColHdrs = Nothing
           End If
-          System.IO.File.WriteAllLines(fileToConvert, newList)
+          Dim delimFilePath As String = gFiles.CreateTempDirTempFile(IO.Path.GetExtension(fileToConvert), "", "")
+          System.IO.File.WriteAllLines(delimFilePath, newList)
+          fileToConvert = delimFilePath
           newList = Nothing
         End If
         linesList = Nothing
@@ -1525,7 +1531,7 @@ Friend NotInheritable Class gExcelV5
         oApp.Visible = True
 
         If oWb.Sheets.Count > 1 Then
-          For x = oWb.Sheets.Count To 1 Step -1
+          For x = oWb.Sheets.Count To 2 Step -1
             oWb.Sheets(x).Delete()
           Next
         End If
@@ -1675,9 +1681,10 @@ L1:
       End If
     Next
 
+    Err.Clear()
     oWb.Save()
     oWb.Close(SaveChanges:=False)
-    updateSaved = True
+    updateSaved = (Err.Number = 0)
 
     If oSheet IsNot Nothing Then
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oSheet)
@@ -1744,9 +1751,10 @@ L1:
           Dim columnHdrValue As String = oSheet.UsedRange.Cells(x, 1).Value.ToString.Trim
           If columnHdrValue.ToUpper = firstColumnHeaderName.ToUpper Then
             ' Found the first colum header value.  Let's delete anything ABOVE this row.
-            If x > 1 Then
+            Dim hdrRow As Integer = oSheet.UsedRange.Row + x - 1
+            If hdrRow > 1 Then
               ' Deleting from the bottom up keeps the row numbers still to be deleted valid.
-              For z = x - 1 To 1 Step -1
+              For z = hdrRow - 1 To 1 Step -1
                 oSheet.Rows(z).Delete()
               Next
             End If
@@ -1758,9 +1766,10 @@ L1:
       End If
     Next
 
+    Err.Clear()
     oWb.Save()
     oWb.Close(SaveChanges:=False)
-    updateSaved = True
+    updateSaved = updateSaved And (Err.Number = 0)
 
     If oSheet IsNot Nothing Then
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oSheet)

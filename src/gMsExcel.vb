@@ -431,7 +431,7 @@ Friend NotInheritable Class gMSExcel
       If Not objSheet Is Nothing Then
 
         'unmerge the cells of the used range in this worksheet
-        objSheet.UsedRange.Cells.UnMerg()
+        objSheet.UsedRange.Cells.UnMerge()
 
         'find out how many rows actually contain data in this sheet
         objRange = objSheet.UsedRange
@@ -796,7 +796,7 @@ Friend NotInheritable Class gMSExcel
             iColCount = CInt(objWorkSheet.UsedRange.Columns.Count())
             For iCount = 1 To iColCount
 
-              cellText = objWorkSheet.UsedRange.Cells(startRow, iCount).Value.ToString()
+              cellText = CStr("" & objWorkSheet.UsedRange.Cells(startRow, iCount).Value)
               If cellText.Length > 0 Then
                 blankCount += 1
                 If allblank.Contains(cellText) = False Then
@@ -811,7 +811,10 @@ Friend NotInheritable Class gMSExcel
               startRow += 1
               blankCount = 0
             End If
-          Loop
+          Loop Until startRow > objWorkSheet.UsedRange.Rows.Count()
+          If startRow > objWorkSheet.UsedRange.Rows.Count() Then
+            Exit For
+          End If
 
           'resize the flds array based upon the actual data in the worksheet
           ReDim flds(objWorkSheet.UsedRange.Columns.Count() - 1, 5)       '( sheet name, field name, field type, field length, format string, multi-delimiter string)
@@ -823,7 +826,7 @@ Friend NotInheritable Class gMSExcel
 
             'read the field name from the header row
             'for the purposes of converting a spreadsheet to an appData table, not all fields will ever use all 6 items in the array
-            Dim fldName As String = objWorkSheet.UsedRange.Cells(startRow, iCount).Value.ToString()
+            Dim fldName As String = CStr("" & objWorkSheet.UsedRange.Cells(startRow, iCount).Value)
             flds(iCount - 1, 1) = fldName
 
             Dim fldType As String = mData.FLDTYPE_VARCHAR
@@ -1281,7 +1284,7 @@ Friend NotInheritable Class gMSExcel
       If exlWorksheets.Count > 1 Then
         Dim iSheetCount As Integer = exlWorksheets.Count
         For iCounter = iSheetCount To 2 Step -1
-          exlWorkBook.Worksheets(iCounter).Remove
+          exlWorkBook.Worksheets(iCounter).Delete()
         Next iCounter
       End If
     End If
@@ -1543,11 +1546,13 @@ Friend NotInheritable Class gMSExcel
     dtTab = Nothing
 
     'select the first worksheet and save the workbook
+    Err.Clear()
     exlWorksheet = exlWorksheets(worksheetList(0).ToString)
     exlWorksheet.Select()
     exlWorkBook.SaveAs(spreadsheetToUpdate, 51)    'xlWorkbookDefault
 
     exlWorkBook.Close()
+    bRtn = (Err.Number = 0)
 
     exlWorksheet = Nothing
     exlWorksheets = Nothing
@@ -1568,7 +1573,6 @@ Friend NotInheritable Class gMSExcel
     xlFields.Clear()
 
     gWait.ShowProgressBar("")
-    bRtn = True
     Return bRtn
   End Function
 
@@ -1699,8 +1703,8 @@ Friend NotInheritable Class gMSExcel
       End If
     End If
 
-    ' Lines are rewritten in tab-delimited form and written back over fileToConvert, so a caller's
-    ' text file is changed in place.
+    ' Lines are rewritten in tab-delimited form to a temporary file, so a caller's text file is not
+    ' changed on disk.
     If nonStdDelimiter.Length > 0 Then
       Dim fileContents() As String = System.IO.File.ReadAllLines(fileToConvert)
       If fileContents IsNot Nothing Then
@@ -1749,8 +1753,10 @@ Friend NotInheritable Class gMSExcel
           End If
         Next
 
-        'save the converted lines back to the file
-        System.IO.File.WriteAllLines(fileToConvert, fileContentsFinal)
+        'save the converted lines to a temporary file
+        Dim delimFilePath As String = gFiles.CreateTempDirTempFile(IO.Path.GetExtension(fileToConvert), "", "")
+        System.IO.File.WriteAllLines(delimFilePath, fileContentsFinal)
+        fileToConvert = delimFilePath
         fileContentsFinal = Nothing
       End If
       fileContents = Nothing
@@ -1879,7 +1885,7 @@ Friend NotInheritable Class gMSExcel
 
           .Visible = True
           If objFile.Sheets.Count > 1 Then
-            For i = objFile.Sheets.Count To 1 Step -1
+            For i = objFile.Sheets.Count To 2 Step -1
               objFile.Sheets(i).Delete
             Next
           End If

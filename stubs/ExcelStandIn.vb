@@ -247,13 +247,6 @@ Friend Class ExcelWorksheet
     Public Sub Delete()
         _sheet.Delete()
     End Sub
-
-    ''' <summary>
-    ''' Not an Excel member (the callers mean Delete): removes the sheet.
-    ''' </summary>
-    Public Sub Remove()
-        _sheet.Delete()
-    End Sub
 End Class
 
 Friend Class ExcelRange
@@ -338,6 +331,15 @@ Friend Class ExcelRange
             Return New ExcelRange(_range.Cell(CInt(row), CInt(col)).AsRange)
         End Get
     End Property
+
+    ''' <summary>
+    ''' Splits every merged area that lies in the range back into single cells.
+    ''' </summary>
+    Public Sub UnMerge()
+        For Each merged As IXLRange In _range.Worksheet.MergedRanges.Where(Function(area) _range.Contains(area)).ToList
+            merged.Unmerge()
+        Next
+    End Sub
 
     Public Function Resize(rowCount As Integer, colCount As Integer) As ExcelRange
         Dim firstCell As IXLCell = _range.FirstCell

@@ -40,13 +40,18 @@ Public Class ExcelTests
             first.Cell(1, 1).Value = "Finding_Subject"
             first.Cell(1, 2).Value = "Due_Date"
             first.Cell(2, 1).Value = "Late approvals"
-            book.Worksheets.Add("Notes").Cell(1, 1).Value = "Note"
+            Dim notes = book.Worksheets.Add("Notes")
+            notes.Cell(1, 1).Value = "Notes register"
+            notes.Cell(2, 1).Value = "Note"
+            notes.Cell(2, 2).Value = "Author"
             book.SaveAs(xlsx)
         End Using
         Assert.Equal({"Findings", "Notes"}, gMSExcel.ReadWorksheetNames(xlsx).Cast(Of String))
         Dim fields As Object(,) = gMSExcel.ReadFieldNames(xlsx, "Findings")
         Assert.Equal("Finding_Subject", fields(0, 1))
         Assert.Equal("Due_Date", fields(1, 1))
+        Dim noteFields As Object(,) = gMSExcel.ReadFieldNames(xlsx, "Notes")
+        Assert.Equal({"Note", "Author"}, {noteFields(0, 1), noteFields(1, 1)})
     End Sub
 
 End Class
