@@ -116,6 +116,12 @@ Friend NotInheritable Class gFileZip
             gLogs.WriteToLog(ex, True, "UncompressFile:" & vbCrLf & "ZIPFILE: " & sourceZipFile & vbCrLf & "TARGET: " & targetFilePath & vbCrLf & ex.Message & vbCrLf & ex.ToString)
         Finally
             Cursor.Current = Cursors.Default
+            ' The temporary folder and any entries left in it are removed once the call ends.
+            Try
+                If Not String.IsNullOrEmpty(tempPath) AndAlso Directory.Exists(tempPath) Then Directory.Delete(tempPath, True)
+            Catch exDel As Exception
+                gLogs.WriteToLog(exDel, True, "UncompressFile:" & vbCrLf & "TEMP: " & tempPath & vbCrLf & exDel.Message & vbCrLf & exDel.ToString)
+            End Try
         End Try
 
         Return ok
