@@ -93,6 +93,7 @@ Friend NotInheritable Class gForms
                     MoveToPrimaryScreen(workRec, fDlg)
                 Else
                     MoveToNonPrimaryScreen(workRec, fDlg)
+                    If workRec.IsEmpty Then MoveToPrimaryScreen(workRec, fDlg)
                 End If
                 prefval = gPrefs.UserPrefRead(defaultKey, "Top", False)
                 If prefval.Length > 0 Then
@@ -141,6 +142,7 @@ Friend NotInheritable Class gForms
 
         Catch ex As Exception
             gLogs.WriteToLog(ex, False, "")
+            If showMe Then fDlg.Show()
         End Try
 
     End Sub
@@ -160,7 +162,7 @@ Friend NotInheritable Class gForms
 
             If altKey.Length > 0 Then defaultKey = altKey
 
-            gPrefs.UserPrefSave(defaultKey, "Top", fDlg.Top.ToString, False)
+            If fDlg.WindowState <> FormWindowState.Minimized Then gPrefs.UserPrefSave(defaultKey, "Top", fDlg.Top.ToString, False)
             ' Left is saved only when positive, so a form at 0 or further left keeps its previous
             ' value.
             If fDlg.Left > 0 Then gPrefs.UserPrefSave(defaultKey, "Left", fDlg.Left.ToString, False)
@@ -266,9 +268,9 @@ Friend NotInheritable Class gForms
                 If scr.Primary Then
                     workRec = scr.WorkingArea
                     If thisForm.Location.X >= workRec.Location.X And
-                        thisForm.Location.X <= workRec.Width And
+                        thisForm.Location.X <= workRec.Right And
                         thisForm.Location.Y >= workRec.Location.Y And
-                        thisForm.Location.Y <= workRec.Height Then
+                        thisForm.Location.Y <= workRec.Bottom Then
                         retValue = True
                         Exit For
                     End If
