@@ -11,7 +11,7 @@ Imports System.IO
 Friend NotInheritable Class gPrintAttachments
 #Region "Public Methods"
 	''' <summary>
-	''' Returns the merged PDF path. Returns "" when there is no record key or no report is chosen,
+	''' Returns the merged PDF path, or the report alone when there are no items and the user continues. Returns "" when there is no record key or no report is chosen,
 	''' the report fails, the user stops, there are no active attachments, or the merge fails.
 	''' </summary>
 	Friend Shared Function PrintReportWithAttachments(parentTable As String, itemsTable As String, readKeysFilter As String, readKeysSort As String, currentRecordKeyID As String, prefSectionKey As String, Optional parentHasAttachments As Boolean = False) As String
@@ -80,6 +80,8 @@ Friend NotInheritable Class gPrintAttachments
 																		MessageBoxButtons.YesNo, MessageBoxIcon.Question)
 												Case DialogResult.No
 													Return attachmentsPDF
+												Case DialogResult.Yes
+													attachmentsPDF = alRptsAll.Item(0).ToString
 											End Select
 										End If
 										If filter.Length > 0 Then
