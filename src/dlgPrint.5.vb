@@ -889,6 +889,7 @@ Private Sub btnWebPgView_Click(ByVal eventSender As System.Object, ByVal eventAr
                         End If
                     End If
 
+                    dlg.Dispose()
                     dlg = Nothing
                     wTable = Nothing
 

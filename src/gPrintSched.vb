@@ -181,6 +181,7 @@ Friend NotInheritable Class gPrintSched
             gLogs.WriteToLog(ex, True, "")
             ShowPrintDialog = False
         Finally
+            dlg.Dispose()
             dlg = Nothing
         End Try
     End Function
