@@ -41,6 +41,8 @@ Friend NotInheritable Class gPrintText
 			End If
 		Catch ex As Exception
 			gLogs.WriteToLog(ex, True, "")
+		Finally
+			fontPrint.Dispose()
 		End Try
 	End Sub
 #End Region 'Print Simple Text Report
@@ -63,13 +65,15 @@ Friend NotInheritable Class gPrintText
 			If textIsRTF = False Then
 				'there may be some replacement variables for a letter template that would be substituted into the text
 				'before printing.
+				Dim defaultFont As Font = Nothing
 				Dim rtfBox As New RichTextBox
 				With rtfBox
 					If textFont IsNot Nothing Then
 						.Font = textFont
 					Else
 						' Arial 9 is used when no font is given.
-						.Font = New Font("Arial", 9, FontStyle.Regular)
+						defaultFont = New Font("Arial", 9, FontStyle.Regular)
+						.Font = defaultFont
 					End If
 					Dim cText As String = textData
 					Select Case UpdateRTFDocumentDatesOnly(cText)
@@ -83,6 +87,8 @@ Friend NotInheritable Class gPrintText
 							newRTF = .Rtf
 					End Select
 				End With
+				rtfBox.Dispose()
+				If defaultFont IsNot Nothing Then defaultFont.Dispose()
 				rtfBox = Nothing
 			Else
 				newRTF = textData
@@ -98,7 +104,7 @@ Friend NotInheritable Class gPrintText
 		Catch ex As Exception
 			gLogs.WriteErrorLog(_myName & "PrintText:" & ControlChars.NewLine & ex.Message & ControlChars.NewLine & ex.ToString, CStr(True), False)
 		Finally
-
+			printPanel.Dispose()
 		End Try
 	End Sub
 #End Region 'Print Text
