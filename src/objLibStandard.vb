@@ -151,6 +151,7 @@ Friend Class objLibStandard
                                     ' skips it and builds no lookup list for it.
                                     sArrControls(iPos) = "txt"
                                     sArrVisible(iPos) = ""
+                                    sArrRequired(iPos) = ""
                                 Else
                                     sArrRequired(iPos) = "x"
                                 End If
@@ -159,6 +160,7 @@ Friend Class objLibStandard
                                 If StdLibCategoryHide Then
                                     sArrControls(iPos) = "txt"
                                     sArrVisible(iPos) = ""
+                                    sArrRequired(iPos) = ""
                                 Else
                                     sArrRequired(iPos) = "x"
                                 End If
@@ -408,6 +410,7 @@ Friend Class objLibStandard
                                     ' An empty path means the dialog was cancelled, and nothing
                                     ' changes.
                                     If theFile.Length > 0 Then
+                                        Dim oldAttachKeyID As String = ""
                                         ' Confirmation is asked only when the record already has
                                         ' both a file name and an attachment key.
                                         If fName.Length > 0 Then
@@ -418,9 +421,9 @@ Friend Class objLibStandard
                                                     ' answering No skips adding the new file.
                                                     Exit Select
                                                 Else
-                                                    ' The old attachment is deleted before the new one
+                                                    ' The old attachment is deleted after the new one
                                                     ' is added.
-                                                    gBase.DeleteRecordByKey(gBase._tblSysAttach, attachKeyID, False, True)
+                                                    oldAttachKeyID = attachKeyID
                                                 End If
                                             End If
                                         End If
@@ -437,6 +440,7 @@ Friend Class objLibStandard
                                             _cFlds.SetFieldValue(newFileName, fieldName, "")
                                             _cFlds.SetFieldValue(newDocType, "Document_Type", "")
                                             _cFlds.SetFieldValue(attachKeyID, "Attachment_KeyID", "")
+                                            If oldAttachKeyID.Length > 0 Then gBase.DeleteRecordByKey(gBase._tblSysAttach, oldAttachKeyID, False, True)
                                         End If
                                     End If
 
@@ -482,7 +486,8 @@ Friend Class objLibStandard
             End Select
 
         Catch ex As System.Exception
-            ' Exceptions here are not logged; the caller just gets False.
+            ' Exceptions here are logged; the caller gets False.
+            gLogs.WriteToLog(ex, True, "")
             retValue = False
         End Try
 

@@ -81,6 +81,11 @@ Public Class RecordTests
         Dim visible() As String = library._fldVisible.Split("|"c)
         Assert.Equal("", visible(Array.IndexOf(names, "Template_Group")))
         Assert.Equal("x", visible(Array.IndexOf(names, "Template_Category")))
+        Dim template As DataRow = library.CreateNewRecord(True, False)
+        For Each fld As String In {"Template_Type", "Template_Category", "Template_Subject"}
+            template(fld) = fld.Substring(9)
+        Next
+        Assert.Equal(1, library.SaveDataRow(template, True, False, True))
     End Sub
 
     <Fact>
