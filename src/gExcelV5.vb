@@ -469,7 +469,7 @@ Friend NotInheritable Class gExcelV5
     If oApp IsNot Nothing Then
       oApp.DisplayAlerts = True
       oApp.ScreenUpdating = True
-      oApp.Exit()
+      oApp.Quit()
       ' ReleaseComObject drops the runtime wrapper's reference, and GC.Collect finalizes any
       ' wrappers still pending. Excel's process cannot end while either holds a reference.
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oApp)
@@ -535,7 +535,7 @@ Friend NotInheritable Class gExcelV5
     End If
     If oApp IsNot Nothing Then
       oApp.DisplayAlerts = True
-      oApp.Exit()
+      oApp.Quit()
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oApp)
       oApp = Nothing
       GC.Collect()
@@ -689,7 +689,7 @@ Friend NotInheritable Class gExcelV5
     End If
     If oApp IsNot Nothing Then
       oApp.DisplayAlerts = True
-      oApp.Exit()
+      oApp.Quit()
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oApp)
       GC.Collect()
     End If
@@ -753,7 +753,7 @@ Friend NotInheritable Class gExcelV5
 
     If oApp IsNot Nothing Then
       oApp.DisplayAlerts = True
-      oApp.Exit()
+      oApp.Quit()
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oApp)
       GC.Collect()
     End If
@@ -809,7 +809,7 @@ Friend NotInheritable Class gExcelV5
     End If
     If oApp IsNot Nothing Then
       oApp.DisplayAlerts = True
-      oApp.Exit()
+      oApp.Quit()
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oApp)
       GC.Collect()
     End If
@@ -1611,7 +1611,7 @@ L1:
     End If
     If oApp IsNot Nothing Then
       oApp.DisplayAlerts = True
-      oApp.Exit()
+      oApp.Quit()
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oApp)
       GC.Collect()
     End If
@@ -1700,7 +1700,7 @@ L1:
     End If
     If oApp IsNot Nothing Then
       oApp.DisplayAlerts = True
-      oApp.Exit()
+      oApp.Quit()
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oApp)
       GC.Collect()
     End If
@@ -1785,7 +1785,7 @@ L1:
     End If
     If oApp IsNot Nothing Then
       oApp.DisplayAlerts = True
-      oApp.Exit()
+      oApp.Quit()
       System.Runtime.InteropServices.Marshal.ReleaseComObject(oApp)
       GC.Collect()
     End If

@@ -527,7 +527,7 @@ Friend NotInheritable Class gMSExcel
         .DisplayAlerts = True
         .ScreenUpdating = True
         .AskToUpdateLinks = True
-        .Exit()
+        .Quit()
       End With
       Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
       objExcel = Nothing
@@ -644,7 +644,7 @@ Friend NotInheritable Class gMSExcel
         .DisplayAlerts = True
         .ScreenUpdating = True
         .AskToUpdateLinks = True
-        .Exit()
+        .Quit()
       End With
       Runtime.InteropServices.Marshal.ReleaseComObject(excelObject)
       excelObject = Nothing
@@ -719,7 +719,7 @@ Friend NotInheritable Class gMSExcel
         .DisplayAlerts = True
         .ScreenUpdating = True
         .AskToUpdateLinks = True
-        .Exit()
+        .Quit()
         Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
         xlApp = Nothing
         GC.Collect()
@@ -891,7 +891,7 @@ Friend NotInheritable Class gMSExcel
         .DisplayAlerts = True
         .ScreenUpdating = True
         .AskToUpdateLinks = True
-        .Exit()
+        .Quit()
         Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
         GC.Collect()
       End With
@@ -966,7 +966,7 @@ Friend NotInheritable Class gMSExcel
         .DisplayAlerts = True
         .ScreenUpdating = True
         .AskToUpdateLinks = True
-        .Exit()
+        .Quit()
         Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
         GC.Collect()
       End With
@@ -1036,7 +1036,7 @@ Friend NotInheritable Class gMSExcel
         .DisplayAlerts = True
         .ScreenUpdating = True
         .AskToUpdateLinks = True
-        .Exit()
+        .Quit()
         Runtime.InteropServices.Marshal.ReleaseComObject(excelObject)
         GC.Collect()
       End With
@@ -1977,7 +1977,7 @@ Error_Handler:
         .DisplayAlerts = True
         .ScreenUpdating = True
         .AskToUpdateLinks = True
-        .Exit()
+        .Quit()
         Runtime.InteropServices.Marshal.ReleaseComObject(excelObject)
         GC.Collect()
       End With

@@ -56,9 +56,9 @@ Friend Class ExcelApplication
     End Property
 
     ''' <summary>
-    ''' Not an Excel member (the callers mean Quit): closes every workbook without saving.
+    ''' Closes every workbook without saving.
     ''' </summary>
-    Public Sub [Exit]()
+    Public Sub Quit()
         Workbooks.Close()
     End Sub
 End Class
