@@ -33,7 +33,7 @@ Partial Module gBase
         If Not gLicense._licenseIsValid Then Return False
         Dim lastConn As String = gPrefs.UserPrefRead("DataSettings", "LastConnection", False)
         Dim opened As Boolean = False
-        If lastConn.Length > 0 AndAlso (Not mData.IsConnStrSQLIte(lastConn) OrElse IO.File.Exists(mData.DatabaseNameFromConnStr(lastConn))) Then opened = OpenDatabase(lastConn)
+        If lastConn.Length > 0 AndAlso (Not mData.IsConnStrSQLite(lastConn) OrElse IO.File.Exists(mData.DatabaseNameFromConnStr(lastConn))) Then opened = OpenDatabase(lastConn)
         If Not opened Then
             Dim newPath As String = IO.Path.Combine(gPrefs.PrefsFolder, My.Application.Info.AssemblyName & ".db")
             If Not IO.File.Exists(newPath) Then gDataSQLite.CreateDatabase(newPath)
@@ -81,7 +81,7 @@ Partial Module gBase
     ''' </summary>
     Friend Function BackupDatabase(folder As String) As String
         Dim dbFile As String = mData.CurrentDatabase
-        If folder.Length = 0 OrElse Not mData.IsConnStrSQLIte(mData.CurrentConnectionString) OrElse Not IO.File.Exists(dbFile) Then Return ""
+        If folder.Length = 0 OrElse Not mData.IsConnStrSQLite(mData.CurrentConnectionString) OrElse Not IO.File.Exists(dbFile) Then Return ""
         If Not IO.Directory.Exists(folder) Then IO.Directory.CreateDirectory(folder)
         Dim zipFile As String = IO.Path.Combine(folder, IO.Path.GetFileNameWithoutExtension(dbFile) & " " & Now.ToString("yyyy-MM-dd HHmmss") & ".zip")
         Return If(gFileZip.CompressFile(dbFile, zipFile), zipFile, "")
@@ -101,7 +101,7 @@ Partial Module gBase
     ''' </summary>
     Friend Function OpenDatabase(connStr As String) As Boolean
         Try
-            If mData.IsConnStrSQLIte(connStr) AndAlso Not IO.File.Exists(mData.DatabaseNameFromConnStr(connStr)) Then
+            If mData.IsConnStrSQLite(connStr) AndAlso Not IO.File.Exists(mData.DatabaseNameFromConnStr(connStr)) Then
                 MessageBox.Show("The database file was not found:" & vbCrLf & mData.DatabaseNameFromConnStr(connStr), "Open Database", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return False
             End If
@@ -545,7 +545,7 @@ Partial Module gBase
             Dim qry As String = "SELECT * FROM " & tableName
             If filterText.Length > 0 Then qry &= " WHERE " & filterText
             If sortText.Length > 0 Then qry &= " ORDER BY " & sortText
-            Dim isSQLite As Boolean = mData.IsConnStrSQLIte(connStr)
+            Dim isSQLite As Boolean = mData.IsConnStrSQLite(connStr)
             If numberOfRows > 0 AndAlso isSQLite Then qry &= " LIMIT " & numberOfRows.ToString
             Return gData.ReadDataTable(connStr, qry, "", tableName, "", "", "", filterText, sortText, If(isSQLite, 0, numberOfRows), showMessage)
         Catch ex As Exception

@@ -9,7 +9,7 @@ Friend NotInheritable Class gDataOLEDB
 
     Friend Shared Function NewConnection(ByVal connStr As String) As DbConnection
         If mData.IsConnStrSQL(connStr) Then Return New SqlClient.SqlConnection(connStr)
-        If mData.IsConnStrSQLIte(connStr) Then Return New SQLite.SQLiteConnection(connStr)
+        If mData.IsConnStrSQLite(connStr) Then Return New SQLite.SQLiteConnection(connStr)
         Return New OleDb.OleDbConnection(connStr)
     End Function
 

@@ -236,7 +236,7 @@ Friend NotInheritable Class gPlanner
                            ' SQL Server and SQLite get one IN list. Other back ends get an OR
                            ' chain. For keys A and B the IN form is "Fld IN ('A', 'B') AND
                            ' IsDeleted = 'No'", after the trailing ", " is trimmed off.
-                           If IsConnStrSQL(_connString) Or IsConnStrSQLIte(_connString) Then
+                           If IsConnStrSQL(_connString) Or IsConnStrSQLite(_connString) Then
                                Dim lastRow As Integer = pList.Count - 1
                                For r = 0 To lastRow
                                    pStr &= "'" & pList.Item(r).ToString.Replace("'", "''") & "', "

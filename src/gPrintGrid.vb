@@ -15,7 +15,7 @@ Friend Module gPrintGrid
     ''' <summary>
     ''' This is the SRCCOPY raster operation: source pixels are copied unchanged.
     ''' </summary>
-    Private Const SRC As Integer = &HCC0020
+    Private Const SRCCOPY As Integer = &HCC0020
 
     Private _fontName As String = "Arial"
     Private _fontSize As Integer = 9
@@ -99,7 +99,7 @@ Friend Module gPrintGrid
         pHdcSource = g.GetHdc()   '' Get the handle to source environment.
         Try
             ''   Calls the framework function 'BitBlt' to transfer environment bitcodes of the screen to cliped environment.
-            BitBlt(pHdc, 0, 0, gridWidth, gridHeight, pHdcSource, 0, 0, SRC)
+            BitBlt(pHdc, 0, 0, gridWidth, gridHeight, pHdcSource, 0, 0, SRCCOPY)
             ' Both device contexts are released before Save and SetImage, since neither Graphics
             ' may be used while its handle is held.
             g.ReleaseHdc(pHdcSource) ''destroy the handle.
@@ -362,7 +362,7 @@ Friend Module gPrintGrid
             Dim pHdc As IntPtr = gClip.GetHdc
             Dim pHdcSource As IntPtr = g.GetHdc
             ''   Calls the framework function 'BitBlt' to transfer environment bitcodes of the screen to cliped environment.
-            BitBlt(pHdc, 0, 0, gridWidth, gridHeight, pHdcSource, 0, 0, SRC)
+            BitBlt(pHdc, 0, 0, gridWidth, gridHeight, pHdcSource, 0, 0, SRCCOPY)
             g.ReleaseHdc(pHdcSource) ''destroy the handle.
             gClip.ReleaseHdc(pHdc)
             g = Nothing

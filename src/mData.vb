@@ -105,7 +105,7 @@ Friend NotInheritable Class mData
         Return dbType = FileTypeSQL OrElse dbType = FileTypeSQLEXP
     End Function
 
-    Friend Shared Function IsConnStrSQLIte(ByVal connStr As String) As Boolean
+    Friend Shared Function IsConnStrSQLite(ByVal connStr As String) As Boolean
         Return DatabaseTypeFromConnectionString(connStr, False) = FileTypeSQLite
     End Function
 
