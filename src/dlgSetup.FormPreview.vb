@@ -5,10 +5,6 @@ Imports System.Data.SQLite
 Partial Friend Class dlgSetup
     Inherits baseDlg
 
-    '<< adding the data array for each tab
-
-    '----Arrays to store the Program field info using Workpaper_Type (Enhancement 808)
-
     '-- added 4/24/2018
     Private Sub FieldOptionsUpdated(ByVal settingsWereUpdated As Boolean, ByVal tableName As String, ByVal sectionTag As String, ByVal fldNames As String, ByVal customLabels As String, ByVal customVisible As String)
         Dim I As Integer = 0

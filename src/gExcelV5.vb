@@ -1370,7 +1370,7 @@ Friend NotInheritable Class gExcelV5
         ' the steps below.
         oWbs.Open(Filename:=fileToConvert)
         oApp.DisplayAlerts = False
-        oApp.ActiveWorkbook.SaveAs(Filename:=newAsciiFilePath, FileFormat:=20, CreateBackup:=False)  ' 20 = xlText
+        oApp.ActiveWorkbook.SaveAs(Filename:=newAsciiFilePath, FileFormat:=20, CreateBackup:=False)  ' 20 = xlTextWindows
         oApp.ActiveWorkbook.Close()
         oApp.DisplayAlerts = True
         If System.IO.File.Exists(newAsciiFilePath) Then
