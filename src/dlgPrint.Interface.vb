@@ -68,7 +68,7 @@ Partial Class dlgPrint
 
                 ' Now create the return parameters
                 Select Case _selectedOption
-                Case 100
+                Case PrintDialogOption.Reports
                     Dim singleReports As New ArrayList
                     Dim forms As New ArrayList
 
@@ -94,14 +94,14 @@ Partial Class dlgPrint
                     returnParams(2) = _showPreview
                     returnParams(3) = _addToMailbox
 
-                Case 150
+                Case PrintDialogOption.Calendar
                     ReDim returnParams(3)
                     returnParams(0) = PrintSettingMargins()
                     returnParams(1) = iOrientation
                     returnParams(2) = _calendarSettings
                     returnParams(3) = _showPreview
 
-                Case 160
+                Case PrintDialogOption.Labels
                     ReDim returnParams(9)
                     returnParams(0) = PrintSettingMargins()
                     returnParams(1) = _showPreview
@@ -114,7 +114,7 @@ Partial Class dlgPrint
                     returnParams(8) = _labelUnique
                     returnParams(9) = _labelCurRecord
 
-                Case 180, 182
+                Case PrintDialogOption.TextCurrentRecord, PrintDialogOption.TextAllRecords
                     ReDim returnParams(1)
                     returnParams(0) = PrintSettingMargins()
                     returnParams(1) = _textRptOrientation
@@ -497,7 +497,7 @@ Partial Class dlgPrint
         Try
 
             If (Me.lstCurrentRecord.CheckedItems.Count > 0 Or Me.lstReports.CheckedItems.Count > 0) Then
-                _selectedOption = 100
+                _selectedOption = PrintDialogOption.Reports
                 _isClosing = True
                 DialogResult = DialogResult.OK
             Else
@@ -516,7 +516,7 @@ Partial Class dlgPrint
     '---------------------------------------------------------------
     Private Sub miTxtRptCurRecordP_Click(sender As Object, e As EventArgs) Handles miTxtRptCurRecordP.Click
         '---------------------------------------------------------------
-        _selectedOption = 180
+        _selectedOption = PrintDialogOption.TextCurrentRecord
         _textRptOrientation = 0
 
         _isClosing = True
@@ -525,7 +525,7 @@ Partial Class dlgPrint
     '---------------------------------------------------------------
     Private Sub miTxtRptCurRecordL_Click(sender As Object, e As EventArgs) Handles miTxtRptCurRecordL.Click
         '---------------------------------------------------------------
-        _selectedOption = 180
+        _selectedOption = PrintDialogOption.TextCurrentRecord
         _textRptOrientation = 1
 
         _isClosing = True
@@ -534,7 +534,7 @@ Partial Class dlgPrint
     '---------------------------------------------------------------
     Private Sub miTxtRptAllP_Click(sender As Object, e As EventArgs) Handles miTxtRptAllP.Click
         '---------------------------------------------------------------
-        _selectedOption = 182
+        _selectedOption = PrintDialogOption.TextAllRecords
         _textRptOrientation = 0
 
         _isClosing = True
@@ -543,7 +543,7 @@ Partial Class dlgPrint
     '---------------------------------------------------------------
     Private Sub miTxtRptAllL_Click(sender As Object, e As EventArgs) Handles miTxtRptAllL.Click
         '---------------------------------------------------------------
-        _selectedOption = 182
+        _selectedOption = PrintDialogOption.TextAllRecords
         _textRptOrientation = 1
 
         _isClosing = True
@@ -611,7 +611,7 @@ Partial Class dlgPrint
 
             _labelCurRecord = Me.chkCurLbl.Checked
 
-            _selectedOption = 160
+            _selectedOption = PrintDialogOption.Labels
 
 
             _isClosing = True

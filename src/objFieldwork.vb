@@ -510,7 +510,7 @@ Class objFieldwork : Inherits objTbl
                     cntrlListPresent = True
 
                     If fldControls(cCnt) = "cbo-refresh" Or fldControls(cCnt) = "cbo-refresh-" Then
-                        RunToolsOption(parentTable, "", "", 300, "")
+                        RunToolsOption(parentTable, "", "", mCtrlAction.comboList, "")
                     ElseIf fldControls(cCnt) = "txt" Or fldControls(cCnt).StartsWith("txt") Then
                         'Run Type Ahead as well
                         TypeAheadFillList(parentTable)
@@ -951,7 +951,7 @@ Class objFieldwork : Inherits objTbl
                             End If
                             _cFlds.SetFieldValue(belowKeyID, belowKeyFld, "")
 
-                        Case 300 'OnFill List
+                        Case mCtrlAction.comboList 'OnFill List
                             Dim listValues As New ArrayList
                             Select Case fieldName
                                 Case _parentNavFld
@@ -996,11 +996,11 @@ Class objFieldwork : Inherits objTbl
                                 If fieldName = "Workpaper_InReview_Editor" Then
                                     'We set the fieldValue to the Person Assigned value and call this function
                                     fieldValue = _cFlds.GetFieldValue("Person_Assigned")
-                                    RunToolsOption("Person_Assigned", "", fieldValue, 300, selKey)
+                                    RunToolsOption("Person_Assigned", "", fieldValue, mCtrlAction.comboList, selKey)
                                 Else
                                     'We set the fieldValue to the Reviewer value and call the function.
                                     fieldValue = _cFlds.GetFieldValue("Workpaper_InReview_Editor")
-                                    RunToolsOption("Workpaper_InReview_Editor", "", fieldValue, 300, selKey)
+                                    RunToolsOption("Workpaper_InReview_Editor", "", fieldValue, mCtrlAction.comboList, selKey)
                                 End If
 
                             End If
@@ -1123,7 +1123,7 @@ Class objFieldwork : Inherits objTbl
                         Case 750
                             Call AddFieldworkDocument()
 
-                        Case 800 'Change Color
+                        Case mCtrlAction.colorList 'Change Color
                             gBase.ShowColorDialog(_cFlds, fieldName, fieldValue)
 
                         Case 900 'DoubleClick

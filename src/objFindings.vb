@@ -402,7 +402,7 @@ Friend Class objFindings
                     ' through RunToolsOption action 300. Every txt control, including the
                     ' read-only and multi-line ones, goes to type-ahead.
                     If fldControls(i) = "cbo-refresh" Or fldControls(i) = "cbo-refresh-" Then
-                        RunToolsOption(tFld, "", "", 300, "")
+                        RunToolsOption(tFld, "", "", mCtrlAction.comboList, "")
                     ElseIf fldControls(i) = "txt" Or fldControls(i).StartsWith("txt") Then
                         Call TypeAheadFillList(tFld)
                     ElseIf tFld = "Audit_Fieldwork_ID" Then
@@ -625,7 +625,7 @@ Friend Class objFindings
                     End If
 
 
-                Case 300
+                Case mCtrlAction.comboList
                     'fill the combo list so the value can be used to find the record.
                     Dim tList As New ArrayList
                     Select Case fieldName
@@ -669,10 +669,10 @@ Friend Class objFindings
                         ' value.
                         If fieldName = "Person_Responsible" Then
                             fieldValue = _cFlds.GetFieldValue("Finding_Reviewer")
-                            RunToolsOption("Finding_Reviewer", "", fieldValue, 300, keyValue)
+                            RunToolsOption("Finding_Reviewer", "", fieldValue, mCtrlAction.comboList, keyValue)
                         Else
                             fieldValue = _cFlds.GetFieldValue("Person_Responsible")
-                            RunToolsOption("Person_Responsible", "", fieldValue, 300, keyValue)
+                            RunToolsOption("Person_Responsible", "", fieldValue, mCtrlAction.comboList, keyValue)
                         End If
                     End If
 
@@ -714,7 +714,7 @@ Friend Class objFindings
 
                 Case 700
 
-                Case 800
+                Case mCtrlAction.colorList
                     'when the user selects a color for the color field using the control menu
                     'or the color field has a value for this record in the grid and the field value is changed
                     Call gBase.ShowColorDialog(_cFlds, fieldName, fieldValue)

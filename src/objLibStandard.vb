@@ -271,7 +271,7 @@ Friend Class objLibStandard
                     addItem = True
                     '--it's visible so fill it
                     If sArrControls(iPos) = "cbo-refresh" Or sArrControls(iPos) = "cbo-refresh-" Then
-                        RunToolsOption(cFld, "", "", 300, "")
+                        RunToolsOption(cFld, "", "", mCtrlAction.comboList, "")
                     ElseIf sArrControls(iPos) = "txt" Or sArrControls(iPos).StartsWith("txt") Then
                         TypeAheadFillList(cFld)
 
