@@ -11,7 +11,7 @@ Friend Class baseDlg
     Friend _OKToClose As Boolean = True
     Friend _isClosing As Boolean = False
     Friend _hasChanges As Boolean = False
-    Friend _enableGradiant As Boolean = True
+    Friend _enableGradient As Boolean = True
     ''' <summary>
     ''' The dark colour is read from preferences once, when the dialog is built.
     ''' </summary>
@@ -62,7 +62,7 @@ Friend Class baseDlg
     Private Sub PaintBackground(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
         On Error Resume Next
         If _isClosing Then Exit Sub
-        If _enableGradiant = False Then Exit Sub
+        If _enableGradient = False Then Exit Sub
         Dim gr As Graphics = e.Graphics
         ' The gradient runs from the dark colour at the left edge to the light colour at the
         ' form's full outer width, so its bands shift whenever the width changes.
@@ -74,7 +74,7 @@ Friend Class baseDlg
     Private Sub Me_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         On Error Resume Next
         If _isClosing Then Exit Sub
-        If _enableGradiant = False Then Exit Sub
+        If _enableGradient = False Then Exit Sub
         ' Repainting on every resize redraws the gradient for the new width; otherwise only the
         ' newly exposed area would be painted.
         Me.Refresh()

@@ -521,7 +521,7 @@ Friend Class ctrlEditGrid
         ' column identifiers so user can go to that column
         '
         Dim arrCols As String() = Nothing
-        Dim arrTits As String() = Nothing
+        Dim arrTitles As String() = Nothing
         Dim arrList As New System.Collections.ArrayList
         Dim maxLen As Integer = 0
         Dim i As Integer = 0
@@ -532,7 +532,7 @@ Friend Class ctrlEditGrid
                 .SuspendLayout()
 
                 ReDim arrCols(0 To .Columns.Count - 1)
-                ReDim arrTits(0 To .Columns.Count - 1)
+                ReDim arrTitles(0 To .Columns.Count - 1)
 
                 ' create the arraylist to present for selecting
                 ' also reset all columns (if visible status) back to normal
@@ -541,12 +541,12 @@ Friend Class ctrlEditGrid
                     .Columns(i).DefaultCellStyle.BackColor = .RowsDefaultCellStyle.BackColor
                     If .Columns(i).HeaderText.Length > maxLen Then maxLen = .Columns(i).HeaderText.Length
                     arrCols(i) = .Columns(i).Name
-                    arrTits(i) = .Columns(i).HeaderText
+                    arrTitles(i) = .Columns(i).HeaderText
                 Next
 
                 maxLen = maxLen + 3
                 For i = 0 To arrCols.GetUpperBound(0)
-                    arrList.Add(arrTits(i) & Space(maxLen - arrTits(i).Length) & "(" & arrCols(i) & ")")
+                    arrList.Add(arrTitles(i) & Space(maxLen - arrTitles(i).Length) & "(" & arrCols(i) & ")")
                 Next
 
                 ' show dialog to user
@@ -576,7 +576,7 @@ Friend Class ctrlEditGrid
         Finally
             arrList.Clear()
             arrCols = Nothing
-            arrTits = Nothing
+            arrTitles = Nothing
 
             ' Balances the SuspendLayout above even when a lookup throws.
             If _dataGridView IsNot Nothing Then _dataGridView.ResumeLayout()

@@ -2173,11 +2173,11 @@ addItemRow:
                 .Height = schedHt
                 .Width = colWd
 
-                Dim CBox As New Bitmap(colWd, schedHt)
-                .DrawToBitmap(CBox, New Rectangle(0, 0, colWd, schedHt))
+                Dim schedBitmap As New Bitmap(colWd, schedHt)
+                .DrawToBitmap(schedBitmap, New Rectangle(0, 0, colWd, schedHt))
                 ' Not disposed: Mono reads the clipboard's picture only when a paste asks for it.
-                Clipboard.SetImage(CBox)
-                CBox = Nothing
+                Clipboard.SetImage(schedBitmap)
+                schedBitmap = Nothing
 
                 .Height = rowHt
                 .Width = schedWd

@@ -97,10 +97,10 @@ Partial Friend Class dlgPrint
         Dim calcStr As String = txtViewCalc.Text
         Dim grpStr As String = txtViewGrp.Text
         Dim cString As String = mData.CurrentConnectionString
-        Dim [cType] As String = mData.CurrentDatabaseType
+        Dim dbType As String = mData.CurrentDatabaseType
         Dim sqlStr As String = ""
         ' The text boxes change only when the builder returns True.
-        If mData.ShowQueryBuilder(sqlQuery, calcStr, grpStr, [cType], sqlStr, cString) Then
+        If mData.ShowQueryBuilder(sqlQuery, calcStr, grpStr, dbType, sqlStr, cString) Then
             txtViewQry.Text = sqlQuery
             txtViewCalc.Text = calcStr
             txtViewGrp.Text = grpStr

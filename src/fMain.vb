@@ -151,8 +151,8 @@ Friend Class fMain
         gPlanner._parentFilter = mData.FILTER_ACTIVE
         gPlanner._childFilter = mData.FILTER_ACTIVE & " AND Task_Start_Date IS NOT NULL AND Task_End_Date IS NOT NULL"
         gPlanner._sortText = "Audit_Activity_ID ASC, Audit_Activity_KeyID ASC, Workpaper_Section ASC, Workpaper_SubSection ASC"
-        Dim taskCount As ArrayList = gBase.ReadFieldList(gApp._tblAuditFieldwork, mData.FLD_KEYID, mData.FILTER_ACTIVE, "", False, False)
-        gPlanner._begRecordCount = If(taskCount Is Nothing, 0, taskCount.Count)
+        Dim taskKeys As ArrayList = gBase.ReadFieldList(gApp._tblAuditFieldwork, mData.FLD_KEYID, mData.FILTER_ACTIVE, "", False, False)
+        gPlanner._begRecordCount = If(taskKeys Is Nothing, 0, taskKeys.Count)
         gPlanner.ShowSchedule()
     End Sub
 

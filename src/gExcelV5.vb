@@ -950,9 +950,9 @@ Friend NotInheritable Class gExcelV5
     Dim newVals(dtTable.Rows.Count - 1, dtTable.Columns.Count - 1) As Object
     For rowIdx As Integer = 0 To dtTable.Rows.Count - 1
       gWait.ShowProgressBar("Exporting Row " & rowIdx.ToString & "...")
-      Dim vary As System.Data.DataRow = dtTable.Rows(rowIdx)
+      Dim srcRow As System.Data.DataRow = dtTable.Rows(rowIdx)
       For colIdx As Integer = 0 To dtTable.Columns.Count - 1
-        Dim cellValue As Object = vary(colIdx)
+        Dim cellValue As Object = srcRow(colIdx)
         Select Case formatSpecToApply(colIdx)
           Case "d", "dt", "t"
             If IsDate(cellValue) = True Then
@@ -1342,7 +1342,7 @@ Friend NotInheritable Class gExcelV5
     Dim fileExtn As String = IO.Path.GetExtension(fileToConvert).ToLower
     Dim colCount As Integer = 0
     Dim x As Integer = 0
-    Dim ctr2 As Integer = 0
+    Dim outIdx As Integer = 0
     ' .dbf files go straight to Excel without the delimiter pass.
     If fileExtn = ".dbf" Then
       resultBool = ConvertExcelCompatFileToWorkbook(fileToConvert, fileToSaveAs, "")
@@ -1398,7 +1398,7 @@ Friend NotInheritable Class gExcelV5
             End If
             newList(0) = ""
             colArray = Nothing
-            ctr2 = 1
+            outIdx = 1
           End If
           '
           For x = 0 To linesList.GetUpperBound(0)
@@ -1414,11 +1414,11 @@ Friend NotInheritable Class gExcelV5
             ' Only the quotes at the very start and end of the line are removed.
             newLine = newLine.TrimStart(""""c)
             newLine = newLine.TrimEnd(""""c)
-            newList(ctr2) = newLine.Trim
-            ctr2 = ctr2 + 1
+            newList(outIdx) = newLine.Trim
+            outIdx = outIdx + 1
             ' With sampling, the list is cut to indices 0 to 10: 11 lines, a header line plus 10
             ' data lines in either mode.
-            If ctr2 > 10 And limitToSampleRows = True Then
+            If outIdx > 10 And limitToSampleRows = True Then
               ReDim Preserve newList(10)
               Exit For
             End If

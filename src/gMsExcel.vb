@@ -777,8 +777,8 @@ Friend NotInheritable Class gMSExcel
     If worksheets IsNot Nothing Then
 
       'iterate through all of the sheets in this workbook
-      Dim intSheets As Integer = worksheets.Count()
-      For iCounter = 1 To intSheets
+      Dim sheetCount As Integer = worksheets.Count()
+      For iCounter = 1 To sheetCount
         objWorkSheet = worksheets(iCounter)
         sheetname = objWorkSheet.Name
         If tableName.ToUpper = sheetname.ToUpper Or tableName.Length = 0 Then
@@ -786,8 +786,8 @@ Friend NotInheritable Class gMSExcel
           xlApp.Visible = False
 
           Dim startRow As Integer = 1
-          Dim allblank As New ArrayList
-          Dim blankCount As Integer = 0
+          Dim headerTexts As New ArrayList
+          Dim filledCount As Integer = 0
           Dim iColCount As Integer
           Dim cellText As String
 
@@ -798,18 +798,18 @@ Friend NotInheritable Class gMSExcel
 
               cellText = CStr("" & objWorkSheet.UsedRange.Cells(startRow, iCount).Value)
               If cellText.Length > 0 Then
-                blankCount += 1
-                If allblank.Contains(cellText) = False Then
-                  allblank.Add(cellText)
+                filledCount += 1
+                If headerTexts.Contains(cellText) = False Then
+                  headerTexts.Add(cellText)
                 End If
               End If
             Next
-            If (blankCount = objWorkSheet.UsedRange.Columns.Count()) And (allblank.Count > 0) Then
+            If (filledCount = objWorkSheet.UsedRange.Columns.Count()) And (headerTexts.Count > 0) Then
               Exit Do
             Else
-              allblank.Clear()
+              headerTexts.Clear()
               startRow += 1
-              blankCount = 0
+              filledCount = 0
             End If
           Loop Until startRow > objWorkSheet.UsedRange.Rows.Count()
           If startRow > objWorkSheet.UsedRange.Rows.Count() Then
@@ -1651,7 +1651,7 @@ Friend NotInheritable Class gMSExcel
     Dim ext As String = System.IO.Path.GetExtension(fileToConvert).ToLower
 
     Dim intRow As Integer = 0
-    Dim intSheet As Integer = 0
+    Dim outIdx As Integer = 0
 
     ' A .dbf file goes straight to ConvertExcelCompatFileToWorkbook, and its result is returned.
     If ext = ".dbf" Then
@@ -1732,7 +1732,7 @@ Friend NotInheritable Class gMSExcel
           Next
           fileContentsFinal(0) = String.Join(vbTab, colArray)
           colArray = Nothing
-          intSheet = 1
+          outIdx = 1
         End If
 
         'convert all records in this file now to the TAB delimited format
@@ -1742,11 +1742,11 @@ Friend NotInheritable Class gMSExcel
           ' fields stay.
           rowText = rowText.TrimStart(CChar(""""))
           rowText = rowText.TrimEnd(CChar(""""))
-          fileContentsFinal(intSheet) = rowText.Trim
-          intSheet += 1
+          fileContentsFinal(outIdx) = rowText.Trim
+          outIdx += 1
 
           ' Either way a sample holds 11 lines: the header row plus 10 data lines.
-          If intSheet > 10 And limitToSampleRows = True Then
+          If outIdx > 10 And limitToSampleRows = True Then
             'resize the array and force the row pointers to exit...converted just 10 lines
             ReDim Preserve fileContentsFinal(10)
             Exit For

@@ -8,7 +8,7 @@ Friend NotInheritable Class gPlanner
        Private Shared _childIsSaving As Boolean = False
 
        ' Project Tasks Color sorting parameters:
-       Private Shared _clrsDisabld As Boolean = False
+       Private Shared _clrsDisabled As Boolean = False
        Private Shared _clrInts As String = ""
        Private Shared _clrLbls As String = ""
 
@@ -287,14 +287,14 @@ Friend NotInheritable Class gPlanner
            ' A failing preference read skips to the next statement, so the fallback below still
            ' runs.
            On Error Resume Next
-           _clrsDisabld = False
+           _clrsDisabled = False
            _clrInts = ""
            _clrLbls = ""
            If _colorField.Length > 0 Then
                Dim s As String = UserPrefRead(_itemTblName, "TaskColorFieldDisabled", False)
                ' Only the stored value "1" disables the colours. This matches the "0"/"1" written
                ' in ShowTaskColorDialog.
-               _clrsDisabld = (s = "1")
+               _clrsDisabled = (s = "1")
                _clrLbls = UserPrefRead(_itemTblName, "TaskColorFieldLabels", False)
                _clrInts = UserPrefRead(_itemTblName, "TaskColorDisplayInts", False)
            End If
@@ -330,10 +330,10 @@ Friend NotInheritable Class gPlanner
 
                    If showEditDialog Then
                        If myDialog.PromptForNavColors(stepList, _clrLbls,
-                           _clrInts, _clrsDisabld, _colorField, _colorField, _itemTblName, False, False) Then
+                           _clrInts, _clrsDisabled, _colorField, _colorField, _itemTblName, False, False) Then
 
                            Dim t As String = "0"
-                           If _clrsDisabld Then
+                           If _clrsDisabled Then
                                t = "1"
                            End If
                            UserPrefSave(_itemTblName, "TaskColorFieldDisabled", t, False)

@@ -282,7 +282,7 @@ Class objFieldwork : Inherits objTbl
     ''' </summary>
     Friend Overrides Sub ChangeUIFormat(ByRef dRow As DataRow, isNewRecord As Boolean)
         Dim flds() As String = _fldNamesEx.Split("|")
-        Dim c1fCnt As Integer = 0
+        Dim fldIdx As Integer = 0
         Try
             'Need to reset default field views any time this FUNCTION is run, then reset visible fields - set to X
             '  based on Workpaper_Type. 
@@ -305,12 +305,12 @@ Class objFieldwork : Inherits objTbl
                 ' If _column2Field is hidden for this type, it moves to the next field after it
                 ' that is marked "x". Only an empty visibility entry counts as hidden; "g" leaves
                 ' it in place. If no later field is "x", the setting stays as it was.
-                Dim idxWPSF As Integer = flds.GetUpperBound(0)
-                For c1fCnt = 0 To idxWPSF
-                    If flds(c1fCnt) = _column2Field Then
-                        If visFlds(c1fCnt) = "" Then
+                Dim lastFldIdx As Integer = flds.GetUpperBound(0)
+                For fldIdx = 0 To lastFldIdx
+                    If flds(fldIdx) = _column2Field Then
+                        If visFlds(fldIdx) = "" Then
                             'Find the first visible field after this field and put in column 2
-                            For cnt = c1fCnt + 1 To flds.GetUpperBound(0)
+                            For cnt = fldIdx + 1 To flds.GetUpperBound(0)
                                 If visFlds(cnt) = "x" Then
                                     _column2Field = flds(cnt)
                                     Exit For
@@ -652,7 +652,7 @@ Class objFieldwork : Inherits objTbl
                 ' Both task dates must hold a date. CDate of an empty value throws and the catch
                 ' ends the cascade. The round trip through ToShortDateString drops any time of
                 ' day, so children get dates at midnight.
-                Dim startDTae As String = CDate(dRow("Task_Start_Date")).ToShortDateString
+                Dim startDate As String = CDate(dRow("Task_Start_Date")).ToShortDateString
                 Dim endDate As String = CDate(dRow("Task_End_Date")).ToShortDateString
                 Dim section As String = dRow("Workpaper_Section").ToString
                 Dim subsection As String = dRow("Workpaper_SubSection").ToString
@@ -673,7 +673,7 @@ Class objFieldwork : Inherits objTbl
                         Dim cnt As Integer = 0
                         For cnt = 0 To dt.Rows.Count - 1
                             dt.Rows(cnt).BeginEdit()
-                            dt.Rows(cnt)("Task_Start_Date") = CDate(startDTae)
+                            dt.Rows(cnt)("Task_Start_Date") = CDate(startDate)
                             dt.Rows(cnt)("Task_End_Date") = CDate(endDate)
                             dt.Rows(cnt).EndEdit()
                             ' The rows saved here are Risk, Control or Workpaper. If these saves
@@ -1927,8 +1927,8 @@ EndSub:
                                                 ' The subject is filled only when the record has
                                                 ' none, while Fieldwork_Comments is always
                                                 ' overwritten.
-                                                Dim tmpSubject0 As String = _cFlds.GetFieldValue("Fieldwork_Subject")
-                                                If tmpSubject0.Length = 0 Then
+                                                Dim currentSubject As String = _cFlds.GetFieldValue("Fieldwork_Subject")
+                                                If currentSubject.Length = 0 Then
                                                     _cFlds.SetFieldValue(tmpSubject, "Fieldwork_Subject", "")
                                                 End If
 
