@@ -2479,7 +2479,7 @@ addItemRow:
         '................................
 
         On Error Resume Next
-        Dim newSize As Single = CSng(9)
+        Dim newSize As Single = 9
         If newSize <> 9 Then ResizeForms(newSize)
 
     End Sub

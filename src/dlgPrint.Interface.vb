@@ -742,12 +742,11 @@ Partial Class dlgPrint
     '---------------------------------------------------------------
     Friend Sub SaveLabelPrintSettings()
         Dim textLine As String = ""
-        Dim chr As String = vbCrLf
 
         Try
             ' save the label template
             textLine = ReadLabelTemplate()
-            textLine = textLine.Replace(chr, "|")
+            textLine = textLine.Replace(vbCrLf, "|")
 
             gPrefs.UserPrefSave(_tableName, "LabelTemplate", textLine, False)
 
@@ -755,7 +754,7 @@ Partial Class dlgPrint
             gPrefs.UserPrefSave(_tableName, "LabelFontSize", Me.txtLblSample.Font.Size.ToString, False)
             gPrefs.UserPrefSave(_tableName, "LabelFontStyle", Me.txtLblSample.Font.Style.ToString, False)
             gPrefs.UserPrefSave(_tableName, "LabelFontColor", Me.txtLblSample.ForeColor.ToArgb.ToString, False)
-            gPrefs.UserPrefSave(_tableName, "LabelIndex", Me.cboLblNo.Text.ToString, False)
+            gPrefs.UserPrefSave(_tableName, "LabelIndex", Me.cboLblNo.Text, False)
             gPrefs.UserPrefSave(_tableName, "LabelCopyCount", Me.txtLblNum.Text, False)
             gPrefs.UserPrefSave(_tableName, "LabelType", Me.cboLblType.Text, False)
             gPrefs.UserPrefSave(_tableName, "LabelStartNo", Me.cboLblNo.Text, False)

@@ -103,8 +103,7 @@ Module gApp
     End Function
     Friend ReadOnly Property AppParentTables() As String
         Get
-            Dim outVal As String = TABLES_PARENT
-            Return outVal
+            Return TABLES_PARENT
         End Get
     End Property
     Friend Sub VerifyLicenseRequirements()

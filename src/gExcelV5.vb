@@ -121,7 +121,7 @@ Friend NotInheritable Class gExcelV5
   Friend Shared Function GetExcelExtensionByVersion() As String
     On Error Resume Next
     Dim _pathExt As String = ".xls"
-    Dim _verNum As Integer = (GetExcelVersion)
+    Dim _verNum As Integer = GetExcelVersion()
 
     If _verNum > 0 Then
       ' Versions 12 and above get ".xlsx", and an unknown version (0) keeps ".xls". Example: a
@@ -277,7 +277,7 @@ Friend NotInheritable Class gExcelV5
               Case mData.FLDTYPE_INT, mData.FLDTYPE_BIGINT 'This shows a whole number.
                 newDataRow(colName) = 123
               Case mData.FLDTYPE_DATE 'This shows the display of the date to be converted in the Excel spreadsheet.
-                newDataRow(colName) = CDate(DateTime.Today.ToShortDateString)
+                newDataRow(colName) = DateTime.Today
               Case mData.FLDTYPE_IMAGE ' image data
                 ' Image columns are left empty in the template.
                 newDataRow(colName) = Nothing

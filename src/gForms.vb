@@ -65,10 +65,10 @@ Friend NotInheritable Class gForms
                             ' A minimum of 0 means no limit, so only a positive minimum is
                             ' enforced.
                             If fDlg.MinimumSize.Height > 0 Then
-                                If hghtP < fDlg.MinimumSize.Height Then hghtP = CInt(fDlg.MinimumSize.Height)
+                                If hghtP < fDlg.MinimumSize.Height Then hghtP = fDlg.MinimumSize.Height
                             End If
                             If fDlg.MinimumSize.Width > 0 Then
-                                If widthP < fDlg.MinimumSize.Width Then widthP = CInt(fDlg.MinimumSize.Width)
+                                If widthP < fDlg.MinimumSize.Width Then widthP = fDlg.MinimumSize.Width
                             End If
                             fDlg.Size = New System.Drawing.Size(widthP, hghtP)
                     End Select

@@ -181,7 +181,7 @@ Friend NotInheritable Class gMSExcel
   ''' error occurs.
   ''' </summary>
   Friend Shared Function CreateSpreadsheet(ByRef dtTable As DataTable, spreadsheetPath As String, tableName As String) As Integer
-    Dim iRtn As String = ""
+    Dim rowsWritten As Integer = 0
 
     Try
 
@@ -195,15 +195,15 @@ Friend NotInheritable Class gMSExcel
       End If
 
       If spreadsheetPath.Length > 0 Then
-        iRtn = CStr(ExportDataToSpreadsheet(dtTable, spreadsheetPath, tableName, False, False, False))
+        rowsWritten = ExportDataToSpreadsheet(dtTable, spreadsheetPath, tableName, False, False, False)
       End If
 
     Catch ex As Exception
       gLogs.WriteToLog(ex, False, "")
-      iRtn = ""
+      rowsWritten = 0
     End Try
 
-    Return If(iRtn.Length > 0, CInt(iRtn), 0)
+    Return rowsWritten
   End Function
 
   ''' <summary>
@@ -291,11 +291,11 @@ Friend NotInheritable Class gMSExcel
               Case mData.FLDTYPE_NUMERIC, mData.FLDTYPE_DECIMAL
                 dr(fldName) = 1064.95
               Case mData.FLDTYPE_INT, mData.FLDTYPE_BIGINT
-                dr(fldName) = CInt(123)
+                dr(fldName) = 123
               Case mData.FLDTYPE_DATE
                 'for SQLite, we need to explicitly CAST this to a Date -- the VCT driver does a good job of understanding the
                 'date, but SQLite doesn't, without using a custom DateTime Driver, so this is the easiest method in some of the later code
-                dr(fldName) = CDate(Date.Today.ToShortDateString)
+                dr(fldName) = Date.Today
               Case mData.FLDTYPE_IMAGE
                 dr(fldName) = Nothing
               Case Else
