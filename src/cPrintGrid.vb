@@ -205,27 +205,27 @@ Friend Class cPrintGrid
 
             'store positions
             _pgIdx = -1
-            Dim tw As Integer = 0
-            Dim th As Integer = 0
+            Dim sliceLeft As Integer = 0
+            Dim sliceTop As Integer = 0
             ' One slice per row band and column band, stored across then down, in the same
             ' order the pages are printed.
             For rowIdx = 0 To rowPos.Count - 1
                 For colIdx = 0 To colPos.Count - 1
-                    _leftPos.Add(tw)
-                    _topPos.Add(th)
+                    _leftPos.Add(sliceLeft)
+                    _topPos.Add(sliceTop)
                     _pgWid.Add(colPos(colIdx) + 8)
                     _pgHt.Add(rowPos(rowIdx) + 8)
-                    tw = colPos.Take(colIdx + 1).Sum() - 4
+                    sliceLeft = colPos.Take(colIdx + 1).Sum() - 4
                 Next
-                th = rowPos.Take(rowIdx + 1).Sum() - 4
-                tw = 0
+                sliceTop = rowPos.Take(rowIdx + 1).Sum() - 4
+                sliceLeft = 0
             Next
 
             'convert gridview to bitmap
             _actualGridHt = _actualGridHt + 20
             _actualGridWid = _actualGridWid + 20
 
-            Dim t1 As Color = _dataGridView.BackgroundColor
+            Dim savedBackColor As Color = _dataGridView.BackgroundColor
             ' The grid is stretched to its full content size only long enough for DrawToBitmap
             ' to capture every visible row and column, then restored to the size read at the
             ' start.
@@ -240,7 +240,7 @@ Friend Class cPrintGrid
 
             _dataGridView.Height = desiredGridHt
             _dataGridView.Width = desiredGridWid
-            _dataGridView.BackgroundColor = t1
+            _dataGridView.BackgroundColor = savedBackColor
 
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")

@@ -2083,10 +2083,10 @@ Error_Handler:
     Dim wbk As Object
     Dim wks As Object
     Dim rng As Object
-    Dim lNme As String
+    Dim cellAddress As String
     Dim iCount As Integer = 0
-    Dim i1 As Integer = 0
-    Dim i2 As Integer = 0
+    Dim rowNo As Integer = 0
+    Dim childIdx As Integer = 0
 
     Dim sysClr As System.Drawing.Color = System.Drawing.Color.FromArgb(systemClr)
     Dim sngClr As System.Drawing.Color = System.Drawing.Color.FromArgb(singleClr)
@@ -2138,48 +2138,48 @@ Error_Handler:
 
     ' Lists start at row 5 and leave a blank row between entries, so three system tables land on
     ' A5, A7 and A9.
-    i1 = 5
+    rowNo = 5
 
     For iCount = 0 To sysList.Count - 1
-      lNme = "A" & i1.ToString
-      rng = wks.Range(lNme)
+      cellAddress = "A" & rowNo.ToString
+      rng = wks.Range(cellAddress)
       If rng.AllowEdit Then
-        wks.Range(lNme) = sysList(iCount)
-        rng = wks.Range(lNme)
+        wks.Range(cellAddress) = sysList(iCount)
+        rng = wks.Range(cellAddress)
         rng.HorizontalAlignment = -4108
-        rng = wks.range(lNme)
+        rng = wks.range(cellAddress)
         rng.Interior.Color = sysClr
-        rng = wks.Range(lNme)
+        rng = wks.Range(cellAddress)
         rng.Font.Color = Color.White
       End If
-      i1 += 2
+      rowNo += 2
     Next
 
     If singleList.Count > 0 Then
 
-      ' The heading sits one row below the next free slot. With three system tables i1 is 11, so
+      ' The heading sits one row below the next free slot. With three system tables rowNo is 11, so
       ' "Single Tables" goes to A12 and the first entry to A14.
-      i1 += 1
-      lNme = "A" & i1.ToString
-      wks.Range(lNme) = "Single Tables"
-      rng = wks.Range(lNme)
+      rowNo += 1
+      cellAddress = "A" & rowNo.ToString
+      wks.Range(cellAddress) = "Single Tables"
+      rng = wks.Range(cellAddress)
       rng.Font.Bold = True
-      rng = wks.Range(lNme)
+      rng = wks.Range(cellAddress)
       rng.HorizontalAlignment = -4108
-      i1 += 2
+      rowNo += 2
       For iCount = 0 To singleList.Count - 1
-        lNme = "A" & i1.ToString
-        rng = wks.Range(lNme)
+        cellAddress = "A" & rowNo.ToString
+        rng = wks.Range(cellAddress)
         If rng.AllowEdit Then
-          wks.Range(lNme) = singleList(iCount)
-          rng = wks.Range(lNme)
+          wks.Range(cellAddress) = singleList(iCount)
+          rng = wks.Range(cellAddress)
           rng.HorizontalAlignment = -4108
-          rng = wks.range(lNme)
+          rng = wks.range(cellAddress)
           rng.Interior.Color = sngClr
-          rng = wks.Range(lNme)
+          rng = wks.Range(cellAddress)
           rng.Font.Color = Color.Black
         End If
-        i1 += 2
+        rowNo += 2
       Next
 
     End If
@@ -2191,66 +2191,66 @@ Error_Handler:
     wks.Range("C3") = "Parent / Child Tables"
     wks.Range("C3").Font.Bold = True
 
-    i1 = 5
+    rowNo = 5
     For iCount = 0 To parentList.Count - 1
-      lNme = "C" & i1.ToString
-      rng = wks.Range(lNme)
+      cellAddress = "C" & rowNo.ToString
+      rng = wks.Range(cellAddress)
       If rng.AllowEdit Then
         ' Entries read "Parent#child1|child2*". The parent goes in column C, its key hint in
         ' column E, then each child on its own row in column E.
-        Dim str1 As String = parentList(iCount)
-        Dim str2 As String = str1.Substring(str1.IndexOf("#") + 1)
-        str1 = str1.Substring(0, str1.IndexOf("#"))
+        Dim parentName As String = parentList(iCount)
+        Dim childList As String = parentName.Substring(parentName.IndexOf("#") + 1)
+        parentName = parentName.Substring(0, parentName.IndexOf("#"))
 
-        Dim children() As String = str2.Split(CChar("|"))
+        Dim children() As String = childList.Split(CChar("|"))
         ' Sorting lists the children alphabetically, and both passes below keep that order within
         ' each group.
         System.Array.Sort(children)
 
-        wks.Range(lNme) = str1
-        rng = wks.Range(lNme)
+        wks.Range(cellAddress) = parentName
+        rng = wks.Range(cellAddress)
         rng.Font.Color = Color.White
-        lNme = "C" & i1.ToString & ":D" & i1.ToString
-        rng = wks.range(lNme)
+        cellAddress = "C" & rowNo.ToString & ":D" & rowNo.ToString
+        rng = wks.range(cellAddress)
         rng.Interior.Color = parClr
-        rng = wks.Range(lNme)
+        rng = wks.Range(cellAddress)
         rng.Font.Color = Color.White
-        lNme = "E" & i1.ToString
-        wks.Range(lNme) = "KeyID ---> " & str1 & "_KeyID"
-        rng = wks.Range(lNme)
+        cellAddress = "E" & rowNo.ToString
+        wks.Range(cellAddress) = "KeyID ---> " & parentName & "_KeyID"
+        rng = wks.Range(cellAddress)
         rng.Font.Italic = True
-        rng = wks.Range(lNme)
+        rng = wks.Range(cellAddress)
         rng.Font.Size = 9
 
-        For i2 = 0 To children.GetUpperBound(0)
+        For childIdx = 0 To children.GetUpperBound(0)
           ' Plain children come first in the child color. Names ending in "*", the related objects
           ' of the E1 legend, follow in the single-table color.
-          If children(i2).EndsWith("*") = False Then
-            i1 += 1
-            lNme = "E" & i1.ToString
-            wks.Range(lNme) = children(i2)
-            rng = wks.range(lNme)
+          If children(childIdx).EndsWith("*") = False Then
+            rowNo += 1
+            cellAddress = "E" & rowNo.ToString
+            wks.Range(cellAddress) = children(childIdx)
+            rng = wks.range(cellAddress)
             rng.Interior.Color = chilClr
-            rng = wks.Range(lNme)
+            rng = wks.Range(cellAddress)
             rng.Font.Color = Color.Black
 
             'add a border to this cell
-            lNme = "D" & i1.ToString & ":E" & i1.ToString
-            rng = wks.Range(lNme)
+            cellAddress = "D" & rowNo.ToString & ":E" & rowNo.ToString
+            rng = wks.Range(cellAddress)
             rng.BorderAround(1, 2)        'thin continuous line
           End If
         Next
-        For i2 = 0 To children.GetUpperBound(0)
-          If children(i2).EndsWith("*") = True Then
-            i1 += 1
-            lNme = "E" & i1.ToString
-            wks.Range(lNme) = children(i2)
-            rng = wks.range(lNme)
+        For childIdx = 0 To children.GetUpperBound(0)
+          If children(childIdx).EndsWith("*") = True Then
+            rowNo += 1
+            cellAddress = "E" & rowNo.ToString
+            wks.Range(cellAddress) = children(childIdx)
+            rng = wks.range(cellAddress)
             rng.Interior.Color = sngClr
-            rng = wks.Range(lNme)
+            rng = wks.Range(cellAddress)
             rng.Font.Color = Color.Black
-            lNme = "D" & i1.ToString & ":E" & i1.ToString
-            rng = wks.Range(lNme)
+            cellAddress = "D" & rowNo.ToString & ":E" & rowNo.ToString
+            rng = wks.Range(cellAddress)
             rng.BorderAround(1, 2)        'thin continuous line
           End If
         Next
@@ -2261,7 +2261,7 @@ Error_Handler:
 
       ' For example, "Orders#Lines|Notes*" fills C5 and E5, puts Lines on E6 and Notes* on E7, and
       ' the next parent starts at row 9.
-      i1 += 2
+      rowNo += 2
     Next
 
     'show the finished workbook to the User
