@@ -235,12 +235,14 @@ Friend Class cPrintGrid
             ' screen colour.
             _dataGridView.BackgroundColor = Color.White
 
-            _dgBitmap = New Bitmap(_actualGridWid, _actualGridHt)
-            _dataGridView.DrawToBitmap(_dgBitmap, New Rectangle(0, 0, _actualGridWid, _actualGridHt))
-
-            _dataGridView.Height = desiredGridHt
-            _dataGridView.Width = desiredGridWid
-            _dataGridView.BackgroundColor = savedBackColor
+            Try
+                _dgBitmap = New Bitmap(_actualGridWid, _actualGridHt)
+                _dataGridView.DrawToBitmap(_dgBitmap, New Rectangle(0, 0, _actualGridWid, _actualGridHt))
+            Finally
+                _dataGridView.Height = desiredGridHt
+                _dataGridView.Width = desiredGridWid
+                _dataGridView.BackgroundColor = savedBackColor
+            End Try
 
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")

@@ -424,7 +424,7 @@ Friend Class ctrlSched
 
                         ' Restore point for Cancel. It is a copy, so edits to _parentTbl do not
                         ' reach it.
-                        _cancelParent = _parentTbl.Copy
+                        If _parentTbl IsNot Nothing Then _cancelParent = _parentTbl.Copy
 
                     End If
                 End If
@@ -912,10 +912,10 @@ Friend Class ctrlSched
     ''' <summary>
     ''' Applies one drag step to the data and repaints. On a task row only that task is selected; on
     ''' a plan row every task of that plan is selected. For each task the steps run in this order.
-    ''' First, read the plan dates and shift them by the same step. Second, pull the plan's tasks
-    ''' inside that range. Third, shift the task, unless one edge of a plan is being dragged.
-    ''' Fourth, clamp the task into its plan. Fifth, write the dates, texts and IsChanged. Last,
-    ''' repaint the task and plan rows.
+    ''' First, on the first task only, read the plan dates and shift them by the same step. Second,
+    ''' when one edge of a plan is dragged, pull the plan's tasks inside that range. Third, shift the
+    ''' task, unless one edge of a plan is being dragged. Fourth, clamp the task into its plan.
+    ''' Fifth, write the dates, texts and IsChanged. Last, repaint the task and plan rows.
     ''' </summary>
     Private Sub GridViewRecolorTheRow(ByVal rowIdx As Integer, ByVal colIdx As Integer)
         '.............................................................
@@ -978,17 +978,18 @@ Friend Class ctrlSched
 
                         If _parentKeyFld.Length > 0 Then
                             parentKey = itmRow(schedRow)(_parentKeyFld).ToString
-                            ParentDatesByKey(curStartDate, curEndDate, parentKey)
+                            If schedRow = 0 Then ParentDatesByKey(curStartDate, curEndDate, parentKey)
                         End If
 
                         ' curStartDate and curEndDate now hold the plan range shifted by the same
-                        ' step as the bar.
-                        AdjustDatesByViewStyle(curStartDate, curEndDate, dateChange)
+                        ' step as the bar. It is read and shifted once per step, on the first row,
+                        ' before the plan row is written.
+                        If schedRow = 0 Then AdjustDatesByViewStyle(curStartDate, curEndDate, dateChange)
 
                         'first make sure the parent row is large enough, if not then update it
                         '
                         If _movingRowIsParent Then
-                            If _currentParentKey.Length > 0 Then
+                            If _currentParentKey.Length > 0 And Not movingMultiple Then
                                 CheckParentStartEndDates(curStartDate, curEndDate)
                             End If
                         End If
@@ -1478,7 +1479,7 @@ Friend Class ctrlSched
     Private Sub ShowDataOnScheduler()
         '............................
         Dim filter As String = ""
-        Dim useSchedTable As DataTable = _schedTbl.Copy
+        Dim useSchedTable As DataTable = If(_schedTbl Is Nothing, Nothing, _schedTbl.Copy)
         Dim cellChanged As Boolean = False
         Dim useColor As Color = Color.Pink
         Dim actionHt As Integer = 35
@@ -2035,7 +2036,7 @@ addItemRow:
                 Next
             End If
 
-            If itmCount < 0 Then
+            If itmCount = 0 Then
                 'if nothing was successfully saved then do we need to reload the schedule?
                 '
                 MessageBox.Show("An unknown error has prevented your changes from being saved. All changes will be removed and the calendar will be restored to the last time it was successfully saved.", "Unknown Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -2049,7 +2050,7 @@ addItemRow:
                 _cancelTbl = _schedTbl.Copy
 
                 _cancelParent = Nothing
-                _cancelParent = _parentTbl.Copy
+                If _parentTbl IsNot Nothing Then _cancelParent = _parentTbl.Copy
 
             End If
 

@@ -97,7 +97,9 @@ Friend NotInheritable Class gPlanner
 
        Friend Shared Sub ShowSchedule()
            Try
-               If _tObj Is Nothing Then
+               ' The table objects are taken again when another database was opened, as
+               ' that closes the ones held here.
+               If _tObj Is Nothing OrElse _tObj._connString <> mData.CurrentConnectionString Then
                    _tObj = gBase.ReferenceToTableObject(_wasInit, _itemTblName)
                End If
                ' This is a child table only when both a parent table name and a parent key field
@@ -106,7 +108,7 @@ Friend NotInheritable Class gPlanner
                _tObj.SchedulerIsOpen = True
 
                If _isChildTable Then
-                   If _pObj Is Nothing Then
+                   If _pObj Is Nothing OrElse _pObj._connString <> mData.CurrentConnectionString Then
                        _pObj = gBase.ReferenceToTableObject(_wasInit, _parentTableName)
                    End If
                End If
@@ -266,7 +268,8 @@ Friend NotInheritable Class gPlanner
                End If
 
                If _childFilter.Length > 0 Then
-                   filterStr += " AND (" & _childFilter & ")"
+                   If filterStr.Length > 0 Then filterStr += " AND "
+                   filterStr += "(" & _childFilter & ")"
                End If
 
                LoadScheduleData = ReadTableData(_itemTblName, False, 0, filterStr, _sortText, False, False)

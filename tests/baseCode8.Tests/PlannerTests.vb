@@ -56,6 +56,36 @@ Public Class PlannerTests
     End Sub
 
     <Fact>
+    Public Sub DraggedPlanEdgePullsItsTasksInAndAMovedPlanShiftsThemOneStep()
+        NewDatabase()
+        Using main As New fMain
+            OpenPlanner(main).ParentForm.Close()
+            main.Close()
+        End Using
+        NewDatabase()
+        Dim audit As DataRow = SaveAudit("Payroll 2027", #1/4/2027#, #1/29/2027#)
+        Dim tasks As DataRow() = {SaveWorkpaper(audit, "Walkthrough", #1/4/2027#, #1/8/2027#), SaveWorkpaper(audit, "Testing", #1/4/2027#, #1/15/2027#)}
+        Using main As New fMain
+            Dim planner As ctrlSched = OpenPlanner(main)
+            Dim grid As DataGridView = planner.DataGridView1
+            Dim firstBarColumn As Integer = Enumerable.Range(0, grid.Columns.Count).First(Function(c) grid.Rows(0).Cells(c).Style.BackColor <> Color.White AndAlso grid.Rows(0).Cells(c).Style.BackColor <> Color.Empty)
+            For Each pressedColumn As Integer In {firstBarColumn, firstBarColumn + 10}
+                GridMouse(grid, "OnCellMouseDown", 0, pressedColumn)
+                GridMouse(grid, "OnCellMouseMove", 0, pressedColumn + 1)
+                GridMouse(grid, "OnCellMouseUp", 0, pressedColumn + 1)
+            Next
+            planner.btnSave.PerformClick()
+            planner.ParentForm.Close()
+            main.Close()
+        End Using
+        Dim savedAudit As DataRow = TableObject(gApp._tblAuditActivity).ReadDataRow(audit("KeyID").ToString, "", "", False)
+        Assert.Equal({#1/6/2027#, #1/30/2027#}, {CDate(savedAudit("Planned_Start_Date")), CDate(savedAudit("Planned_End_Date"))})
+        Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
+        Dim saved As DataRow() = tasks.Select(Function(t) fieldwork.ReadDataRow(t("KeyID").ToString, "", "", False)).ToArray
+        Assert.Equal({#1/6/2027#, #1/9/2027#, #1/6/2027#, #1/16/2027#}, saved.SelectMany(Function(t) {CDate(t("Task_Start_Date")), CDate(t("Task_End_Date"))}))
+    End Sub
+
+    <Fact>
     Public Sub MonthViewHasEachMonthOnceAndAFebruaryTaskInFebruary()
         NewDatabase()
         Dim audit As DataRow = SaveAudit("Payroll 2027", #12/1/2026#, #4/30/2027#)
@@ -112,6 +142,24 @@ Public Class PlannerTests
                 Assert.True(onPages.Any(Function(p) p.Contains(c)), "column " & c)
             Next
             Assert.True(onPages.Sum(Function(p) p.Count) <= 30 + onPages.Count, "columns printed twice")
+
+            ' A grid too large for one bitmap is put back to its size and colour on screen.
+            grid.Rows.Add(60)
+            For Each row As DataGridViewRow In grid.Rows
+                row.Height = 60000
+            Next
+            Dim shownSize As Size = grid.Size
+            Dim shownColor As Color = grid.BackgroundColor
+            ' The failure is reported, and so is the page that cannot be drawn.
+            Dim closer As New Timer With {.Interval = 200}
+            AddHandler closer.Tick, Sub() Application.OpenForms.OfType(Of Form).Where(Function(f) f.Text = "baseCode8 Error").ToList.ForEach(Sub(f) f.Close())
+            closer.Start()
+            Using bmp As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(bmp)
+                GetType(cPrintGrid).GetMethod("OnPrintPage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(doc, {New Printing.PrintPageEventArgs(g, New Rectangle(50, 50, 750, 1000), New Rectangle(0, 0, 850, 1100), doc.DefaultPageSettings)})
+            End Using
+            closer.Stop()
+            Assert.Equal(shownSize, grid.Size)
+            Assert.Equal(shownColor, grid.BackgroundColor)
         End Using
     End Sub
 
