@@ -409,8 +409,9 @@ Friend Class ctrlTreeview
 
                                         ' Single quotes are doubled for the filter expression, so
                                         ' a category such as Owner's Files is matched as 'Owner''s
-                                        ' Files'. Rows come back in sortOrder.
-                                        Dim array() As DataRow = _dtTbl.Select(_fldLevel1 & " = '" & category.Replace("'", "''") & "'", sortOrder)
+                                        ' Files'. A null category is matched as an empty one. Rows
+                                        ' come back in sortOrder.
+                                        Dim array() As DataRow = _dtTbl.Select("IsNull(" & _fldLevel1 & ", '') = '" & category.Replace("'", "''") & "'", sortOrder)
 										If array IsNot Nothing Then
 
 											For controlIndex = 0 To array.GetUpperBound(0)

@@ -1082,6 +1082,8 @@ Class objFieldwork : Inherits objTbl
                                                                 If pDesc.Length > 0 Then
                                                                     If pDesc.ToLower <> tmpDesc.ToLower And Not pDesc.ToLower.Contains(tmpDesc.ToLower) Then
                                                                         tmpDesc = pDesc & vbCrLf & vbCrLf & tmpDesc
+                                                                    Else
+                                                                        tmpDesc = pDesc
                                                                     End If
                                                                 End If
                                                                 _cFlds.SetFieldValue(tmpDesc, "Workpaper_Description", "")

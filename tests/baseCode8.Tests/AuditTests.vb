@@ -113,11 +113,24 @@ Public Class AuditTests
         frequency("Control_Sample_Size") = 3
         frequency("Control_Test_Dates") = "1/31/2027" & vbCrLf & "2/28/2027"
         Assert.Equal(1, frequencies.SaveDataRow(frequency, True, False, True))
+        Dim controls As objTbl = TableObject(gApp._tblLibControl)
+        Dim control As DataRow = controls.CreateNewRecord(True, False)
+        For Each pair As String In {"Control_Group=Review", "Control_Category=Payments", "Control_Subject=Payroll reconciliation", "Description_Copy=Yes", "Control_Description=Reconcile payroll monthly."}
+            control(pair.Split("="c)(0)) = pair.Split("="c)(1)
+        Next
+        Assert.Equal(1, controls.SaveDataRow(control, True, False, True))
         Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
         Dim wp As DataRow = SaveWorkpaper(audit, "Payroll controls")
         Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
-        Dim sampleSize As String = "", testDates As String = "", history As String = ""
+        Dim sampleSize As String = "", testDates As String = "", history As String = "", description As String = ""
         WhenShown(Of Form)(Sub(editor)
+                               fieldwork._cFlds.SetFieldValue("Reconcile payroll monthly. Check approvals.", "Workpaper_Description", "")
+                               WhenShown(Of Form)(Sub(list)
+                                                      list.Controls.OfType(Of ListBox).Single.SelectedItem = "Review: Payments - Payroll reconciliation"
+                                                      CType(list.AcceptButton, Button).PerformClick()
+                                                  End Sub, "Select from the Control Library")
+                               fieldwork.RunToolsOption("Control_Group", "", "", 600, wp("KeyID").ToString)
+                               description = fieldwork._cFlds.GetFieldValue("Workpaper_Description")
                                fieldwork._cFlds.SetFieldValue("Monthly", "Control_Frequency", "")
                                fieldwork.RunToolsOption("Control_Frequency", "", "Monthly", 200, wp("KeyID").ToString)
                                sampleSize = fieldwork._cFlds.GetFieldValue("Control_Sample_Size")
@@ -132,6 +145,8 @@ Public Class AuditTests
         Assert.Equal("1/31/2027" & vbCrLf & "2/28/2027", testDates)
         ' The history's Delete takes its first entry only.
         Assert.Equal("2/28/2027", history)
+        ' A library description that the workpaper's description already holds leaves the rest of it.
+        Assert.Equal("Reconcile payroll monthly. Check approvals.", description)
     End Sub
 
     <Fact>
@@ -231,7 +246,8 @@ Public Class AuditTests
         Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
         For Each item As String() In {New String() {gApp._tblLibProcess, "Process_Subject=Payroll|Process_SubProcess=Payments"},
                                       New String() {gApp._tblLibRisk, "Risk_Group=Fraud|Risk_Category=Payments|Risk_Subject=Ghost employees"},
-                                      New String() {gApp._tblLibControl, "Control_Group=Review|Control_Category=Payments|Control_Subject=Payroll reconciliation"}}
+                                      New String() {gApp._tblLibControl, "Control_Group=Review|Control_Category=Payments|Control_Subject=Payroll reconciliation"},
+                                      New String() {gApp._tblLibRisk, "Risk_Group=Bribery|Risk_Category=Payments|Risk_Subject=Kickbacks"}}
             Dim library As objTbl = TableObject(item(0))
             Dim libRow As DataRow = library.CreateNewRecord(True, False)
             For Each pair As String In item(1).Split("|"c)
@@ -239,6 +255,7 @@ Public Class AuditTests
             Next
             Assert.Equal(1, library.SaveDataRow(libRow, True, False, True))
         Next
+        Assert.Equal(1, gData.ExecuteUpdateQuery(mData.CurrentConnectionString, "UPDATE Library_Risk SET Risk_Group = NULL WHERE Risk_Subject = 'Kickbacks'", False, False))
         Dim fieldwork As objTbl = TableObject(gApp._tblAuditFieldwork)
         gApp.ProcessAuditEnabled = True
         Try
@@ -251,6 +268,7 @@ Public Class AuditTests
             fieldwork.RunToolsOption("", "Add Document", "", 750, "")
             Dim picker As dlgLibrary = Application.OpenForms.OfType(Of dlgLibrary).Single
             Dim trees As List(Of ctrlTreeview) = picker.Controls(0).Controls.OfType(Of ctrlTreeview).ToList
+            Assert.Contains(trees(1).TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).SelectMany(Function(category) category.Nodes.Cast(Of TreeNode)), Function(n) n.Text.Trim.StartsWith("Bribery: Payments - Kickbacks"))
             ChooseLibraryItem(trees(0), "Payroll - Payments")
             ChooseLibraryItem(trees(1), "Fraud: Payments - Ghost employees")
             ChooseLibraryItem(trees(2), "Review: Payments - Payroll reconciliation")
