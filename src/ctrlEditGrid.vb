@@ -391,6 +391,7 @@ Friend Class ctrlEditGrid
                             Next
                         End If
                         .AutoResizeColumns()
+                        .ResumeLayout()
 
                     End If
 

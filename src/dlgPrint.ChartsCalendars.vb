@@ -799,7 +799,9 @@ Private Sub LoadSelectedViewProject()
             Dim viewInfo As String = gBase.ReadSystemSetting(_viewSettingsKey & curSelection, False, False)
             If viewInfo.Length > 0 Then
                 ' A saved view is "query|calculated fields|group by". Text with no "|" is a bare
-                ' query.
+                ' query. Parts the view does not hold are left empty.
+                txtViewCalc.Text = ""
+                txtViewGrp.Text = ""
                 If viewInfo.Contains(Chr(124)) Then
                     Dim values() As String = viewInfo.Split(Chr(124))
                     ' With four or more parts, only the query is loaded.

@@ -26,12 +26,16 @@ Public Class ChartViewTests
         Dim audit As DataRow = SaveAudit("Payroll 2027", #1/10/2027#, #2/10/2027#)
         SaveAudit("Treasury 2027", #3/1/2027#, #4/1/2027#)
         Dim audits As objTbl = TableObject(gApp._tblAuditActivity)
-        Assert.True(gBase.SaveSystemSetting("VIEW-Audit_Activity: Names", "SELECT Audit_Name FROM Audit_Activity||", False, "", False))
-        gPrefs.UserPrefSave(gApp._tblAuditActivity, "LastCustomView", "Names", False)
-        Dim query As String = ""
+        Assert.True(gBase.SaveSystemSetting("VIEW-Audit_Activity: Names", "SELECT Audit_Name FROM Audit_Activity", False, "", False))
+        Assert.True(gBase.SaveSystemSetting("VIEW-Audit_Activity: Grouped", "SELECT Audit_Name FROM Audit_Activity|COUNT(*) AS Audits|GROUP BY Audit_Name", False, "", False))
+        gPrefs.UserPrefSave(gApp._tblAuditActivity, "LastCustomView", "Grouped", False)
+        Dim query As String = "", calculatedAndGroupBy As String = ""
         Dim shownRows As New List(Of String)
         WhenShown(Of dlgPrint)(Sub(dlg)
+                                   dlg.cboViewList.Text = "Names"
+                                   GetType(ComboBox).GetMethod("OnDropDownClosed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(dlg.cboViewList, {EventArgs.Empty})
                                    query = dlg.txtViewQry.Text
+                                   calculatedAndGroupBy = dlg.txtViewCalc.Text & dlg.txtViewGrp.Text
                                    dlg.TabControl1.SelectedTab = dlg.TabControl1.TabPages.Cast(Of TabPage).First(Function(t) t.Text = "Quick Views")
                                    WhenShown(Of Form)(Sub(wks)
                                                           shownRows.AddRange(wks.Controls.OfType(Of ctrlEditGrid).Single.Controls.OfType(Of DataGridView).Single.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value.ToString))
@@ -44,6 +48,7 @@ Public Class ChartViewTests
             dlg.ShowPrintOptions(audit, Nothing, audits._tableName, audits._fldNames, audits._fldTypes, audits._fldFormats, "")
         End Using
         Assert.Equal("SELECT Audit_Name FROM Audit_Activity", query)
+        Assert.Equal("", calculatedAndGroupBy)
         Assert.Equal({"Payroll 2027", "Treasury 2027"}, shownRows.OrderBy(Function(r) r))
         Dim html As String = gText.ConvertDataTableToHTML(gData.ReadDataTable(mData.CurrentConnectionString, query, "", "", "", "", "", "", "", 0, False), "Audit Names", "", "Audit_Name", "Medium", "", True, False)
         Assert.True(html.IndexOf("Payroll 2027") < html.IndexOf("Treasury 2027"))
