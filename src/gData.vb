@@ -916,6 +916,8 @@ Friend NotInheritable Class gData
                             End If
                             'pull the first word out (replace, update, add)
                             replaceData = userChoice.Substring(0, userChoice.IndexOf(" ")).Trim.ToLower
+                            replaceTable = (replaceData = "update")
+                            addRecords = (replaceData = "add")
                         Else
                             replaceData = "replace"
                         End If

@@ -1124,7 +1124,8 @@ Friend NotInheritable Class gExcelV5
     ' Walks backwards so RemoveAt does not shift names not yet checked. The ArrayList is passed by
     ' reference value, so the caller's list also loses the names of tabs that do not exist.
     For x = worksheetList.Count - 1 To 0 Step -1
-      Dim chkSheet As Object = oSheets(worksheetList(x).ToString)
+      Dim chkSheet As Object = Nothing
+      chkSheet = oSheets(worksheetList(x).ToString)
       If chkSheet Is Nothing Then
         worksheetList.RemoveAt(x)
       End If
@@ -1440,6 +1441,7 @@ Friend NotInheritable Class gExcelV5
           newList = Nothing
         End If
         linesList = Nothing
+      End If
         oWbs.Open(Filename:=fileToConvert)
         If sheetName.Length > 0 Then
           ' "Sheet1$" becomes "Sheet1".
@@ -1456,7 +1458,6 @@ Friend NotInheritable Class gExcelV5
           System.Runtime.InteropServices.Marshal.ReleaseComObject(oApp)
           GC.Collect()
         End If
-      End If
 
       resultBool = System.IO.File.Exists(fileToSaveAs)
       Return resultBool

@@ -1406,6 +1406,7 @@ Friend NotInheritable Class gMSExcel
     For iCounter = worksheetList.Count - 1 To 0 Step -1
 
       'check to see if the user provided sheet exists
+      exlWorksheet = Nothing
       exlWorksheet = exlWorksheets(worksheetList(iCounter).ToString)
 
       'and remove any worksheets from the remaining workSheetList that do not exist in the spreadsheetToUpdate
@@ -1760,6 +1761,7 @@ Friend NotInheritable Class gMSExcel
         fileContentsFinal = Nothing
       End If
       fileContents = Nothing
+    End If
 
       'open the converted file
       wbk.Open(Filename:=fileToConvert)
@@ -1790,8 +1792,6 @@ Friend NotInheritable Class gMSExcel
           GC.Collect()
         End With
       End If
-
-    End If
 
     bRtn = System.IO.File.Exists(fileToSaveAs)
     Return bRtn

@@ -52,6 +52,13 @@ Public Class ExcelTests
         Assert.Equal("Due_Date", fields(1, 1))
         Dim noteFields As Object(,) = gMSExcel.ReadFieldNames(xlsx, "Notes")
         Assert.Equal({"Note", "Author"}, {noteFields(0, 1), noteFields(1, 1)})
+
+        Dim tabFile As String = IO.Path.Combine(ConfigHome, "Findings" & Guid.NewGuid.ToString("N").Substring(0, 8) & ".txt")
+        IO.File.WriteAllLines(tabFile, {"Finding_Subject" & vbTab & "Owner", "Late approvals" & vbTab & "Finance"})
+        Dim converted As String = IO.Path.Combine(ConfigHome, Guid.NewGuid.ToString("N") & ".xlsx")
+        Assert.True(gMSExcel.ConvertFileToSpreadsheet(tabFile, converted))
+        Dim convertedFields As Object(,) = gMSExcel.ReadFieldNames(converted, IO.Path.GetFileNameWithoutExtension(tabFile))
+        Assert.Equal({"Finding_Subject", "Owner"}, {convertedFields(0, 1), convertedFields(1, 1)})
     End Sub
 
 End Class
