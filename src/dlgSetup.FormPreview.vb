@@ -224,7 +224,7 @@ Partial Friend Class dlgSetup
                 ' anything is chosen.
                 Case "Audit Activity Form", ""
                     tblName = _auditTblName
-                    cboFormName.Text = "Audit Activity"
+                    cboFormName.Text = "Audit Activity Form"
                 Case "Programs, Checklists & Workpapers"
                     tblName = _fieldWorkTblName
                     wpt = "Program"
